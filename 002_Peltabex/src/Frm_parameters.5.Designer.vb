@@ -1,0 +1,66 @@
+Partial Class Frm_parameters
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LblPvOutputSystemID As Label
+    Friend WithEvents TabSolarlog As TabControl
+    Friend WithEvents TabHours As TabPage
+    Friend WithEvents BtnCalculate As Button
+    Friend WithEvents grpSolarlogChartStartTime As System.Windows.Forms.GroupBox
+    Friend WithEvents grpSolarlogChartEndTime As System.Windows.Forms.GroupBox
+    Friend WithEvents TxtStartJan As System.Windows.Forms.TextBox
+    Friend WithEvents LblstartJan As System.Windows.Forms.Label
+    Friend WithEvents LblstartFeb As System.Windows.Forms.Label
+    Friend WithEvents TxtStartFeb As System.Windows.Forms.TextBox
+    Friend WithEvents LblstartMar As System.Windows.Forms.Label
+    Friend WithEvents TxtStartMar As System.Windows.Forms.TextBox
+    Friend WithEvents LblstartDec As System.Windows.Forms.Label
+    Friend WithEvents TxtStartDec As System.Windows.Forms.TextBox
+    Friend WithEvents LblstartNov As System.Windows.Forms.Label
+    Friend WithEvents TxtStartNov As System.Windows.Forms.TextBox
+    Friend WithEvents LblstartOct As System.Windows.Forms.Label
+    Friend WithEvents TxtStartOct As System.Windows.Forms.TextBox
+    Friend WithEvents LblstartSep As System.Windows.Forms.Label
+    Friend WithEvents TxtStartSep As System.Windows.Forms.TextBox
+    Friend WithEvents LblstartAug As System.Windows.Forms.Label
+    Friend WithEvents TxtStartAug As System.Windows.Forms.TextBox
+    Friend WithEvents LblstartJul As System.Windows.Forms.Label
+    Friend WithEvents TxtStartJul As System.Windows.Forms.TextBox
+    Friend WithEvents LblstartJun As System.Windows.Forms.Label
+    Friend WithEvents TxtStartJun As System.Windows.Forms.TextBox
+    Friend WithEvents LblstartMay As System.Windows.Forms.Label
+    Friend WithEvents TxtStartMay As System.Windows.Forms.TextBox
+    Friend WithEvents LblstartApr As System.Windows.Forms.Label
+    Friend WithEvents TxtStartApr As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndDec As System.Windows.Forms.Label
+    Friend WithEvents TxtEndDec As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndNov As System.Windows.Forms.Label
+    Friend WithEvents TxtEndNov As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndOct As System.Windows.Forms.Label
+    Friend WithEvents TxtEndOct As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndSep As System.Windows.Forms.Label
+    Friend WithEvents TxtEndSep As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndAug As System.Windows.Forms.Label
+    Friend WithEvents TxtEndAug As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndJul As System.Windows.Forms.Label
+    Friend WithEvents TxtEndJul As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndJun As System.Windows.Forms.Label
+    Friend WithEvents TxtEndJun As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndMay As System.Windows.Forms.Label
+    Friend WithEvents TxtEndMay As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndApr As System.Windows.Forms.Label
+    Friend WithEvents TxtEndApr As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndMar As System.Windows.Forms.Label
+    Friend WithEvents TxtEndMar As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndFeb As System.Windows.Forms.Label
+    Friend WithEvents TxtEndFeb As System.Windows.Forms.TextBox
+    Friend WithEvents LblEndJan As System.Windows.Forms.Label
+    Friend WithEvents TxtEndJan As System.Windows.Forms.TextBox
+    Friend WithEvents grpPrecentage As System.Windows.Forms.GroupBox
+    Friend WithEvents LblSolarLogYear As System.Windows.Forms.Label
+    Friend WithEvents LblPercentageDec As System.Windows.Forms.Label
+    Friend WithEvents TxtPercentageDec As System.Windows.Forms.TextBox
+    Friend WithEvents LblPercentageNov As System.Windows.Forms.Label
+    Friend WithEvents TxtPercentageNov As System.Windows.Forms.TextBox
+    Friend WithEvents LblPercentageOct As System.Windows.Forms.Label
+
+End Class
