@@ -12,7 +12,7 @@ Public NotInheritable Class Frm_Splash
 
     Private Sub FrmSplash_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         Dim SettingsFilePath As String
-        If Process.GetCurrentProcess.MainModule.FileName.ToLower.Contains("bin") = True Then
+        If Application.ExecutablePath.ToLower.Contains("bin") = True Then
             SettingsFilePath = "C:\Peltabex V" & Application.ProductVersion & "\Peltabex\bin\Languages\Update.ini"
         Else
             SettingsFilePath = My.Application.Info.DirectoryPath & "\Languages\Update.ini"
@@ -66,8 +66,8 @@ Public NotInheritable Class Frm_Splash
     ''' </summary>
     Private Function SoftwareUpdate() As Boolean
         Dim SettingsFilePath As String
-        If Process.GetCurrentProcess.MainModule.FileName.ToLower.Contains("bin") = True Then
-            SettingsFilePath = "C:\Peltabex V" & Application.ProductVersion & "\Peltabex\bin\DATA\BACKUP\"
+        If Application.ExecutablePath.ToLower.Contains("bin") = True Then
+            SettingsFilePath = "C:\Peltabex V" & Application.ProductVersion & "\Peltabex\bin\DATA\Backup\"
         Else
             SettingsFilePath = My.Application.Info.DirectoryPath & "\DATA\Backup\"
         End If
@@ -92,7 +92,7 @@ Public NotInheritable Class Frm_Splash
                 If Directory.Exists(SettingsFilePath & NewVersion) = True Then
                     txtBericht.Text = InstallingVersion & NewVersion
                     If Not NewVersion.ToLower = "update.exe" Then
-                        CopyDir(InstallationPath & "Data\Backup\" & NewVersion, InstallationPath)
+                        CopyDir(InstallationPath & "DATA\Backup\" & NewVersion, InstallationPath)
                     End If
                 End If
                 BronInfo.Close()

@@ -1644,7 +1644,7 @@ Module mod_Languages
 
     ''' <summary>
     ''' Overwrites Update.ini in LanguageDirectory on every language load. It writes four lines: two
-    ''' translated messages, the program folder with a trailing backslash, and the command line.
+    ''' translated messages, the program folder with a trailing backslash, and the program to start afterwards.
     ''' </summary>
     Private Sub MakeUpdateIniFile()
         Try
@@ -1652,9 +1652,7 @@ Module mod_Languages
             objWriter.WriteLine(Translate("ConnectingPleaseWait"))
             objWriter.WriteLine(Translate("InstallingVersion"))
             objWriter.WriteLine(My.Application.Info.DirectoryPath & "\")
-            ' Mid from position 2 drops only the first character of the command line. A quoted
-            ' start such as "C:\App\x.exe" /a becomes C:\App\x.exe" /a.
-            objWriter.WriteLine(Mid(Environment.CommandLine, 2, Len(Environment.CommandLine)))
+            objWriter.WriteLine(Application.ExecutablePath)
             objWriter.Close()
         Catch ex As Exception
             SaveDebugText("Error in " & Reflection.MethodInfo.GetCurrentMethod.Name & "(" & ex.Message & ")", False)
