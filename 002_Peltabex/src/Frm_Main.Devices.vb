@@ -1,0 +1,196 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.Reflection
+
+Partial Friend Class Frm_Main
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Polls every OK4 inverter in the pattern of the Tress timer. The firmware read is the
+    ''' connection check: it is the only read OK4.CommunicationOK4 sends while the status is not "4".
+    ''' </summary>
+    Private Sub TmrOK4_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TmrOK4.Tick
+
+        If TmrOK4Active Then Exit Sub
+        TmrOK4Active = True
+
+        Try
+            For iCount As Integer = 0 To FORPvSys
+
+                If StrInverter(iCount, 2) = cnstGroupOK4 And NoConnectionInverters(iCount) <= 0 And Not BlCancelSearchOK4 And StrInverter(iCount, 4) <> "-1" Then
+
+                    If StrInverter(iCount, 66) <> "4" Then
+                        OK4.CommunicationOK4("ReadFirmware", iCount)
+                        StrInverter(iCount, 59) = "0" 'Reset the "READ" Check
+                    End If
+
+                    If GetInverterDebugData(iCount) = True Then
+                        SaveInverterData(Nothing, StrInverter(iCount, 1), StrInverter(iCount, 3), False)
+
+                        Dim allOk As Boolean
+                        Dim Opdrachten As String() = {"ReadFirmware", "ReadBatchNumber", "ReadPanelVoltage", "ReadMainsVoltage", "ReadMainsCurrent", "ReadTemperature", "ReadTotalDeliveredPower"}
+                        For Each Opdracht As String In Opdrachten
+                            OK4.CommunicationOK4(Opdracht, iCount)
+                            If StrInverter(iCount, 66) <> "4" Then ' Controleren of de connectie nog actief is
+                                allOk = True
+                                Exit For
+                            End If
+                        Next
+
+                        If allOk = False Then
+                            GetInverterDebugData(iCount) = False
+                        End If
+                    End If
+
+                    ' The current is read after both voltages: ReadMainsCurrent works out Pac and
+                    ' Pdc from them.
+                    OK4.CommunicationOK4("ReadPanelVoltage", iCount)
+                    OK4.CommunicationOK4("ReadMainsVoltage", iCount)
+                    OK4.CommunicationOK4("ReadMainsCurrent", iCount)
+                    OK4.CommunicationOK4("ReadTemperature", iCount)
+                    OK4.CommunicationOK4("ReadTotalDeliveredPower", iCount)
+
+                    If StrInverter(iCount, 70) = "0" Then
+
+                        OK4.CommunicationOK4("ReadBatchNumber", iCount)
+
+                        If StrInverter(iCount, 66) = "4" Then
+                            MnuCharts.Enabled = True 'Now enable the menu - Is usefull to check if the first measurement is taken
+                            StrInverter(iCount, 38) = GetDataFromDatabase("Inverter", "DateLastRun", "ID", iCount, True) 'Read datelastrun only first time
+                            StrInverter(iCount, 70) = "1" 'Omdat we nu online kunnen is de huidige waarde niet juist. Deze wordt dan ook overgeslagen
+                        End If
+
+                    End If
+
+                    If StrInverter(iCount, 66) = "4" Then 'Bereken totale vermogen alleen indien status 4
+                        CalculateTotalDeliveredPower(iCount)
+
+                        BerekenGemiddelde(iCount)
+
+                        ' OmvormerTimers starts the timer at 100 ms; from the first reading on it
+                        ' polls at the communication interval.
+                        If TmrOK4.Interval = 100 And Val(StrInverter(iCount, 8)) > 0 Then TmrOK4.Interval = CInt(Val(StrInverter(iCount, 8)))
+
+                        Call CalculateMaxMeasuredPower(iCount)
+
+                        If StrInverter(iCount, 23) = "1" Then StrInverter(iCount, 23) = "0"
+                    End If
+
+                    Call ShowCurrentStatusInTab(iCount)
+
+                    If StrInverter(iCount, 66) = "2" Then dblAverage(iCount, 16) = 0.0#
+
+                End If
+
+            Next iCount
+        Catch ex As Exception
+            SaveDebugText("Error in " & MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
+        Finally
+            TmrOK4Active = False
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Reads a telegram of the smart meter (CommunicationSmartMeter restarts this timer itself),
+    ''' adds its powers to the averages SaveMinutesData stores, keeps the day's peaks and refreshes
+    ''' the smart meter tab when it is shown.
+    ''' </summary>
+    Private Sub TmrSmartMeter_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TmrSmartMeter.Tick
+
+        If TmrSmartmeterActive Then Exit Sub
+        TmrSmartmeterActive = True
+
+        Try
+            If SmartMeter.CommunicationSmartMeter() Then
+                dblAverageSmartMeter(SMG.AveragePowerConsumption) += Val(StrSmartMeter(SMR.CurrentPowerConsumption))
+                dblAverageSmartMeter(SMG.AverageRealPowerConsumption) += Val(StrSmartMeter(SMR.CurrentRealPowerConsumption))
+                dblAverageSmartMeter(SMG.AverageMainsPowerConsumption) += Val(StrSmartMeter(SMR.CurrentMainsPowerConsumption))
+                dblAverageSmartMeter(SMG.AveragePowerFeedIn) += Val(StrSmartMeter(SMR.CurrentPowerFeedIn))
+                dblAverageSmartMeter(SMG.AverageCounter) += 1
+
+                Call CalculateMaxMeasuredPower(-1)
+
+                If TabMain.SelectedTab IsNot Nothing AndAlso TabMain.SelectedTab.Text = cnstSmartMeter Then
+                    SetStatusBar0(99, TrlConnected)
+                    ShowCollectedDataOnScreen(False)
+                End If
+            End If
+        Catch ex As Exception
+            SaveDebugText("Error in " & MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
+        Finally
+            TmrSmartmeterActive = False
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes the next page to the LCD while it is open.
+    ''' </summary>
+    Private Sub TmrLCD_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TmrLCD.Tick
+        If Not BlLCDActive Then Exit Sub
+        TmrLCD.Enabled = False
+        Try
+            UpdateLCDScreen(True)
+        Catch ex As Exception
+            SaveDebugText("Error in " & MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
+        Finally
+            TmrLCD.Enabled = True
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' As SetSoladin600Timer: the Windmaster 500 is the same inverter, so it also polls every
+    ''' second while it starts up.
+    ''' </summary>
+    Public Sub SetWindmaster500Timer(InverterID As Integer)
+        Try
+            If TmrWindmaster500.Interval = 100 Then TmrWindmaster500.Interval = CInt(GetDataFromDatabase("Inverter", "CommunicationInterval", "ID", InverterID, True))
+            If Val(StrInverter(InverterID, SId_Inverter.SystemVoltage)) < 60 And Not BlFoutmelding And Val(StrInverter(InverterID, SId_Inverter.VacLast)) > 0 Then
+                TmrWindmaster500.Interval = 1000
+            Else
+                TmrWindmaster500.Interval = CInt(GetDataFromDatabase("Inverter", "CommunicationInterval", "ID", InverterID, True))
+            End If
+            If CInt(StrInverter(InverterID, SId_Inverter.TmrIntervalSoladin)) < 1000 Then
+                StrInverter(InverterID, SId_Inverter.TmrIntervalSoladin) = "2000"
+                TmrWindmaster500.Interval = CInt(StrInverter(InverterID, SId_Inverter.TmrIntervalSoladin))
+            End If
+        Catch ex As Exception
+            SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
+        End Try
+    End Sub
+
+    Public Sub SetTressTimer(InverterID As Integer)
+        Call SetBrandTimer(TmrTress, InverterID)
+    End Sub
+
+    Public Sub SetChintTimer(InverterID As Integer)
+        Call SetBrandTimer(TmrChint, InverterID)
+    End Sub
+
+    Public Sub SetSolarEdgeTimer(InverterID As Integer)
+        Call SetBrandTimer(TmrSolarEdge, InverterID)
+    End Sub
+
+    Public Sub SetMastervoltTimer(InverterID As Integer)
+        Call SetBrandTimer(TmrMastervolt, InverterID)
+    End Sub
+
+    Public Sub SetGroWattTimer(InverterID As Integer)
+        Call SetBrandTimer(TmrGroWatt, InverterID)
+    End Sub
+
+    ''' <summary>
+    ''' OmvormerTimers starts a brand timer at 100 ms. After a good reading it polls at the stored
+    ''' communication interval of the inverter (the one in memory when the database has none).
+    ''' </summary>
+    Private Sub SetBrandTimer(ByVal Timer As System.Windows.Forms.Timer, ByVal InverterID As Integer)
+        Try
+            Dim Interval As Integer = CInt(Val(GetDataFromDatabase("Inverter", "CommunicationInterval", "ID", InverterID, True)))
+            If Interval <= 0 Then Interval = CInt(Val(StrInverter(InverterID, INV.CommunicationInterval)))
+            If Interval > 0 Then Timer.Interval = Interval
+        Catch ex As Exception
+            SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
+        End Try
+    End Sub
+
+End Class
