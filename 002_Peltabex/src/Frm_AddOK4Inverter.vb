@@ -364,6 +364,8 @@ Public Class Frm_AddOK4Inverter
     End Sub
 
     Private Sub RdbComPort_CheckedChanged(sender As Object, e As EventArgs) Handles RdbComPort.CheckedChanged
+        ' SendToOK4 picks the link of a search from this flag.
+        BlSearchOK4OnSerialPort = RdbComPort.Checked
         If RdbComPort.Checked Then
             CmbComport.Enabled = True
             RdbIpAddress.Checked = False

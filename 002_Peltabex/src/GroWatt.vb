@@ -378,7 +378,7 @@ Module GroWatt
         'Check number of received data.
         If Not Uitkomst.Length = NumberOfBytesToReceive And Not NumberOfBytesToReceive = 999 Then CntError = FoutGeenAntwoord
         'Not connected, or wrong adress
-        If Uitkomst.Length = 0 Or StrInverter(Omvormernummer, 4) = "0" Then CntError = FoutNietGeconnecteerd
+        If Uitkomst.Length = 0 Or (StrInverter(Omvormernummer, 5) = "1" And StrInverter(Omvormernummer, 4) = "0") Then CntError = FoutNietGeconnecteerd
         If Uitkomst = "10060" Then CntError = FoutTimeOut
         If Uitkomst = "10061" Then CntError = FoutGeenVerbinding
 

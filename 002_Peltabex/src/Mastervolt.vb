@@ -475,7 +475,7 @@ Module Mastervolt
             ' shtFout codes: 1 is wrong length, 2 is empty or port "0", 3 and 4 are the connection
             ' codes, and 5 is a failed checksum. A later check overrides an earlier one.
             If strReceive.Length <> NumberOfBytesToReceive And NumberOfBytesToReceive <> 999 Then shtFout = 1
-            If strReceive.Length = 0 Or StrInverter(Omvormernummer, 4) = "0" Then shtFout = 2
+            If strReceive.Length = 0 Or (StrInverter(Omvormernummer, 5) = "1" And StrInverter(Omvormernummer, 4) = "0") Then shtFout = 2
             If strReceive = "10060" Then shtFout = 3 'Geen verbinding met server
             If strReceive = "10061" Then shtFout = 4 'Poortnummer geblokkeerd of server staat uit
 

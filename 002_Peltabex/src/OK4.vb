@@ -673,7 +673,7 @@ Module OK4
             VerbindingControle = 1
         End If
 
-        If str.Length = 0 Or StrInverter(Omvormernummer, 4) = "0" Then
+        If str.Length = 0 Or (StrInverter(Omvormernummer, 5) = "1" And StrInverter(Omvormernummer, 4) = "0") Then
             VerbindingControle = 2
         End If
 

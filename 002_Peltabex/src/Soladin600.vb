@@ -304,9 +304,9 @@ Module Soladin600
         '****************************************************************
 
         If Not (UitvRec.Length = NumberOfBytesToReceive) And Not NumberOfBytesToReceive = 999 Then NoConnection = 1
-        ' Later checks override earlier ones, so codes 2 to 4 take priority over 1. Field 4 "0"
-        ' forces code 2 even when a reply arrived.
-        If UitvRec.Length = 0 Or StrInverter(InverterID, 4) = "0" Then NoConnection = 2
+        ' Later checks override earlier ones, so codes 2 to 4 take priority over 1. On a serial row
+        ' field 4 "0" (no port) forces code 2 even when a reply arrived.
+        If UitvRec.Length = 0 Or (StrInverter(InverterID, 5) = "1" And StrInverter(InverterID, 4) = "0") Then NoConnection = 2
         If UitvRec = "10060" Then NoConnection = 3
         If UitvRec = "10061" Then NoConnection = 4
 

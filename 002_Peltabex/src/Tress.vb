@@ -302,8 +302,8 @@ Module Tress
             ErrorType = 1
         End If
 
-        ' Field 4 "0" marks an error even on the TCP path.
-        If strResultaat.Length = 0 Or StrInverter(InverterID, 4) = "0" Then
+        ' On a serial row, field 4 "0" (no port) marks an error.
+        If strResultaat.Length = 0 Or (StrInverter(InverterID, 5) = "1" And StrInverter(InverterID, 4) = "0") Then
             ErrorType = 2
         End If
         If strResultaat = "10060" Then

@@ -230,11 +230,11 @@ Module Windmaster500
             If (NumberOfBytesToReceive = 999 And rData.Length > 5) Or (StrInverter(InverterID, 5) = "0" And rData = "10060") Then Exit While
         End While
 
-        ' Later checks overwrite earlier ones. 1 is a wrong length, 2 is empty or
-        ' StrInverter(InverterID, 4) = "0", 3 is "10060", 4 is "10061" and 5 is a bad checksum.
+        ' Later checks overwrite earlier ones. 1 is a wrong length, 2 is empty or a
+        ' serial row with StrInverter(InverterID, 4) = "0", 3 is "10060", 4 is "10061" and 5 is a bad checksum.
         ' Hex conversion and the checksum check only run when nothing failed.
         If rData.Length <> NumberOfBytesToReceive And NumberOfBytesToReceive <> 999 Then nSend = 1
-        If rData.Length = 0 Or StrInverter(InverterID, 4) = "0" Then nSend = 2
+        If rData.Length = 0 Or (StrInverter(InverterID, 5) = "1" And StrInverter(InverterID, 4) = "0") Then nSend = 2
         If rData = "10060" Then nSend = 3
         If rData = "10061" Then nSend = 4
         If nSend = 0 Then
