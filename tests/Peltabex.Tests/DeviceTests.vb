@@ -1,0 +1,347 @@
+Imports System.Diagnostics
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+Imports System.Windows.Forms
+Imports Peltabex
+
+''' <summary>
+''' Starts the device stand-in (stubs/devices/devices.py) on free 127.0.0.1 ports with its clock
+''' at noon, and sets what the start of the program sets before any device is searched.
+''' </summary>
+Public Class DeviceStandIn
+    Implements IDisposable
+
+    Public ReadOnly Ports As New Dictionary(Of String, Integer)
+    Public ReadOnly LcdScreen As String = Path.Combine(Path.GetTempPath(), "peltabex-lcd-" & Guid.NewGuid().ToString("N") & ".txt")
+    Public ReadOnly StubFolder As String
+    Private ReadOnly Proces As Process
+
+    Public Sub New()
+        Dim Map As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not File.Exists(Path.Combine(Map, "stubs", "devices", "devices.py"))
+            Map = Path.GetDirectoryName(Map.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        StubFolder = Path.Combine(Map, "stubs", "devices")
+
+        Dim Argumenten As String = """" & Path.Combine(StubFolder, "devices.py") & """ --time 12:00 --lcd-screen """ & LcdScreen & """"
+        For Each Soort As String In {"soladin", "windmaster", "ok4", "chint", "mastervolt", "growatt", "tress", "solaredge", "p1", "dss", "lcd"}
+            Ports(Soort) = FreePort()
+            Argumenten &= " --" & Soort & " " & Ports(Soort)
+        Next
+        Proces = Process.Start(New ProcessStartInfo("python3", Argumenten) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        For Each Port As Integer In Ports.Values
+            WaitForPort(Port)
+        Next
+
+        LoadLanguageFile("en", False)
+        cnstGroupSoladin = "Soladin" : cnstGroupWindmaster = "Windmaster" : cnstGroupOK4 = "OK4"
+        cnstGroupChint = "Chint" : cnstGroupTress = "Tress" : cnstGroupMastervoltXS = "Mastervolt XS"
+        cnstGroupMastervoltQS = "Mastervolt QS" : cnstGroupGroWatt = "GroWatt" : cnstGroupSolarEdge = "SolarEdge"
+        cnstSolarBoiler = TrlSolarboiler : cnstSmartMeter = TrlSmartMeter
+    End Sub
+
+    Public Shared Function FreePort() As Integer
+        Dim Luisteraar As New TcpListener(IPAddress.Loopback, 0)
+        Luisteraar.Start()
+        FreePort = CType(Luisteraar.LocalEndpoint, IPEndPoint).Port
+        Luisteraar.Stop()
+    End Function
+
+    Private Shared Sub WaitForPort(Port As Integer)
+        For Poging As Integer = 1 To 100
+            Try
+                Using Client As New TcpClient("127.0.0.1", Port)
+                    Exit Sub
+                End Using
+            Catch ex As SocketException
+                Thread.Sleep(100)
+            End Try
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not Proces.HasExited Then Proces.Kill()
+        If File.Exists(LcdScreen) Then File.Delete(LcdScreen)
+    End Sub
+End Class
+
+''' <summary>
+''' Each device kind searched or read through its own module against the stand-in, over TCP and
+''' for one brand over a serial link, and a search where nothing answers.
+''' </summary>
+Public Class DeviceTests
+    Implements IClassFixture(Of DeviceStandIn)
+
+    Private ReadOnly StandIn As DeviceStandIn
+
+    Public Sub New(Fixture As DeviceStandIn)
+        StandIn = Fixture
+    End Sub
+
+    Private Shared ReadOnly Property Forms As Peltabex.My.MyProject.MyForms
+        Get
+            Return Peltabex.My.MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' No inverters yet; row 0 is the search row, set as the add forms set it for a TCP search.
+    ''' </summary>
+    Private Sub SearchRow(Group As String, Port As Integer)
+        NumberOfPVSystems = 0 : FORPvSys = -1
+        For Kolom As Integer = 0 To UBound(StrInverter, 2)
+            StrInverter(0, Kolom) = ""
+        Next
+        StrInverter(0, 2) = Group
+        StrInverter(0, 5) = "0"
+        StrInverter(0, 6) = "127.0.0.1"
+        StrInverter(0, 7) = Port.ToString
+        StrInverter(0, 8) = "5000"
+        StrInverter(0, 76) = "0"
+        NoConnectionInverters(0) = 0
+        BlSunBelowHorizon = False
+    End Sub
+
+    <Fact>
+    Public Sub SoladinSearchFindsTheInverterAndReadsIt()
+        SearchRow(cnstGroupSoladin, StandIn.Ports("soladin"))
+        Soladin600.CommunicationSoladin("SearchSoladin", 0, 0)
+
+        Assert.Equal("4", StrInverter(0, 66))
+        Assert.Equal("1.10", StrInverter(0, 34))
+        Assert.Equal("540.00", StrInverter(0, 65))
+        Assert.True(Val(StrInverter(0, 59)) >= 1234.56)
+        Assert.Equal(StrInverter(0, 59), Forms.Frm_AddSoladinInverter.TxtDeliveredPower.Text)
+    End Sub
+
+    <Fact>
+    Public Sub SoladinSearchOverASerialLink()
+        Assert.True(If(Environment.GetEnvironmentVariable("LD_PRELOAD"), "").Contains("libptymodem"),
+                    "start the tests with LD_PRELOAD=stubs/devices/libptymodem.so (built by stubs/devices/start.sh)")
+        Const Com As Integer = 97
+        Dim Link As String = Path.Combine(Environment.CurrentDirectory, "COM" & Com)
+        Using Socat As Process = Process.Start(New ProcessStartInfo("socat", "pty,link=" & Link & ",raw,echo=0 tcp:127.0.0.1:" & StandIn.Ports("soladin")) With {.UseShellExecute = False})
+            Try
+                For Poging As Integer = 1 To 50
+                    If File.Exists(Link) Then Exit For
+                    Thread.Sleep(100)
+                Next
+                CheckComPorts()
+                Assert.Contains(Com.ToString, ComportAvailable)
+
+                SearchRow(cnstGroupSoladin, 0)
+                StrInverter(0, 4) = Com.ToString
+                StrInverter(0, 5) = "1"
+                InitComports(True)
+                Soladin600.CommunicationSoladin("SearchSoladin", 0, 0)
+                CloseComport(Com.ToString)
+
+                Assert.Equal("4", StrInverter(0, 66))
+                Assert.Equal("1.10", StrInverter(0, 34))
+            Finally
+                Socat.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SearchWhereNothingAnswersEndsWithTheConnectionError()
+        Dim Stil As New TcpListener(IPAddress.Loopback, 0)
+        Stil.Start()
+        Dim Melding As String = Nothing
+        Dim Sluiter As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler Sluiter.Tick, Sub()
+                                     For Each Venster As Form In Application.OpenForms
+                                         If Venster.Modal AndAlso Venster.Text = Translate("ConnectionError") Then
+                                             Melding = Venster.Text
+                                             Venster.Close()
+                                             Exit For
+                                         End If
+                                     Next
+                                 End Sub
+        Try
+            SearchRow(cnstGroupSoladin, CType(Stil.LocalEndpoint, IPEndPoint).Port)
+            Sluiter.Start()
+            Soladin600.CommunicationSoladin("SearchSoladin", 0, 0)
+        Finally
+            Sluiter.Stop()
+            Stil.Stop()
+        End Try
+
+        Assert.Equal(Translate("ConnectionError"), Melding)
+        Assert.NotEqual("4", StrInverter(0, 66))
+    End Sub
+
+    <Fact>
+    Public Sub WindmasterConnectsAndReadsPower()
+        SearchRow(cnstGroupWindmaster, StandIn.Ports("windmaster"))
+        Windmaster500.CommunicationWindmaster500("CheckConnection", 0, 0)
+        Windmaster500.CommunicationWindmaster500("ReadPower", 0, 0)
+
+        Assert.Equal("4", StrInverter(0, 66))
+        Assert.Equal("450.00", StrInverter(0, 65))
+        Assert.Equal("230.00", StrInverter(0, 46))
+    End Sub
+
+    <Fact>
+    Public Sub OK4SearchFindsTheInverterAtItsBusAddressAndReadsIt()
+        SearchRow(cnstGroupOK4, StandIn.Ports("ok4"))
+        With Forms.Frm_AddOK4Inverter
+            .Show()
+            .RdbComPort.Checked = False
+            .RdbIpAddress.Checked = True
+            .TxtIPaddress.Text = "127.0.0.1"
+            .TxtPort.Text = StandIn.Ports("ok4").ToString
+            .TxtNumberOfRetries.Text = "1"
+            .TxtNumberOfInverters.Text = "1"
+            .BtnSearchInverter.Text = Translate("cancel")
+            Assert.Equal(1, OK4.CommunicationOK4("SearchOK4", 0))
+            .Hide()
+        End With
+
+        Assert.Equal("OK4-412345", StrInverter(0, 3))
+        Assert.Equal("1", StrInverter(0, 25))
+        Assert.Equal("123.456", StrInverter(0, 59))
+        Assert.Equal("230", StrInverter(0, 27))
+
+        StrInverter(0, 66) = "4"
+        OK4.CommunicationOK4("ReadMainsVoltage", 0)
+        Assert.Equal("230.00", StrInverter(0, 46))
+    End Sub
+
+    <Fact>
+    Public Sub ChintSearchRegistersTheInverterAndReadsIt()
+        SearchRow(cnstGroupChint, StandIn.Ports("chint"))
+        Chint.CommunicationChint("searchchint", 0)
+
+        Assert.Equal("CMS2K00417", StrInverter(0, 32))
+        Assert.Equal("CMS 2000", StrInverter(0, 1))
+        Assert.Equal("V1.30", StrInverter(0, 33))
+        Assert.Equal("1", StrInverter(0, 39))
+        Assert.Equal("1800.00", StrInverter(0, 65))
+        Assert.Equal("CMS2K00417", Forms.Frm_AddChintInverter.TxtSerialNumber.Text)
+    End Sub
+
+    <Fact>
+    Public Sub MastervoltSearchFindsTheInverterAndReadsIt()
+        SearchRow(cnstGroupMastervoltXS, StandIn.Ports("mastervolt"))
+        With Forms.Frm_AddMastervoltInverter
+            .Show()
+            .RdbComPort.Checked = False
+            .RdbIpAddress.Checked = True
+            .TxtIPaddress.Text = "127.0.0.1"
+            .TxtPort.Text = StandIn.Ports("mastervolt").ToString
+            Assert.Equal(1, Mastervolt.CommunicationMastervolt("SearchMastervolt", 0))
+            .Hide()
+        End With
+
+        Assert.Equal("XS-2000", StrInverter(0, 1))
+        Assert.Equal("0005", StrInverter(0, 25))
+        Assert.Equal("XS05A3456", StrInverter(0, 32))
+        Assert.Equal("1800.00", StrInverter(0, 65))
+    End Sub
+
+    <Fact>
+    Public Sub GroWattSearchFindsTheInverterAndReadsIt()
+        SearchRow(cnstGroupGroWatt, StandIn.Ports("growatt"))
+        With Forms.Frm_AddGroWattInverter
+            .Show()
+            .RdbComPort.Checked = False
+            .RdbIpAddress.Checked = True
+            .TxtIPaddress.Text = "127.0.0.1"
+            .TxtPort.Text = StandIn.Ports("growatt").ToString
+            .TxtNumberOfInverters.Text = "1"
+            .BtnSearchInverter.Text = Translate("cancel")
+            Assert.Equal(0, GroWatt.CommunicationGroWatt("SearchGroWatt", 0))
+            .Hide()
+        End With
+
+        Assert.Equal("GW30A41017", StrInverter(0, 32))
+        Assert.Equal("GroWatt 3000TL", StrInverter(0, 1))
+        Assert.Equal("G.1.5", StrInverter(0, 33))
+        Assert.Equal("2700.00", StrInverter(0, 65))
+    End Sub
+
+    <Fact>
+    Public Sub TressSearchFindsTheInverterAndReadsIt()
+        SearchRow(cnstGroupTress, StandIn.Ports("tress"))
+        Tress.CommunicationTress("SearchTress", 0, 0)
+
+        Assert.Equal("TLS3KTS", StrInverter(0, 1))
+        Assert.Equal("2691.00", StrInverter(0, 65))
+        Assert.Equal("4567.000", StrInverter(0, 59))
+    End Sub
+
+    <Fact>
+    Public Sub SolarEdgeSearchFindsTheInverterAndReadsIt()
+        SearchRow(cnstGroupSolarEdge, StandIn.Ports("solaredge"))
+        With Forms.Frm_AddSolarEdgeInverter
+            .Show()
+            .RdbComPort.Checked = False
+            .RdbIpAddress.Checked = True
+            .TxtIPAddress.Text = "127.0.0.1"
+            .TxtPort.Text = StandIn.Ports("solaredge").ToString
+            Assert.Equal(1, SolarEdge.CommunicationSolarEdge("searchsolaredge", 0))
+            .Hide()
+        End With
+
+        Assert.Equal("SolarEdge", StrInverter(0, 2))
+        Assert.Equal("SE5000", StrInverter(0, 1))
+        Assert.Equal("7E1A2B3C", StrInverter(0, 32))
+        Assert.Equal("4", StrInverter(0, 66))
+        Assert.True(Val(StrInverter(0, 59)) >= 5678.901)
+    End Sub
+
+    <Fact>
+    Public Sub SmartMeterTelegramValuesAreRead()
+        StrSmartMeter(2) = "0"
+        StrSmartMeter(3) = "127.0.0.1"
+        StrSmartMeter(4) = StandIn.Ports("p1").ToString
+
+        Assert.True(SmartMeter.CommunicationSmartMeter())
+        Assert.Equal("Iskra", StrSmartMeter(5))
+        Assert.Equal("2", StrSmartMeter(34))
+        Assert.True(Val(StrSmartMeter(51)) >= 1234.567)
+        Assert.True(Val(StrSmartMeter(39)) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub SolarBoilerValuesAreRead()
+        StrSolarboiler(0) = "0"
+        StrSolarboiler(4) = "0"
+        StrSolarboiler(5) = "127.0.0.1"
+        StrSolarboiler(6) = StandIn.Ports("dss").ToString
+        LeesDSS("O")
+        LeesDSS()
+
+        Assert.Equal("4", StrSolarboiler(21))
+        Assert.Equal("75.0", StrSolarboiler(18))
+        Assert.Equal("60", StrSolarboiler(20))
+        Assert.Equal("1234", StrSolarboiler(13))
+        Assert.Equal("75.0", Forms.Frm_Main.TxtCollectorTemperature.Text)
+    End Sub
+
+    <Fact>
+    Public Sub LcdReceivesTheScreenText()
+        NumberOfPVSystems = 1 : FORPvSys = 0 : CurrentTabNumber = 0
+        StrInverter(0, 2) = cnstGroupSoladin
+        StrInverter(0, 3) = "Roof"
+        StrInverter(0, 65) = "450.00"
+        StrLCD(2) = "LCD-4041" : StrLCD(4) = "0" : StrLCD(5) = "127.0.0.1" : StrLCD(6) = StandIn.Ports("lcd").ToString
+        StrLCD(11) = "168" : StrLCD(13) = "0"
+
+        Assert.Equal("0", MatrixOrbital.InitLCD())
+        Dim Scherm As String = ""
+        For Poging As Integer = 1 To 50
+            If File.Exists(StandIn.LcdScreen) Then Scherm = File.ReadAllText(StandIn.LcdScreen)
+            If Scherm.Contains(" kg") Then Exit For
+            Thread.Sleep(100)
+        Next
+        MatrixOrbital.CloseLCD()
+
+        Assert.StartsWith("Roof", Scherm)
+        Assert.Contains(TrlLCDPower & ": 450 W", Scherm)
+    End Sub
+
+End Class
