@@ -380,14 +380,8 @@ class SolarEdge(Handler):
         word(40101, round(inv.pac() / 0.97)); word(40102, 0)
         word(40104, round(inv.temp() * 100))
         word(40108, 4 if inv.pac() > 0 else 2)
-        # The program compares only the first byte of a received CRC whose second byte is below
-        # 10 hex; the unused last register is chosen so that the CRC never has such a byte.
-        for filler in range(256):
-            word(40122, filler)
-            frame = b"\x01\x03\xf4" + bytes(regs)
-            crc = crc16_modbus(frame)
-            if crc >> 8 >= 0x10:
-                break
+        frame = b"\x01\x03\xf4" + bytes(regs)
+        crc = crc16_modbus(frame)
         return frame + struct.pack("<H", crc)
 
 
