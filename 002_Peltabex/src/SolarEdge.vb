@@ -219,7 +219,6 @@ Module SolarEdge
         ' Exiting here returns False, so an empty or "0" reply fails the check.
         If Invoer = "" Or Invoer = "0" Then Exit Function
         Dim CheckSumFromMessage = Mid(Invoer, Invoer.Length - 3, 4)
-        If Mid(CheckSumFromMessage, 3, 1) = "0" Then CheckSumFromMessage = Mid(CheckSumFromMessage, 1, 2) 'Wegens 2 hexadecimalen zijn
         Dim CheckSumFromData = CRC16(Mid(Invoer, 1, Invoer.Length - 4))
         If CheckSumFromData = CheckSumFromMessage Then Return True Else Return False
     End Function
