@@ -31,6 +31,7 @@ Namespace Global.System.Data.OleDb
         ''' </summary>
         Public Sub Open()
             If State = ConnectionState.Open Then Throw New InvalidOperationException("The connection was not closed. The connection's current state is open.")
+            If Sqlite IsNot Nothing Then Sqlite.Dispose()
             Sqlite = JetToSqlite.Connection(JetConnectionString, True)
             Sqlite.Open()
         End Sub
