@@ -191,10 +191,11 @@ Partial Module Database
                 cmd = New OleDb.OleDbCommand("SELECT * FROM " & TableName, conDatabase)
                 Dim dbRead As OleDb.OleDbDataReader
                 dbRead = cmd.ExecuteReader
-                ReDim GetColumnNamesFromDatabase(dbRead.FieldCount - 1)
+                Dim ColumnNames(dbRead.FieldCount - 1) As String
                 For I = 0 To dbRead.FieldCount - 1
-                    GetColumnNamesFromDatabase(I) = dbRead.GetName(I)
+                    ColumnNames(I) = dbRead.GetName(I)
                 Next
+                GetColumnNamesFromDatabase = ColumnNames
                 dbRead.Close()
                 dbRead.Dispose()
                 cmd.Dispose()
