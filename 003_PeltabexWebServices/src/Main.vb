@@ -29,11 +29,11 @@ Module Main
 
     Sub Main()
 
-        ' Main runs after the module's field initialisers, so SolarLogDirectory already holds the
-        ' unchanged path. Only DataDirectory and the connection string below point at the
-        ' "Peltabex" folder. Example: "C:\Apps\Peltabex Web Services\DATA\" becomes
+        ' DataDirectory, SolarLogDirectory and the connection string below point at the "Peltabex"
+        ' folder, where Peltabex writes them. Example: "C:\Apps\Peltabex Web Services\DATA\" becomes
         ' "C:\Apps\Peltabex\DATA\".
         If DataDirectory.Contains("Peltabex Web Services") Then DataDirectory = DataDirectory.Replace("Peltabex Web Services", "Peltabex")
+        SolarLogDirectory = DataDirectory & "Solarlog\"
 
         conDatabase = New OleDbConnection("Provider=microsoft.jet.oledb.4.0;data source=" & DataDirectory & "peltabex.mdb")
 
@@ -565,7 +565,9 @@ Module Main
                     End If
                 Loop
 
-                StopProgram()
+                ' StopProgram waits for every timer to be idle, this calling tick too, so it waits on
+                ' its own thread while this tick finishes.
+                Call New Thread(AddressOf StopProgram).Start()
             End If
 
         Catch ex As Exception
@@ -902,6 +904,8 @@ Module Main
             If Processes.Length > 0 Then
                 lReturn = True
             End If
+            ' Under Mono another program runs as "mono-sgen"; its command line names the exe.
+            If Not lReturn Then lReturn = Array.Exists(Process.GetProcessesByName("mono-sgen"), Function(p) File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(sProcessName & ".exe"))
 
             Processes = Nothing
         Catch ex As Exception
