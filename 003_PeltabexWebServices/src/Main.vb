@@ -904,8 +904,9 @@ Module Main
             If Processes.Length > 0 Then
                 lReturn = True
             End If
-            ' Under Mono another program runs as "mono-sgen"; its command line names the exe.
-            If Not lReturn Then lReturn = Array.Exists(Process.GetProcessesByName("mono-sgen"), Function(p) File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(sProcessName & ".exe"))
+            ' Under Mono another program runs as "mono-sgen"; its command line names the exe. A listed
+            ' process may have ended by the time it is read.
+            If Not lReturn Then lReturn = Array.Exists(Process.GetProcessesByName("mono-sgen"), Function(p) File.Exists("/proc/" & p.Id & "/cmdline") AndAlso File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(sProcessName & ".exe"))
 
             Processes = Nothing
         Catch ex As Exception
