@@ -30,6 +30,7 @@ Partial Friend Class Frm_Main
 			pnlSolarboiler.Visible = False
 			pnlTotal.Visible = False
 			pnlSmartMeter.Visible = False
+			ShowStartPage()
 		Else
 			RegisterKey = ""
 			For I As Integer = 1 To Parameters.Count - 1

@@ -123,7 +123,7 @@ Partial Class Frm_Main
         End Try
     End Sub
 
-    Private Sub BtnAddChint_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAddChint.Click
+    Private Sub BtnAddChint_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAddChint.Click, MnuAddChintInverter.Click
         HideMain()
         Frm_AddChintInverter.Visible = True
     End Sub
@@ -302,7 +302,7 @@ Partial Class Frm_Main
         Frm_AddSolarEdgeInverter.Visible = True
     End Sub
 
-    Private Sub BtnAddSmartMeter_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAddSmartMeter.Click
+    Private Sub BtnAddSmartMeter_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnAddSmartMeter.Click, MnuAddSmartMeter.Click
         HideMain()
         Frm_AddSmartMeter.Visible = True
     End Sub

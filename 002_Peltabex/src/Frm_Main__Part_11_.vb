@@ -543,7 +543,7 @@ Partial Friend Class Frm_Main
         End Try
     End Sub
 
-    Private Sub BtnAddOK4E_Click(sender As Object, e As EventArgs) Handles BtnAddOK4E.Click
+    Private Sub BtnAddOK4E_Click(sender As Object, e As EventArgs) Handles BtnAddOK4E.Click, MnuAddOK4Inverter.Click
         HideMain()
         Frm_AddOK4Inverter.Visible = True
         MnuAddOK4Inverter.Enabled = False
