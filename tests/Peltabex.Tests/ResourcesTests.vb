@@ -86,44 +86,52 @@ Public Class ResourcesTests
         Return keys
     End Function
 
-    <Fact>
-    Public Sub EachLanguageFileHoldsEveryKeyTheCodeReads()
+    ''' <summary>Fails on a key the code reads that the file lacks, on a key a form section
+    ''' does not handle (either ends the program) and on a file the reader cannot finish.</summary>
+    Private Shared Sub AssertComplete(code As String)
         Dim handled = HandledSections()
         Dim translated = TranslatedKeys()
         Assert.Contains("firmwaredate", translated)
+        Dim rows = ReadLanguageFile(code)
+        Dim present = New HashSet(Of String)(rows.Select(Function(r) r(1)))
+        For Each key In translated
+            Assert.True(present.Contains(key), code & ".ini lacks the key " & key)
+        Next
+        For Each row In rows
+            Assert.True(handled.ContainsKey(row(0)), code & ".ini has an unknown section " & row(0))
+            If handled(row(0)).Strict Then Assert.True(handled(row(0)).Keys.Contains(row(1)), code & ".ini: [" & row(0) & "] " & row(1) & " is not read there")
+        Next
+        For Each section In handled
+            For Each key In section.Value.Keys
+                Assert.True(rows.Any(Function(r) r(0) = section.Key AndAlso r(1) = key), code & ".ini lacks [" & section.Key & "] " & key)
+            Next
+        Next
+        ' Translate returns the first match, and the search buttons compare their caption with
+        ' it, so a key repeated in several sections must keep one text.
+        For Each g In rows.GroupBy(Function(r) r(1))
+            Assert.True(g.Select(Function(r) r(2)).Distinct().Count() = 1, code & ".ini gives " & g.Key & " different texts")
+        Next
+        ' The reader treats the end of the file as a blank line, so the last line must hold a key.
+        Dim last = File.ReadAllLines(LanguageFile(code), System.Text.Encoding.GetEncoding(1252)).Last()
+        Assert.True(last.Contains("=") AndAlso Not last.StartsWith(";") AndAlso Not last.StartsWith("["), code & ".ini must end with a key line")
+    End Sub
+
+    <Fact>
+    Public Sub EachLanguageFileHoldsEveryKeyTheCodeReads()
         For Each code In Languages
-            Dim rows = ReadLanguageFile(code)
-            Dim present = New HashSet(Of String)(rows.Select(Function(r) r(1)))
-            For Each key In translated
-                Assert.True(present.Contains(key), code & ".ini lacks the key " & key)
-            Next
-            For Each row In rows
-                Assert.True(handled.ContainsKey(row(0)), code & ".ini has an unknown section " & row(0))
-                If handled(row(0)).Strict Then Assert.True(handled(row(0)).Keys.Contains(row(1)), code & ".ini: [" & row(0) & "] " & row(1) & " is not read there")
-            Next
-            For Each section In handled
-                For Each key In section.Value.Keys
-                    Assert.True(rows.Any(Function(r) r(0) = section.Key AndAlso r(1) = key), code & ".ini lacks [" & section.Key & "] " & key)
-                Next
-            Next
-            ' Translate returns the first match, and the search buttons compare their caption with
-            ' it, so a key repeated in several sections must keep one text.
-            For Each g In rows.GroupBy(Function(r) r(1))
-                Assert.True(g.Select(Function(r) r(2)).Distinct().Count() = 1, code & ".ini gives " & g.Key & " different texts")
-            Next
-            ' The reader treats the end of the file as a blank line, so the last line must hold a key.
-            Dim last = File.ReadAllLines(LanguageFile(code), System.Text.Encoding.GetEncoding(1252)).Last()
-            Assert.True(last.Contains("=") AndAlso Not last.StartsWith(";") AndAlso Not last.StartsWith("["), code & ".ini must end with a key line")
+            AssertComplete(code)
         Next
     End Sub
 
     <Fact>
     Public Sub ChoosingEachLanguageChangesTheTexts()
-        Dim chooser As New Peltabex.Frm_ChooseLanguage()
         Dim buttons = New Dictionary(Of String, String) From {
             {"nl", "BtnNederlands_Click"}, {"en", "BtnEnglish_Click"}, {"fr", "BtnFrench_Click"}, {"de", "BtnDeutsch_Click"}, {"ca", "BtnCatalunya_Click"}}
         Dim seen As New HashSet(Of String)
         For Each code In buttons.Keys
+            ' A missing key would stop the test run in a message box, so check the file first.
+            AssertComplete(code)
+            Dim chooser As New Peltabex.Frm_ChooseLanguage()
             Dim rows = ReadLanguageFile(code)
             Dim text = Function(key As String) rows.First(Function(r) r(1) = key.ToLower())(2)
             GetType(Peltabex.Frm_ChooseLanguage).GetMethod(buttons(code), BindingFlags.NonPublic Or BindingFlags.Instance) _
@@ -204,7 +212,9 @@ Public Class ResourcesTests
 
     <Fact>
     Public Sub FormsShowWithANewDatabaseOnTheStartPage()
+        AssertComplete("en")
         Peltabex.mod_Languages.LoadLanguageFile("en", False)
+        Dim wasNew = Peltabex.mod_Declarations.BlNewDatabase
         Peltabex.mod_Declarations.BlNewDatabase = True
         Dim main = Peltabex.My.MyProject.Forms.Frm_Main
         main.Show()
@@ -226,6 +236,7 @@ Public Class ResourcesTests
             Next
         Finally
             main.Hide()
+            Peltabex.mod_Declarations.BlNewDatabase = wasNew
         End Try
     End Sub
 
