@@ -193,7 +193,7 @@ Module Windmaster500
                 End Select
 
                 ' The date shown is today minus Dag days.
-                SetStatusBar0(InverterID, Translate(TrlReadingHistory) & " (" & Format(Date.FromOADate(Now.ToOADate - Dag), "dd-MM-yyyy") & ")")
+                SetStatusBar0(InverterID, TrlReadingHistory & " (" & Format(Date.FromOADate(Now.ToOADate - Dag), "dd-MM-yyyy") & ")")
                 rData = SendToWindmaster500(uitvoer, 9, InverterID)
                 ' An empty reply ends the whole history read, so StrInverter(InverterID, 70) stays
                 ' unset and the status bar text remains.
