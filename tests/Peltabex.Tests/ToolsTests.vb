@@ -120,11 +120,11 @@ Public Class ToolsTests
         Assert.Equal(364, IsLeapYear(1900))
 
         ' Weekend days and Dutch public holidays keep the low tariff all day.
-        For Each day In {"240101", "240401", "240427", "240509", "240520", "241225", "241226", "240106", "130430"}
-            Assert.True(IsHoliday(day), day)
+        For Each Yymmdd In {"240101", "240401", "240427", "240509", "240520", "241225", "241226", "240106", "130430"}
+            Assert.True(IsHoliday(Yymmdd), Yymmdd)
         Next
-        For Each day In {"240102", "240329", "240430", "241231", "0", ""}
-            Assert.False(IsHoliday(day), day)
+        For Each Yymmdd In {"240102", "240329", "240430", "241231", "0", ""}
+            Assert.False(IsHoliday(Yymmdd), Yymmdd)
         Next
 
         Assert.Equal(New Date(2024, 2, 29), StringToDate("240229", True))
