@@ -10,9 +10,13 @@ Module mod_Main
 
     ''' <summary>
     ''' The licence lives beside the program: WorkingDirectory &amp; LicenceFileName. Its line
-    ''' "ExpiringDate=dd-MM-yyyy" gives the last day it is valid.
+    ''' "ExpiringDate=dd-MM-yyyy" gives the last day it is valid; its line "Signature=..." is the
+    ''' base64 RSA-SHA256 signature of the ExpiringDate line, checked against LicenceKeyModulus.
+    ''' Only the holder of the matching private key issues licences: that key is not part of this
+    ''' project, and no licence is shipped.
     ''' </summary>
     Private Const LicenceFileName As String = "Peltabex.lic"
+    Private Const LicenceKeyModulus As String = "0ATmf17tSZQXnW29t3xfWtE90iftvsBNckuuqMKM8CRvFmubPbZMyrbFz06wXjVoIP6pJ7XEVtj0nHF9IrJZPmqIY6G4iKpe0AaLemq9GPQR9mLmQKBB27/69G7/GWYksTothV8uIumXEC8d6eWeSplZalSF2VmHWJxp+RTK27U4OePMyPs/oXNtuATXLvx0EF7z+QFAyJJGwzuLxfqrhLZF8JrG4GiLp9lnBRwt6KonhT8Pe5/4xMme1Fy4AbX4owcVs5ngZRrgU/0aHXpn7Ctfo8EM2z5XELofzb6GqVEZbPeDpK1fF1RdnnhQZ2Kj2G77Wcca1j/GHtCwODikIw=="
 
     ''' <summary>
     ''' Looks for the licence, sets ExpiringDate from it and returns True only when a licence is
@@ -30,16 +34,34 @@ Module mod_Main
 
             Dim Expires As Date
             Dim DateFound As Boolean = False
+            Dim DateLine As String = ""
+            Dim Signature As String = ""
             For Each Line As String In File.ReadAllLines(LicenceFile)
                 Dim Pos As Integer = Line.IndexOf("="c)
                 If Pos > 0 AndAlso Line.Substring(0, Pos).Trim.ToLower = "expiringdate" Then
+                    DateLine = Line.Trim
                     DateFound = Date.TryParseExact(Line.Substring(Pos + 1).Trim, "dd-MM-yyyy", CultureInfo.InvariantCulture, DateTimeStyles.None, Expires)
+                ElseIf Pos > 0 AndAlso Line.Substring(0, Pos).Trim.ToLower = "signature" Then
+                    Signature = Line.Substring(Pos + 1).Trim
                 End If
             Next
             If Not DateFound Then
                 SaveDebugText("The licence holds no valid expiring date.", False)
                 Return False
             End If
+
+            Using Rsa As New Security.Cryptography.RSACryptoServiceProvider
+                Rsa.ImportParameters(New Security.Cryptography.RSAParameters With {.Modulus = Convert.FromBase64String(LicenceKeyModulus), .Exponent = {1, 0, 1}})
+                Dim SignatureBytes As Byte() = {}
+                Try
+                    SignatureBytes = Convert.FromBase64String(Signature)
+                Catch ex As FormatException
+                End Try
+                If Not Rsa.VerifyData(Text.Encoding.ASCII.GetBytes(DateLine), "SHA256", SignatureBytes) Then
+                    SaveDebugText("The licence is not signed.", False)
+                    Return False
+                End If
+            End Using
 
             ExpiringDate = Format(Expires, "dd-MM-yyyy")
             If Expires < Today Then

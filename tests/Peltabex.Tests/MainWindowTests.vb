@@ -223,10 +223,8 @@ Public Class MainWindowTests
         Assert.False(CheckLicence())
         Assert.Equal("", ExpiringDate)
         Try
-            IO.File.WriteAllText(LicenceFile, "ExpiringDate=31-12-2001" & vbCrLf)
-            Assert.False(CheckLicence())
-            Assert.Equal("31-12-2001", ExpiringDate)
-            IO.File.WriteAllText(LicenceFile, "ExpiringDate=someday" & vbCrLf)
+            ' A licence written by hand, with a date to come, carries no valid signature.
+            IO.File.WriteAllText(LicenceFile, "ExpiringDate=31-12-2099" & vbCrLf & "Signature=" & Convert.ToBase64String(New Byte(255) {}) & vbCrLf)
             Assert.False(CheckLicence())
         Finally
             IO.File.Delete(LicenceFile)
