@@ -1974,8 +1974,8 @@ Module mod_Changes
                 Try
                     ' The database file is deleted before the backup is renamed onto its name,
                     ' because Rename fails when the target exists.
-                    Kill(DataDirectory & "Peltabex.mdb")
-                    Rename(DataDirectory & "Peltabex.bak", DataDirectory & "Peltabex.mdb")
+                    Kill(DataDirectory & "peltabex.mdb")
+                    Rename(DataDirectory & "Peltabex.bak", DataDirectory & "peltabex.mdb")
                 Catch ex As Exception
                 End Try
             End If

@@ -1,28 +1,30 @@
-Imports System.Reflection
 Imports Peltabex.mod_Declarations
+Imports Peltabex.mod_Languages
 Imports Peltabex.Database
 
-' 002's own database code on a new DATA\peltabex.mdb (the Access engine stand-in under it). The
+' 002's own database code on a new DATA\peltabex.mdb (the Access engine stand-in under it) in a
+' temporary folder, with English loaded as the start behind the licence check loads it. The
 ' program writes its paths with backslashes; run with MONO_IOMAP=all as the README says.
 Public Class DatabaseEngineTests
     Implements IDisposable
 
-    Private ReadOnly DatabaseFile As String = DataDirectory.Replace("\"c, Path.DirectorySeparatorChar) & "peltabex.mdb"
+    Private ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "peltabex-engine-" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
-        ' Keys this path translates whether or not the splash shows (Database.4.vb, .5.vb, .7.vb).
-        Dim Keys() As String = {"fillinDailyTable", "fillinMinutesTable", "CompactingDatabase"}
-        StrTranslation = New String(Keys.Length - 1, 2) {}
-        For Row = 0 To Keys.Length - 1
-            StrTranslation(Row, 1) = Keys(Row)
-            StrTranslation(Row, 2) = Keys(Row)
-        Next
-        GetType(Global.Peltabex.mod_Languages).GetField("TranslationCounter", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Keys.Length - 1)
-
-        Directory.CreateDirectory(Path.GetDirectoryName(DatabaseFile))
+        LoadLanguageFile("en", False)
         CloseDatabase()
-        File.Delete(DatabaseFile)
+        DataDirectory = Root & "\DATA\"
+        BackUpDirectory = DataDirectory & "Backup\"
+        SolarLogDirectory = DataDirectory & "Solarlog\"
+        DebugDatFile = DataDirectory & "Debug.dat"
+        Directory.CreateDirectory(Path.Combine(Root, "DATA", "Backup"))
+        Directory.CreateDirectory(Path.Combine(Root, "DATA", "Solarlog"))
+        conDatabase = Activator.CreateInstance(conDatabase.GetType(), "Provider=microsoft.jet.oledb.4.0;data source=" & DataDirectory & "peltabex.mdb")
         NumberOfSmartMeters = 0
+        ' As at a start: nothing read yet (ReadGeneralTable skips its read once ID "0" is in memory)
+        ' and no upgrade running (only then does it set the general defaults).
+        Array.Clear(StrGeneral, 0, StrGeneral.Length)
+        ImplementChangesActive = False
         CheckDatabase()
         ' The next start counts no meter columns in a Days table made without a meter (Frm_parameters.4.vb).
         NumberOfSmartMeterVariablesInDaysTable = 0
@@ -32,7 +34,7 @@ Public Class DatabaseEngineTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         CloseDatabase()
-        File.Delete(DatabaseFile)
+        Directory.Delete(Root, True)
     End Sub
 
     <Fact>
@@ -62,20 +64,13 @@ Public Class DatabaseEngineTests
     End Sub
 
     <Fact>
-    Public Sub CompactedDatabaseKeepsData()
-        CompactDatabase()
-        Assert.False(File.Exists(Path.Combine(Path.GetDirectoryName(DatabaseFile), "New peltabex.mdb")))
-        Assert.Equal("0.21", GetDataFromDatabase("Days", "tariff_T1", "Dat", "240101"))
-    End Sub
-
-    <Fact>
     Public Sub BackupCopyHoldsAllData()
         ' mod_Changes copies the file before an upgrade step; TerminateProgram puts the copy back.
         FileCopy(DataDirectory & "peltabex.mdb", DataDirectory & "Peltabex.bak")
         UpdateData("Days", "tariff_T1='0.99'", "Dat = '240101'")
         CloseDatabase()
-        Kill(DataDirectory & "Peltabex.mdb")
-        Rename(DataDirectory & "Peltabex.bak", DataDirectory & "Peltabex.mdb")
+        Kill(DataDirectory & "peltabex.mdb")
+        Rename(DataDirectory & "Peltabex.bak", DataDirectory & "peltabex.mdb")
         Assert.Equal("0.21", GetDataFromDatabase("Days", "tariff_T1", "Dat", "240101"))
     End Sub
 

@@ -5,7 +5,6 @@ Imports Peltabex
 ''' through the program's own code, each test on a database it creates in a temporary folder.
 ''' They run behind the licence check: nothing here starts the program.
 ''' </summary>
-<Collection("Peltabex module state")>
 Public Class DatabaseMembersTests
     Implements IDisposable
 

@@ -9,7 +9,6 @@ Imports Peltabex
 ''' module globals and default form instances, so these tests run one at a time; each runs on its
 ''' own UI thread and so gets its own default forms.
 ''' </summary>
-<Collection("Peltabex globals")>
 Public Class MainWindowTests
 
     Private Shared ReadOnly Property Forms As Global.Peltabex.My.MyProject.MyForms
@@ -137,6 +136,7 @@ Public Class MainWindowTests
                 Forms.Frm_Main.MnuCompactDatabase.PerformClick()
 
                 Assert.True(IO.File.GetLastWriteTime(DatabaseFile) > New Date(2000, 1, 2))
+                Assert.False(IO.File.Exists(DataDirectory & "New peltabex.mdb"))
                 Assert.Equal("Kept", Database.GetDataFromDatabase("WebQueue", "Queue", "Queue", "Kept"))
                 Assert.True(TimersActive)
                 Forms.Frm_Main.StopAllTimers()

@@ -10,8 +10,6 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class ResourcesTests
 
-    Private Shared ReadOnly Languages As String() = {"en", "nl", "fr", "de", "ca"}
-
     Private Shared Function SourceDir() As String
         Dim d = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
         While d IsNot Nothing AndAlso Not Directory.Exists(Path.Combine(d.FullName, "002_Peltabex", "src"))
@@ -117,19 +115,12 @@ Public Class ResourcesTests
     End Sub
 
     <Fact>
-    Public Sub EachLanguageFileHoldsEveryKeyTheCodeReads()
-        For Each code In Languages
-            AssertComplete(code)
-        Next
-    End Sub
-
-    <Fact>
     Public Sub ChoosingEachLanguageChangesTheTexts()
         Dim buttons = New Dictionary(Of String, String) From {
             {"nl", "BtnNederlands_Click"}, {"en", "BtnEnglish_Click"}, {"fr", "BtnFrench_Click"}, {"de", "BtnDeutsch_Click"}, {"ca", "BtnCatalunya_Click"}}
         Dim seen As New HashSet(Of String)
         For Each code In buttons.Keys
-            ' A missing key would stop the test run in a message box, so check the file first.
+            ' Each file holds every key the code reads; a missing key would stop the run in a message box.
             AssertComplete(code)
             Dim chooser As New Peltabex.Frm_ChooseLanguage()
             Dim rows = ReadLanguageFile(code)
@@ -214,6 +205,9 @@ Public Class ResourcesTests
     Public Sub FormsShowWithANewDatabaseOnTheStartPage()
         AssertComplete("en")
         Peltabex.mod_Languages.LoadLanguageFile("en", False)
+        ' Startup finds the server address and the serial ports that the add forms show.
+        Peltabex.My.MyProject.Forms.Frm_parameters.GetIPAddress()
+        Peltabex.mod_Communication.CheckComPorts()
         Dim wasNew = Peltabex.mod_Declarations.BlNewDatabase
         Peltabex.mod_Declarations.BlNewDatabase = True
         Dim main = Peltabex.My.MyProject.Forms.Frm_Main
