@@ -602,7 +602,7 @@ Module OK4
         End If
 
         Teller = 0
-        str = vbNullString
+        str = ""
         OK4Nummer = "OK4-"
 
         ' While the add-inverter form is open, Omvormernummer is the bus address being probed.
@@ -642,7 +642,7 @@ Module OK4
 
                             'En de return waarde 10061 is de foutcode bij een mislukte poging
                             If Not Len(str) = NumberOfBytesToReceive Or str = "10061" Then
-                                str = vbNullString
+                                str = ""
                             End If
 
                         Case Not BlSearchOK4OnSerialPort
@@ -650,7 +650,7 @@ Module OK4
                             str = TCPVerbinding(Omvormernummer, cnstGroupOK4, Frm_AddOK4Inverter.TxtIPaddress.Text, CInt(Frm_AddOK4Inverter.TxtPort.Text), Uitvoer, NumberOfBytesToReceive)
 
                             If Not Len(str) = NumberOfBytesToReceive Or str = "10061" Then
-                                str = vbNullString
+                                str = ""
                             End If
 
                     End Select

@@ -16,6 +16,7 @@ Public Class DeviceStandIn
     Public ReadOnly LcdScreen As String = Path.Combine(Path.GetTempPath(), "peltabex-lcd-" & Guid.NewGuid().ToString("N") & ".txt")
     Public ReadOnly StubFolder As String
     Private ReadOnly Proces As Process
+    Private ReadOnly DataFolder As String = Path.Combine(Path.GetTempPath(), "peltabex-dev-" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
         Dim Map As String = AppDomain.CurrentDomain.BaseDirectory
@@ -34,7 +35,12 @@ Public Class DeviceStandIn
             WaitForPort(Port)
         Next
 
+        DataDirectory = DataFolder & Path.DirectorySeparatorChar
+        DebugDatFile = DataDirectory & "Debug.dat"
+        Directory.CreateDirectory(DataFolder)
         LoadLanguageFile("en", False)
+        Peltabex.My.MyProject.Forms.Frm_parameters.GetIPAddress()
+        CheckComPorts()
         cnstGroupSoladin = "Soladin" : cnstGroupWindmaster = "Windmaster" : cnstGroupOK4 = "OK4"
         cnstGroupChint = "Chint" : cnstGroupTress = "Tress" : cnstGroupMastervoltXS = "Mastervolt XS"
         cnstGroupMastervoltQS = "Mastervolt QS" : cnstGroupGroWatt = "GroWatt" : cnstGroupSolarEdge = "SolarEdge"
@@ -63,6 +69,7 @@ Public Class DeviceStandIn
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not Proces.HasExited Then Proces.Kill()
         If File.Exists(LcdScreen) Then File.Delete(LcdScreen)
+        Directory.Delete(DataFolder, True)
     End Sub
 End Class
 
@@ -141,6 +148,7 @@ Public Class DeviceTests
                 Assert.Equal("1.10", StrInverter(0, 34))
             Finally
                 Socat.Kill()
+                File.Delete(Link)
             End Try
         End Using
     End Sub
@@ -193,8 +201,6 @@ Public Class DeviceTests
             .RdbIpAddress.Checked = True
             .TxtIPaddress.Text = "127.0.0.1"
             .TxtPort.Text = StandIn.Ports("ok4").ToString
-            .TxtNumberOfRetries.Text = "1"
-            .TxtNumberOfInverters.Text = "1"
             .BtnSearchInverter.Text = Translate("cancel")
             Assert.Equal(1, OK4.CommunicationOK4("SearchOK4", 0))
             .Hide()
@@ -251,7 +257,6 @@ Public Class DeviceTests
             .RdbIpAddress.Checked = True
             .TxtIPaddress.Text = "127.0.0.1"
             .TxtPort.Text = StandIn.Ports("growatt").ToString
-            .TxtNumberOfInverters.Text = "1"
             .BtnSearchInverter.Text = Translate("cancel")
             Assert.Equal(0, GroWatt.CommunicationGroWatt("SearchGroWatt", 0))
             .Hide()
