@@ -3,7 +3,6 @@ Imports System.Drawing
 Imports System.Linq
 Imports System.Net
 Imports System.Net.Sockets
-Imports System.Text.RegularExpressions
 Imports Peltabex
 Imports Peltabex.Database
 Imports Peltabex.mod_Declarations
@@ -14,6 +13,7 @@ Imports Peltabex.mod_WebServices
 ''' The SolarLog files, the WebQueue rows for PeltabexWebServices and the day chart, behind the licence check: each test
 ''' starts with a database of one inverter in a folder of its own, made by the program's own Create*Table.
 ''' </summary>
+<Collection("Peltabex globals")>
 Public Class SolarLogTests
     Implements IDisposable
 
@@ -27,6 +27,8 @@ Public Class SolarLogTests
         DataDirectory = Root & "\DATA\"
         SolarLogDirectory = DataDirectory & "Solarlog\"
         BackUpDirectory = DataDirectory & "Backup\"
+        Dim Catalog As New ADOX.Catalog()
+        Catalog.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataDirectory & "peltabex.mdb")
         conDatabase = Activator.CreateInstance(conDatabase.GetType(), "Provider=microsoft.jet.oledb.4.0;data source=" & DataDirectory & "peltabex.mdb")
         NumberOfPVSystems = 1 : FORPvSys = 0 : NumberOfSmartMeters = 0 : NumberOfVariablesInMinutesTable = 15
         BlNewDatabase = True : StrToday = Format(Now, "yyMMdd")
@@ -41,7 +43,10 @@ Public Class SolarLogTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         CloseDatabase()
-        Directory.Delete(Root, True)
+        Try
+            Directory.Delete(Root, True)
+        Catch
+        End Try
     End Sub
 
     Private Function Rows(Sql As String) As List(Of String)
