@@ -25,6 +25,7 @@ Public Class DatabaseEngineTests
         ' and no upgrade running (only then does it set the general defaults).
         Array.Clear(StrGeneral, 0, StrGeneral.Length)
         ImplementChangesActive = False
+        GetType(Database).GetField("VariablesFoundInBaseVarsJS", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, False)
         CheckDatabase()
         ' The next start counts no meter columns in a Days table made without a meter (Frm_parameters.4.vb).
         NumberOfSmartMeterVariablesInDaysTable = 0

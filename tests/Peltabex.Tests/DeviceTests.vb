@@ -37,6 +37,7 @@ Public Class DeviceStandIn
 
         DataDirectory = DataFolder & Path.DirectorySeparatorChar
         DebugDatFile = DataDirectory & "Debug.dat"
+        conDatabase = Activator.CreateInstance(conDatabase.GetType(), "Provider=microsoft.jet.oledb.4.0;data source=" & DataDirectory & "peltabex.mdb")
         Directory.CreateDirectory(DataFolder)
         LoadLanguageFile("en", False)
         Peltabex.My.MyProject.Forms.Frm_parameters.GetIPAddress()
