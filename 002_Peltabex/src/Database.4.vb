@@ -202,9 +202,9 @@ Partial Module Database
 									If Val(sDatStr) <= Val(Format(Now, "yyMMdd")) Then
 										lPos = InStr(8, sResultaat, ",", CompareMethod.Text)
 										If IsHoliday(sDatStr) Then
-											strFields = "kWhtariff_T1='" & (Mid(sResultaat, 8, lPos - 8)) & "',"
+											strFields = "tariff_T1='" & (Mid(sResultaat, 8, lPos - 8)) & "',"
 										Else
-											strFields = "kWhtariff_T2='" & (Mid(sResultaat, 8, lPos - 8)) & "',"
+											strFields = "tariff_T2='" & (Mid(sResultaat, 8, lPos - 8)) & "',"
 										End If
 										sTempstr = Mid(sResultaat, 8, lPos - 8)
 										sResultaat = Mid(sResultaat, lPos + 1, 999)

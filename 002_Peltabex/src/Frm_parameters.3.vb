@@ -372,7 +372,7 @@ Partial Friend Class Frm_parameters
                 ' Single quotes are doubled so that the values and the date stay valid SQL string
                 ' literals.
                 Call UpdateData("Days",
-                    String.Format("kWhtariff_T1='{0}',kWhtariff_T2='{1}',tariff_M2='{2}'", Replace(StrGeneral(1), "'", "''"), Replace(StrGeneral(2), "'", "''"), Replace(StrGeneral(3), "'", "''")),
+                    String.Format("tariff_T1='{0}',tariff_T2='{1}',tariff_M2='{2}'", Replace(StrGeneral(1), "'", "''"), Replace(StrGeneral(2), "'", "''"), Replace(StrGeneral(3), "'", "''")),
                     "Dat = " & "'" & Replace(StrJaarGegevens(Iloop, DatumInDaysTable), "'", "''") & "'")
 
 
