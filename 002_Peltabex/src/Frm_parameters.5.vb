@@ -473,16 +473,15 @@ Partial Friend Class Frm_parameters
 
         If ChkStartWithWindows.CheckState = CheckState.Checked Then
             Dim addKey As RegistryKey
-            ' OpenSubKey returns Nothing if the Run key is missing, and the next line then fails.
-            ' The True argument opens the key for writing.
-            addKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
+            ' CreateSubKey opens the Run key for writing, and creates it where it is missing (Mono).
+            addKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
             ' The value is the exe path in double quotes followed directly by RegisterKey, with no
             ' separator added.
             addKey.SetValue("Peltabex", Chr(34) + My.Application.Info.DirectoryPath + "\Peltabex.exe" + Chr(34) + RegisterKey)
             addKey.Close()
         Else
             Dim deleteKey As RegistryKey
-            deleteKey = Registry.CurrentUser.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run", True)
+            deleteKey = Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Run")
             ' Passing False means a missing "Peltabex" value raises no error, so unchecking is
             ' harmless when startup was never set.
             deleteKey.DeleteValue("Peltabex", False)

@@ -1,0 +1,32 @@
+Imports Microsoft.Win32
+Imports Peltabex
+
+''' <summary>
+''' Saving the General tab through the settings form's own code, on the new database of
+''' DatabaseMembersTests.
+''' </summary>
+Partial Public Class DatabaseMembersTests
+
+    <Fact>
+    Public Sub GeneralSettingsSavedThroughTheSettingsFormSurviveARestart()
+        ' Mono's registry has no Run key until something creates it; an empty one is removed so the
+        ' save meets the state of a fresh machine.
+        Const RunKey As String = "SOFTWARE\Microsoft\Windows\CurrentVersion\Run"
+        Using Existing As RegistryKey = Registry.CurrentUser.OpenSubKey(RunKey)
+            If Existing IsNot Nothing AndAlso Existing.ValueCount = 0 Then Registry.CurrentUser.DeleteSubKey(RunKey, False)
+        End Using
+        Dim Settings As Frm_parameters = Global.Peltabex.My.MyProject.Forms.Frm_parameters
+        Settings.LoadGeneralParameters()
+        Settings.TxtTariffT1.Text = "0.21"
+        Settings.TxtTariffT2.Text = "0.22"
+        Settings.TxtLatitude.Text = "51.5"
+
+        Settings.UpdateGeneralSettings()
+        Restart()
+
+        Assert.Equal("0.22", StrGeneral(2))
+        Assert.Equal("51.5", StrGeneral(5))
+        Assert.Equal(ApplicationVersion.Replace(".", ""), StrGeneral(32))
+    End Sub
+
+End Class
