@@ -130,6 +130,8 @@ Partial Module Database
             End If
             StrInverter(NewID, INV.ID) = CStr(NewID)
             StrInverter(NewID, INV.InverterGroup) = Group
+            ' Only the Soladin form sets the read interval (5000); the other searches leave it empty.
+            If Val(StrInverter(NewID, INV.CommunicationInterval)) < 1000 Then StrInverter(NewID, INV.CommunicationInterval) = "5000"
 
             SaveRecord("Inverter", CStr(NewID), InverterValues(NewID), 1, NumberOfVariablesInInvertersTable, True)
 

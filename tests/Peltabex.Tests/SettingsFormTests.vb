@@ -2,8 +2,8 @@ Imports Microsoft.Win32
 Imports Peltabex
 
 ''' <summary>
-''' Saving the General tab through the settings form's own code, on the new database of
-''' DatabaseMembersTests.
+''' Saving the General tab through the settings form's own code, and adding an inverter, on the
+''' new database of DatabaseMembersTests.
 ''' </summary>
 Partial Public Class DatabaseMembersTests
 
@@ -27,6 +27,20 @@ Partial Public Class DatabaseMembersTests
         Assert.Equal("0.22", StrGeneral(2))
         Assert.Equal("51.5", StrGeneral(5))
         Assert.Equal(ApplicationVersion.Replace(".", ""), StrGeneral(32))
+    End Sub
+
+    ''' <summary>
+    ''' The GroWatt, OK4, Mastervolt, SolarEdge, Chint and Tress searches leave the read interval
+    ''' empty; the inverter is stored with the one the Soladin form gives, so its poll timer gets one.
+    ''' </summary>
+    <Fact>
+    Public Sub AddedInverterWithoutReadIntervalIsStoredWithOne()
+        StrInverter(0, 1) = "GroWatt 3000TL"
+        StrInverter(0, 3) = "New"
+        AddInverter(0, "GroWatt", False)
+
+        Restart()
+        Assert.Equal("5000", StrInverter(0, INV.CommunicationInterval))
     End Sub
 
 End Class
