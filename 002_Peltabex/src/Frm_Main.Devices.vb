@@ -113,7 +113,8 @@ Partial Friend Class Frm_Main
 
                 If TabMain.SelectedTab IsNot Nothing AndAlso TabMain.SelectedTab.Text = cnstSmartMeter Then
                     SetStatusBar0(99, TrlConnected)
-                    ShowCollectedDataOnScreen(False)
+                    ' Forced: without it the smart meter tab counts as past the last inverter.
+                    ShowCollectedDataOnScreen(True)
                 End If
             End If
         Catch ex As Exception

@@ -313,6 +313,21 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
+    Public Sub SmartMeterTabOfTheMainWindowShowsTheTelegramBesideAnInverter()
+        StrSmartMeter(2) = "0" : StrSmartMeter(3) = "127.0.0.1" : StrSmartMeter(4) = StandIn.Ports("p1").ToString
+        NumberOfPVSystems = 1 : FORPvSys = 0
+        Dim Tabs As TabControl = Forms.Frm_Main.TabMain
+        Tabs.TabPages.Add("Roof") : Tabs.TabPages.Add(cnstSmartMeter)
+        Try
+            Tabs.SelectedIndex = Tabs.TabCount - 1 : CurrentTabNumber = 1
+            Forms.Frm_Main.GetType().GetMethod("TmrSmartMeter_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Forms.Frm_Main, {Nothing, EventArgs.Empty})
+            Assert.Equal(Val(StrSmartMeter(51)).ToString("F2"), Forms.Frm_Main.TxtTotalConsumptionT1.Text)
+        Finally
+            Tabs.TabPages.Clear()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SolarBoilerValuesAreRead()
         StrSolarboiler(0) = "0"
         StrSolarboiler(4) = "0"
