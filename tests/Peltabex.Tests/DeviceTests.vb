@@ -323,7 +323,8 @@ Public Class DeviceTests
             Forms.Frm_Main.GetType().GetMethod("TmrSmartMeter_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Forms.Frm_Main, {Nothing, EventArgs.Empty})
             Assert.Equal(Val(StrSmartMeter(51)).ToString("F2"), Forms.Frm_Main.TxtTotalConsumptionT1.Text)
         Finally
-            Tabs.TabPages.Clear()
+            Tabs.TabPages.Clear() : CurrentTabNumber = 0
+            Forms.Frm_Main = Nothing
         End Try
     End Sub
 
