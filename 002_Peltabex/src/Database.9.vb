@@ -130,6 +130,8 @@ Partial Module Database
             End If
             StrInverter(NewID, INV.ID) = CStr(NewID)
             StrInverter(NewID, INV.InverterGroup) = Group
+            ' The Soladin, Windmaster, Chint and Tress searches give no name; New makes the settings ask for it.
+            If StrInverter(NewID, INV.Name) = "" Then StrInverter(NewID, INV.Name) = Translate("New")
             ' Only the Soladin form sets the read interval (5000); the other searches leave it empty.
             If Val(StrInverter(NewID, INV.CommunicationInterval)) < 1000 Then StrInverter(NewID, INV.CommunicationInterval) = "5000"
 

@@ -270,14 +270,16 @@ Public Class Frm_MergeSystems
     End Sub
 
     Private Sub CheckButtonRelease()
-        ' If either list has no selection, the button keeps its current state.
-        If Not String.IsNullOrEmpty(LstFirstInverter.GetItemText(LstFirstInverter.SelectedItem)) And Not String.IsNullOrEmpty(LstSecondInverter.GetItemText(LstSecondInverter.SelectedItem)) Then
+        ' If either list has no selection, the button is off.
+        If LstFirstInverter.SelectedItem IsNot Nothing AndAlso LstSecondInverter.SelectedItem IsNot Nothing Then
             ' SelectedItem of the multi-select list is only its first selected entry.
             If LstFirstInverter.SelectedItem.ToString() <> LstSecondInverter.SelectedItem.ToString() Then
                 BtnStartMerging.Enabled = True
             Else
                 BtnStartMerging.Enabled = False
             End If
+        Else
+            BtnStartMerging.Enabled = False
         End If
     End Sub
 

@@ -335,6 +335,7 @@ Partial Friend Class Frm_parameters
             For i As Integer = 0 To FORPvSys
                 If Frm_Main.TabMain.TabPages(i).Text.ToLower = Translate("New").ToLower Then
                     FormChanged = False
+                    Me.Enabled = True
                     Return True
                 End If
             Next i

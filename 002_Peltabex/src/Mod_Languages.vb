@@ -1157,7 +1157,7 @@ Module mod_Languages
             Frm_AddDSSBoiler.LblPortNumber.Text = TrlPortnumber
             Frm_AddOK4Inverter.LblPortNumber.Text = TrlPortnumber
             Frm_AddGroWattInverter.LblPortNumber.Text = TrlPortnumber
-            Frm_AddSolarEdgeInverter.RdbIpAddress.Text = TrlPortnumber
+            Frm_AddSolarEdgeInverter.LblPortNumber.Text = TrlPortnumber
             Frm_AddMastervoltInverter.LblPortNumber.Text = TrlPortnumber
             Frm_AddChintInverter.LblPortNumber.Text = TrlPortnumber
             Frm_AddSoladinInverter.LblPortNumber.Text = TrlPortnumber

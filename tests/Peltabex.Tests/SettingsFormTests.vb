@@ -3,7 +3,7 @@ Imports Peltabex
 
 ''' <summary>
 ''' Saving the General tab through the settings form's own code, and adding an inverter, on the
-''' new database of DatabaseMembersTests.
+''' new database of DatabaseMembersTests; the remove and merge forms with an added Soladin.
 ''' </summary>
 Partial Public Class DatabaseMembersTests
 
@@ -41,6 +41,36 @@ Partial Public Class DatabaseMembersTests
 
         Restart()
         Assert.Equal("5000", StrInverter(0, INV.CommunicationInterval))
+    End Sub
+
+    ''' <summary>
+    ''' A Soladin search leaves the name empty; added beside a GroWatt, the Soladin is listed by
+    ''' Merge systems, whose left list can be picked first, and Remove device removes it.
+    ''' </summary>
+    <Fact>
+    Public Sub AddedSoladinCanBeMergedAndRemoved()
+        LoadLanguageFile("en", False)
+        AddTestInverter(0, "Roof")
+        StrInverter(1, 1) = "Soladin 600"
+        AddInverter(1, cnstGroupSoladin, False)
+
+        Dim Merge As Frm_MergeSystems = Global.Peltabex.My.MyProject.Forms.Frm_MergeSystems
+        Merge.Show()
+        Assert.Equal(New Object() {"Roof", "New"}, Merge.LstSecondInverter.Items.Cast(Of Object)().ToArray())
+        Merge.LstFirstInverter.SetSelected(1, True)
+        Merge.LstSecondInverter.SelectedIndex = 0
+        Assert.True(Merge.BtnStartMerging.Enabled)
+        ' The target picked in the left list as well drops out of it, which leaves nothing to merge.
+        Merge.LstSecondInverter.SelectedIndex = 1
+        Assert.False(Merge.BtnStartMerging.Enabled)
+        Merge.Hide()
+
+        Dim Remove As Frm_RemoveDevice = Global.Peltabex.My.MyProject.Forms.Frm_RemoveDevice
+        Remove.Show()
+        Remove.LstDevices.SelectedIndex = 1
+        Remove.BtnRemoveDevice.PerformClick()
+        Assert.Contains("DeleteRecord,Inverter,ID='1'", File.ReadAllLines(DataDirectory & "Repair.dat"))
+        Remove.Hide()
     End Sub
 
 End Class
