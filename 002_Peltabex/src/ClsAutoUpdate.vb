@@ -102,7 +102,7 @@ Public Class ClsAutoUpdate
     End Function
 
     Private Shared Function PathInFolder(ByVal StrFolder As String, ByVal StrPath As String) As String
-        Dim StrFullFolder As String = Path.GetFullPath(StrFolder).TrimEnd("\"c, "/"c) & "\"
+        Dim StrFullFolder As String = Path.GetFullPath(StrFolder).TrimEnd("\"c, "/"c) & Path.DirectorySeparatorChar
         If Not Path.GetFullPath(StrPath).StartsWith(StrFullFolder, StringComparison.OrdinalIgnoreCase) Then
             Throw New IOException(StrPath)
         End If

@@ -321,6 +321,9 @@ Partial Friend Class Frm_parameters
             'Check for old solarlog files
             CheckOldSolarLogFiles()
 
+            'Check for a software update while the splash screen shows
+            If StrGeneral(19) = "1" Then CheckForSoftwareUpdate()
+
             'Show mainform
             Frm_Main.ShowMain()
 
