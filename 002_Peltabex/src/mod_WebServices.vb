@@ -103,7 +103,7 @@ Module mod_WebServices
         Try
             If SWSProcess IsNot Nothing AndAlso Not SWSProcess.HasExited Then Exit Sub
             If Process.GetProcessesByName("PeltabexWebServices").Length > 0 Then Exit Sub
-            Dim SWSFile As String = IO.Path.GetDirectoryName(My.Application.Info.DirectoryPath) & "\Peltabex Web Services\PeltabexWebServices.exe"
+            Dim SWSFile As String = IO.Path.Combine(IO.Path.GetDirectoryName(My.Application.Info.DirectoryPath), "Peltabex Web Services", "PeltabexWebServices.exe")
             If Not My.Computer.FileSystem.FileExists(SWSFile) Then Exit Sub
             DeleteWebQueue("Stop")
             Dim StartInfo As New ProcessStartInfo(SWSFile)
@@ -121,7 +121,7 @@ Module mod_WebServices
     ''' the downloaded version in and starts this program again) and ends.
     ''' </summary>
     Public Sub InstallSoftwareUpdate()
-        Dim UpdateFile As String = WorkingDirectory & "Update.exe"
+        Dim UpdateFile As String = IO.Path.Combine(My.Application.Info.DirectoryPath, "Update.exe")
         If Not My.Computer.FileSystem.FileExists(UpdateFile) Then
             SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & UpdateFile & " not found.", False)
             Exit Sub
