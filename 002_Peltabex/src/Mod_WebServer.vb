@@ -64,9 +64,9 @@ Public Class HTTPSession
                 SaveDebugText("Connected with client: " & GoodIpEndPoint1.Address.ToString & ":" & GoodIpEndPoint1.Port.ToString, False)
                 SaveDebugText("Server: " & GoodIpEndPoint2.Address.ToString & ":" & GoodIpEndPoint2.Port.ToString, False)
 
-                'receive client requests
+                'receive client requests (the P1 client sends none, it is only sent the telegrams)
                 Dim newThread As New Thread(New ThreadStart(AddressOf ProcessRequest))
-                newThread.Start()
+                If GoodIpEndPoint1.Address.ToString <> StrGeneral(34) Then newThread.Start()
 
                 If Not (P1Timer.Interval = 500) Then
                     If GoodIpEndPoint1.Address.ToString = StrGeneral(34) Then
