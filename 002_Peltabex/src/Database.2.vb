@@ -548,7 +548,7 @@ Partial Module Database
                         Frm_Main.OpdrachtenUitvoeren()
                         StrSmartMeter(40) = Convert.ToString(rdrMain(FirstVariableSmartMeterInDaysTable)) ' TransformerBT Consumed_T
                         StrSmartMeter(41) = Convert.ToString(rdrMain(FirstVariableSmartMeterInDaysTable + 4)) ' TransformerBT IndGen_T
-                        StrSmartMeter(48) = Convert.ToString(rdrMain(FirstVariableSmartMeterInDaysTable + 9)) ' TransformerBT Received Energy_A (kWh)
+                        StrSmartMeter(48) = Convert.ToString(rdrMain(FirstVariableSmartMeterInDaysTable + 8)) ' DailyConsumed_M2
                         StrSmartMeter(46) = Convert.ToString(rdrMain(FirstVariableSmartMeterInDaysTable + 2)) ' TransformerBT Delivered Energy_A (kWh)
                         StrSmartMeter(47) = Convert.ToString(rdrMain(FirstVariableSmartMeterInDaysTable + 6)) ' TransformerBT Ind Dlvrd Egy_Q
 

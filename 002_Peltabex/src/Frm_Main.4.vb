@@ -283,9 +283,10 @@ Partial Friend Class Frm_Main
             Dim intPercent As Integer
 
             ' FORPvSys is the last index, not the count, so the loop includes it. Each inverter
-            ' adds columns 58, 62 and 63.
+            ' adds columns 58, 62 and 63, and its current power (65) to dblMGS_AC2.
             For FORPV As Integer = 0 To FORPvSys
                 dblTotDayPower += Val(StrInverter(FORPV, 58)) + Val(StrInverter(FORPV, 62)) + Val(StrInverter(FORPV, 63))
+                dblMGS_AC2 += Val(StrInverter(FORPV, 65))
             Next
 
             TxtTotaalVermogen.Text = dblTotDayPower.ToString("f").Replace(",", ".")
@@ -312,7 +313,8 @@ Partial Friend Class Frm_Main
 
 #End Region
 
-            dblMGS_AC2 = Val(StrSmartMeter(37))
+            ' The inverters' current power, with or without a smart meter.
+            StrSmartMeter(37) = dblMGS_AC2.ToString("F2").Replace(",", ".")
 
             TxtTotaalHuidigVermogen2.Text = StrSmartMeter(37) + " W"
             ' This reads the text written at 261 back through Val. It must run after that line,

@@ -103,6 +103,7 @@ Partial Friend Class Frm_Main
 
         Try
             If SmartMeter.CommunicationSmartMeter() Then
+                Call CalculateSmartMeterValues()
                 dblAverageSmartMeter(SMG.AveragePowerConsumption) += Val(StrSmartMeter(SMR.CurrentPowerConsumption))
                 dblAverageSmartMeter(SMG.AverageRealPowerConsumption) += Val(StrSmartMeter(SMR.CurrentRealPowerConsumption))
                 dblAverageSmartMeter(SMG.AverageMainsPowerConsumption) += Val(StrSmartMeter(SMR.CurrentMainsPowerConsumption))
@@ -121,6 +122,48 @@ Partial Friend Class Frm_Main
             SaveDebugText("Error in " & MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
         Finally
             TmrSmartmeterActive = False
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Turns a good telegram into the smart meter's derived values. Each day value is its register
+    ''' less the register at the start of the day (TotalkWh*, of the day DateLastRun), as an
+    ''' inverter's day yield follows its counter: on the first telegram of a day the start is the
+    ''' register now less what today already brought (the day value read from Days at the start).
+    ''' The inverters' power is the sum of their current powers, the mains power what the meter says
+    ''' is taken from the mains, and the real (house) use adds the inverters' power or day yields to
+    ''' what is taken and takes off what is fed in; the real day use of the mains is taken less fed in.
+    ''' </summary>
+    Private Sub CalculateSmartMeterValues()
+        Dim Registers() As Integer = {SMR.TotalConsumedPowerT1, SMR.TotalConsumedPowerT2, SMR.TotalDeliveredPowerT1, SMR.TotalDeliveredPowerT2, SMR.TotalConsumedUnitsM2}
+        Dim DayValues() As Integer = {SMR.DailyElectricityConsumptionT1, SMR.DailyElectricityConsumptionT2, SMR.DailyElectricityDeliveredT1, SMR.DailyElectricityDeliveredT2, SMR.DailySecondMeterConsumed}
+        Dim PowerInverters, YieldT1, YieldT2 As Double
+        Try
+            If StrSmartMeter(SMR.DateLastRun) <> StrToday Or Val(StrSmartMeter(SMR.TotalkWhConsumedT1)) = 0 Then
+                For I As Integer = 0 To 4
+                    StrSmartMeter(SMR.TotalkWhConsumedT1 + I) = (Val(StrSmartMeter(Registers(I))) - Val(StrSmartMeter(DayValues(I)))).ToString("F3").Replace(",", ".")
+                Next
+                StrSmartMeter(SMR.DateLastRun) = StrToday
+                Call UpdateSmartMeterDatabase(False)
+            End If
+            For I As Integer = 0 To 4
+                StrSmartMeter(DayValues(I)) = Math.Max(0, Val(StrSmartMeter(Registers(I))) - Val(StrSmartMeter(SMR.TotalkWhConsumedT1 + I))).ToString("F3").Replace(",", ".")
+            Next
+
+            For Inverter As Integer = 0 To FORPvSys
+                PowerInverters += Val(StrInverter(Inverter, INV.Pac))
+                YieldT1 += Val(StrInverter(Inverter, INV.EdayT1Calculated))
+                YieldT2 += Val(StrInverter(Inverter, INV.EdayT2Calculated))
+            Next
+            StrSmartMeter(SMR.CurrentPowerInverters) = PowerInverters.ToString("F2").Replace(",", ".")
+            StrSmartMeter(SMR.CurrentMainsPowerConsumption) = Val(StrSmartMeter(SMR.CurrentPowerConsumption)).ToString("F2").Replace(",", ".")
+            StrSmartMeter(SMR.CurrentRealPowerConsumption) = (Val(StrSmartMeter(SMR.CurrentPowerConsumption)) + PowerInverters - Val(StrSmartMeter(SMR.CurrentPowerFeedIn))).ToString("F2").Replace(",", ".")
+            StrSmartMeter(SMR.RealDailyElectricityConsumptionT1) = (Val(StrSmartMeter(SMR.DailyElectricityConsumptionT1)) + YieldT1 - Val(StrSmartMeter(SMR.DailyElectricityDeliveredT1))).ToString("F3").Replace(",", ".")
+            StrSmartMeter(SMR.RealDailyElectricityConsumptionT2) = (Val(StrSmartMeter(SMR.DailyElectricityConsumptionT2)) + YieldT2 - Val(StrSmartMeter(SMR.DailyElectricityDeliveredT2))).ToString("F3").Replace(",", ".")
+            StrSmartMeter(SMR.RealDailyMainsConsumptionT1) = (Val(StrSmartMeter(SMR.DailyElectricityConsumptionT1)) - Val(StrSmartMeter(SMR.DailyElectricityDeliveredT1))).ToString("F3").Replace(",", ".")
+            StrSmartMeter(SMR.RealDailyMainsConsumptionT2) = (Val(StrSmartMeter(SMR.DailyElectricityConsumptionT2)) - Val(StrSmartMeter(SMR.DailyElectricityDeliveredT2))).ToString("F3").Replace(",", ".")
+        Catch ex As Exception
+            SaveDebugText("Error in " & MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
         End Try
     End Sub
 

@@ -130,9 +130,9 @@ Module MatrixOrbital
             Dim Tijd As String = Format(Now, "HH:mm")
             Dim Regels As String() = {
                 Regel(Left(Titel, Kolommen - Tijd.Length - 1)).Substring(0, Kolommen - Tijd.Length) & Tijd,
-                Regel(TrlLCDPower & ": " & Vermogen.ToString("0") & " W  " & TrlLCDPeakPower & ": " & Piek.ToString("0") & " W"),
+                Regel(TrlLCDPower, Vermogen.ToString("0") & " W", TrlLCDPeakPower, Piek.ToString("0") & " W"),
                 Regel(TrlLCDDailyYield & ": " & Dag.ToString("0.00").Replace(",", ".") & " kWh"),
-                Regel(TrlLCDTotalYield & ": " & Totaal.ToString("0").Replace(",", ".") & " kWh  " & TrlLCDCO2Saved & ": " & CO2.ToString("0") & " kg")}
+                Regel(TrlLCDTotalYield, Totaal.ToString("0").Replace(",", ".") & " kWh", TrlLCDCO2Saved, CO2.ToString("0") & " kg")}
 
             With Frm_parameters
                 .TxtRow0.Text = Regels(0)
@@ -158,6 +158,16 @@ Module MatrixOrbital
     ''' </summary>
     Private Function Regel(ByVal Tekst As String) As String
         Return Left(Tekst & Space(Kolommen), Kolommen)
+    End Function
+
+    ''' <summary>
+    ''' Two "label: value" pairs on one row. When they are too long for it, one of the two spaces
+    ''' between them goes and then the labels are shortened, so the values stay on the display.
+    ''' </summary>
+    Private Function Regel(ByVal Label1 As String, ByVal Waarde1 As String, ByVal Label2 As String, ByVal Waarde2 As String) As String
+        Dim Teveel As Integer = Len(Label1 & ": " & Waarde1 & " " & Label2 & ": " & Waarde2) - Kolommen
+        If Teveel < 0 Then Return Regel(Label1 & ": " & Waarde1 & "  " & Label2 & ": " & Waarde2)
+        Return Regel(Left(Label1, Math.Max(0, Len(Label1) - (Teveel + 1) \ 2)) & ": " & Waarde1 & " " & Left(Label2, Math.Max(0, Len(Label2) - Teveel \ 2)) & ": " & Waarde2)
     End Function
 
     Private Sub Schrijf(ByVal Bytes As Byte())

@@ -150,61 +150,61 @@ Module Mod_Json
             If Command.Contains("jsongetsmartmeterdata") Then
                 Text = Text + "   {" + Chr(13) + Chr(10)
                 Text = Text + String.Format("{0}CurrentPowerInverters{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(37), NewLine)
+                    JsonNumber(StrSmartMeter(37)), NewLine)
                 Text = Text + String.Format("{0}CurrentPowerConsumption{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(35), NewLine)
+                    JsonNumber(StrSmartMeter(35)), NewLine)
 
                 Text = Text + String.Format("{0}CurrentRealPowerConsumption{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(36), NewLine)
+                    JsonNumber(StrSmartMeter(36)), NewLine)
 
                 Text = Text + String.Format("{0}CurrentPowerFeedIn{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(39), NewLine)
+                    JsonNumber(StrSmartMeter(39)), NewLine)
                 Text = Text + String.Format("{0}CurrentTarriff{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(34), NewLine)
+                    JsonNumber(StrSmartMeter(34)), NewLine)
                 Text = Text + String.Format("{0}DailyElectricityConsumptionT1{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(40), NewLine)
+                    JsonNumber(StrSmartMeter(40)), NewLine)
                 Text = Text + String.Format("{0}DailyElectricityConsumptionT2{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(41), NewLine)
+                    JsonNumber(StrSmartMeter(41)), NewLine)
                 Text = Text + String.Format("{0}DailyElectricityDeliveredT1{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(46), NewLine)
+                    JsonNumber(StrSmartMeter(46)), NewLine)
                 Text = Text + String.Format("{0}DailyElectricityDeliveredT2{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(47), NewLine)
+                    JsonNumber(StrSmartMeter(47)), NewLine)
                 Text = Text + String.Format("{0}DailyPeakConsumedT1{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(22), NewLine)
+                    JsonNumber(StrSmartMeter(22)), NewLine)
                 Text = Text + String.Format("{0}DailyPeakConsumedT2{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(23), NewLine)
+                    JsonNumber(StrSmartMeter(23)), NewLine)
 
                 Text = Text + String.Format("{0}DailyPeakDeliveredT1{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(24), NewLine)
+                    JsonNumber(StrSmartMeter(24)), NewLine)
                 Text = Text + String.Format("{0}DailyPeakDeliveredT2{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(25), NewLine)
+                    JsonNumber(StrSmartMeter(25)), NewLine)
                 Text = Text + String.Format("{0}TotalkWhConsumedT1{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(27), NewLine)
+                    JsonNumber(StrSmartMeter(27)), NewLine)
                 Text = Text + String.Format("{0}TotalkWhConsumedT2{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(28), NewLine)
+                    JsonNumber(StrSmartMeter(28)), NewLine)
                 Text = Text + String.Format("{0}TotalkWhDeliveredT1{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(29), NewLine)
+                    JsonNumber(StrSmartMeter(29)), NewLine)
                 Text = Text + String.Format("{0}TotalkWhDeliveredT2{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(30), NewLine)
+                    JsonNumber(StrSmartMeter(30)), NewLine)
                 Text = Text + String.Format("{0}TotalMoneyConsumedPowerT1{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(53), NewLine)
+                    JsonNumber(StrSmartMeter(53)), NewLine)
                 Text = Text + String.Format("{0}TotalMoneyConsumedPowerT2{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(56), NewLine)
+                    JsonNumber(StrSmartMeter(56)), NewLine)
                 Text = Text + String.Format("{0}TotalMoneyDeliveredPowerT1{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(59), NewLine)
+                    JsonNumber(StrSmartMeter(59)), NewLine)
                 Text = Text + String.Format("{0}TotalMoneyDeliveredPowerT2{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(62), NewLine)
+                    JsonNumber(StrSmartMeter(62)), NewLine)
                 ' The product type is passed through Translate and written as a quoted string,
                 ' unlike the numeric fields around it.
                 Text = Text + String.Format("{0}ProductTypeM2{1}{2}{3}", Pre, Pre2,
                     Translate(StrSmartMeter(19)), End2)
                 Text = Text + String.Format("{0}DailySecondMeterConsumed{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(48), NewLine)
+                    JsonNumber(StrSmartMeter(48)), NewLine)
                 Text = Text + String.Format("{0}TotalConsumedM2{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(31), NewLine)
+                    JsonNumber(StrSmartMeter(31)), NewLine)
                 ' Last field of the smart meter object, so no trailing comma.
                 Text = Text + String.Format("{0}TotalMoneyConsumedUnitsM2{1}{2}{3}", Pre, Middle,
-                    StrSmartMeter(65), Chr(13) + Chr(10))
+                    JsonNumber(StrSmartMeter(65)), Chr(13) + Chr(10))
                 Text = Text + "   }" + Chr(13) + Chr(10)
                 JSon = "SmartMeterStatus"
             End If
@@ -225,5 +225,13 @@ Module Mod_Json
                 Chr(34) + "ERROR" + Chr(34) + Chr(13) + Chr(10) + "}"
         End Try
         Return Text
+    End Function
+
+    ''' <summary>
+    ''' A slot as a bare JSON number: Val reads it (an empty slot gives 0) and the decimal
+    ''' separator stays a dot whatever the culture.
+    ''' </summary>
+    Private Function JsonNumber(ByVal Value As String) As String
+        Return Val(Value).ToString(Globalization.CultureInfo.InvariantCulture)
     End Function
 End Module

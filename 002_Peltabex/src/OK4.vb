@@ -93,6 +93,7 @@ Module OK4
                         ' SearchOK4 is the next free slot, starting at NumberOfPVSystems, so new
                         ' units are appended after the existing ones.
                         StrInverter(SearchOK4, 1) = "OK4-100"
+                        StrInverter(SearchOK4, 13) = "1"   ' one panel string
 
                         StrInverter(SearchOK4, 2) = cnstGroupOK4
                         StrInverter(SearchOK4, 3) = "OK4-" & Mid(UartOutput, 4, 6)

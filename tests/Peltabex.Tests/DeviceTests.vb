@@ -208,6 +208,7 @@ Public Class DeviceTests
         End With
 
         Assert.Equal("OK4-412345", StrInverter(0, 3))
+        Assert.Equal("1", StrInverter(0, 13))
         Assert.Equal("1", StrInverter(0, 25))
         Assert.Equal("123.456", StrInverter(0, 59))
         Assert.Equal("230", StrInverter(0, 27))
@@ -322,8 +323,27 @@ Public Class DeviceTests
             Tabs.SelectedIndex = Tabs.TabCount - 1 : CurrentTabNumber = 1
             Forms.Frm_Main.GetType().GetMethod("TmrSmartMeter_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Forms.Frm_Main, {Nothing, EventArgs.Empty})
             Assert.Equal(Val(StrSmartMeter(51)).ToString("F2"), Forms.Frm_Main.TxtTotalConsumptionT1.Text)
+            Assert.NotNull(New Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(JsonWebCommand("jsongetsmartmeterdata")))
         Finally
             Tabs.TabPages.Clear() : CurrentTabNumber = 0
+            Forms.Frm_Main = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SmartMeterDayValuesFollowTheRegistersFromTheStartOfTheDay()
+        StrSmartMeter(2) = "0" : StrSmartMeter(3) = "127.0.0.1" : StrSmartMeter(4) = StandIn.Ports("p1").ToString
+        Dim Tick As Reflection.MethodInfo = Forms.Frm_Main.GetType().GetMethod("TmrSmartMeter_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Try
+            ' The meter row's day start is of an earlier day: today's feed-in read from Days goes on.
+            StrToday = Format(Now, "yyMMdd") : StrSmartMeter(32) = "000101" : StrSmartMeter(47) = "1.500"
+            Tick.Invoke(Forms.Frm_Main, {Nothing, EventArgs.Empty})
+            Assert.Equal("1.500", StrSmartMeter(47))
+            ' The day started at 789.000 kWh delivered T2: the day value is the register less that.
+            StrSmartMeter(30) = "789.000"
+            Tick.Invoke(Forms.Frm_Main, {Nothing, EventArgs.Empty})
+            Assert.Equal((Val(StrSmartMeter(60)) - 789).ToString("F3"), StrSmartMeter(47))
+        Finally
             Forms.Frm_Main = Nothing
         End Try
     End Sub
@@ -349,7 +369,7 @@ Public Class DeviceTests
         NumberOfPVSystems = 1 : FORPvSys = 0 : CurrentTabNumber = 0
         StrInverter(0, 2) = cnstGroupSoladin
         StrInverter(0, 3) = "Roof"
-        StrInverter(0, 65) = "450.00"
+        StrInverter(0, 65) = "450.00" : StrInverter(0, 59) = "1619" : StrInverter(0, 90) = "1619"
         StrLCD(2) = "LCD-4041" : StrLCD(4) = "0" : StrLCD(5) = "127.0.0.1" : StrLCD(6) = StandIn.Ports("lcd").ToString
         StrLCD(11) = "168" : StrLCD(13) = "0"
 
@@ -364,6 +384,7 @@ Public Class DeviceTests
 
         Assert.StartsWith("Roof", Scherm)
         Assert.Contains(TrlLCDPower & ": 450 W", Scherm)
+        Assert.Contains(TrlLCDCO2Saved & ": 1619 kg", Scherm)
     End Sub
 
 End Class
