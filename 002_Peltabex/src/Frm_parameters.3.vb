@@ -491,4 +491,10 @@ Partial Friend Class Frm_parameters
         Call Frm_Main.StartAllTimers()
     End Sub
 
+    Private Sub Frm_parameters_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        ' The framework shows the startup form after its Load, also where the start hid it there
+        ' because it put up the main window (or its tray icon) instead.
+        If Frm_Main.Visible Or Frm_Main.NtiTaskbaricon.Visible Then Me.Hide()
+    End Sub
+
 End Class

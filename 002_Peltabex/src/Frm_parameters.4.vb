@@ -323,6 +323,9 @@ Partial Friend Class Frm_parameters
 
             'Show mainform
             Frm_Main.ShowMain()
+            ' A start with "tray" goes to the notification area once the main window is up (its
+            ' Load cannot hide it: the window is shown after Load).
+            If RegisterKey.ToLower.Contains("tray") Then Frm_Main.ShowTray()
 
             'Start the webserver
             StartWebserver()

@@ -1,9 +1,12 @@
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
 Imports Microsoft.Win32
 Imports Peltabex
 
 ''' <summary>
-''' Saving the General tab through the settings form's own code, and adding an inverter, on the
-''' new database of DatabaseMembersTests.
+''' Saving the General tab through the settings form's own code, adding an inverter, and reopening
+''' Settings after the start, on the new database of DatabaseMembersTests.
 ''' </summary>
 Partial Public Class DatabaseMembersTests
 
@@ -41,6 +44,50 @@ Partial Public Class DatabaseMembersTests
 
         Restart()
         Assert.Equal("5000", StrInverter(0, INV.CommunicationInterval))
+    End Sub
+
+    ''' <summary>
+    ''' The start on this database with one inverter, as the startup form's Load behind the licence
+    ''' check, then Settings opened, closed and opened again through the main window's menu: the
+    ''' start runs once, so the settings tabs are there once.
+    ''' </summary>
+    <Fact>
+    Public Sub ReopeningSettingsThroughTheMenuDoesNotRunTheStartAgain()
+        StrGeneral(17) = "en"
+        UpdateGeneralSettingsDatabase(True)
+        AddTestInverter(0, "Roof")
+        Restart()
+        BlNewDatabase = False
+        LoadLanguageFile("en", False)
+        Dim Failure As Exception = Nothing
+        ' A thread of its own gets its own default forms.
+        Dim UiThread As New Thread(
+            Sub()
+                Dim Settings As Frm_parameters = Global.Peltabex.My.MyProject.Forms.Frm_parameters
+                Try
+                    Dim LicenceLoad As MethodInfo = GetType(Frm_parameters).GetMethod("Frm_parameters_Load", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    RemoveHandler Settings.Load, DirectCast([Delegate].CreateDelegate(GetType(EventHandler), Settings, LicenceLoad), EventHandler)
+                    AddHandler Settings.Load, Sub() Settings.Startup()
+                    Settings.Show()
+                    Dim Tabs As Integer = Settings.TabParameters.TabCount
+
+                    Global.Peltabex.My.MyProject.Forms.Frm_Main.MnuSettings.PerformClick()
+                    Settings.BtnCloseForm.PerformClick()
+                    Global.Peltabex.My.MyProject.Forms.Frm_Main.MnuSettings.PerformClick()
+
+                    Assert.Equal(Tabs, Settings.TabParameters.TabCount)
+                Catch ex As Exception
+                    Failure = ex
+                Finally
+                    For Each OpenForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                        If Not OpenForm.InvokeRequired Then OpenForm.Hide()
+                    Next
+                End Try
+            End Sub)
+        UiThread.SetApartmentState(ApartmentState.STA)
+        UiThread.Start()
+        UiThread.Join()
+        If Failure IsNot Nothing Then Throw New Exception(Failure.Message, Failure)
     End Sub
 
 End Class
