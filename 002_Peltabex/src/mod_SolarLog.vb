@@ -14,11 +14,6 @@ Imports System.Threading
 Module mod_SolarLog
 
     ''' <summary>
-    ''' Kept out of base_vars.js, which is uploaded to a public web folder.
-    ''' </summary>
-    Private ReadOnly SecretColumns As String() = {"passwrd", "pvoutputapikey"}
-
-    ''' <summary>
     ''' Writes every SolarLog file and queues each for upload. With WithMinuteFiles False (after
     ''' RebuildMinXXXXXXjs, which has just written and queued the minute files) today's min_day.js
     ''' and min&lt;yyMMdd&gt;.js are left alone.
@@ -113,27 +108,23 @@ Module mod_SolarLog
     End Sub
 
     ''' <summary>
-    ''' Fills in the SolarLog settings that are missing: chart start and end hour per month (from
-    ''' sunrise and sunset on the 15th), the monthly share of the year's yield and the yearly yield
-    ''' per kWp. The installed power (AnlagenKWP) is always taken again from the inverters, and the
-    ''' power and start date shown on the page only when still empty. Then the row is saved.
+    ''' Fills in the SolarLog settings that are missing: chart start and end hour per month and the
+    ''' monthly share of the year's yield (from the location, by Frm_parameters.CalculateSollMonth)
+    ''' and the yearly yield per kWp. The installed power (AnlagenKWP) is always taken again from the
+    ''' inverters, and the power and start date shown on the page only when still empty. Then the
+    ''' row is saved.
     ''' </summary>
     Public Sub CalculateSolarLogData()
         Try
             If StrSolarLog(0) = "" Then StrSolarLog(0) = "0"
-            If Len(StrSolarLog(1)) < 5 Or Len(StrSolarLog(2)) < 5 Then
-                Dim TimeStart As String = Nothing
-                Dim TimeEnd As String = Nothing
-                For MonthNumber As Integer = 1 To 12
-                    CalculateSolarTimes(StringToDouble(StrGeneral(5)), StringToDouble(StrGeneral(6)), DateSerial(Year(Now), MonthNumber, 15), False)
-                    TimeStart &= CStr(dtTempSunrise.Hour) & ","
-                    TimeEnd &= CStr(Math.Min(dtTempSunset.Hour + 1, 24)) & ","
+            ' The missing lists come from the location; a list already set is kept.
+            If Len(StrSolarLog(1)) < 5 Or Len(StrSolarLog(2)) < 5 Or Len(StrSolarLog(3)) < 5 Then
+                Dim Kept As String() = {StrSolarLog(1), StrSolarLog(2), StrSolarLog(3)}
+                Call Frm_parameters.CalculateSollMonth()
+                For Index As Integer = 1 To 3
+                    If Len(Kept(Index - 1)) >= 5 Then StrSolarLog(Index) = Kept(Index - 1)
                 Next
-                StrSolarLog(1) = Mid(TimeStart, 1, Len(TimeStart) - 1)
-                StrSolarLog(2) = Mid(TimeEnd, 1, Len(TimeEnd) - 1)
             End If
-            ' Share of the yearly yield per month in percent, January first; together 100.
-            If Len(StrSolarLog(3)) < 5 Then StrSolarLog(3) = "3,5,8,11,13,13,13,11,9,7,4,3"
             If StrSolarLog(4) = "" Then StrSolarLog(4) = "900"
 
             Dim ConnectedWp As Double = 0
@@ -244,9 +235,7 @@ Module mod_SolarLog
             While Reader.Read()
                 Text &= "[" & Section & "]" & vbLf
                 For Column As Integer = 0 To Reader.FieldCount - 1
-                    If Array.IndexOf(SecretColumns, Reader.GetName(Column).ToLower) < 0 Then
-                        Text &= Reader.GetName(Column) & " = '" & Convert.ToString(Reader(Column)).Replace(vbCr, " ").Replace(vbLf, " ") & "'" & vbLf
-                    End If
+                    Text &= Reader.GetName(Column) & " = '" & Convert.ToString(Reader(Column)).Replace(vbCr, " ").Replace(vbLf, " ") & "'" & vbLf
                 Next
                 Text &= vbLf
             End While

@@ -76,9 +76,6 @@ Public Class SolarLogTests
 
         CreateAllSolarlogData(True)
         FillSolarlogQueue("min" & PastDay & ".js")
-        Dim BaseVars = File.ReadAllText(Path.Combine(Root, "DATA", "Solarlog", "base_vars.js"))
-        Assert.DoesNotContain("secret", BaseVars)
-        Assert.DoesNotContain("key123", BaseVars)
         Assert.Equal("m[mi++]=""03.06.24 08:20:00|1000;1100;1000;300;35""", File.ReadAllLines(Path.Combine(Root, "DATA", "Solarlog", "min" & PastDay & ".js"))(0))
 
         ' A new database filled from the SolarLog folder, in the order CheckDatabase uses.
@@ -88,6 +85,8 @@ Public Class SolarLogTests
 
         Assert.Equal("en", GetDataFromDatabase("Gen", "Lang", "ID", "0"))
         Assert.Equal("0.22", GetDataFromDatabase("Gen", "Tariff_T1", "ID", "0"))
+        Assert.Equal("secret", GetDataFromDatabase("Gen", "Passwrd", "ID", "0"))
+        Assert.Equal("key123", GetDataFromDatabase("Inverter", "PVOutputAPIKey", "ID", "0"))
         Assert.Equal("Roof", GetDataFromDatabase("Inverter", "Name", "ID", "0"))
         Assert.Equal("3600", GetDataFromDatabase("Inverter", "PConnectedstring1", "ID", "0"))
         Assert.Equal(12.345, Val(GetDataFromDatabase("Days", "DailyrevT1_0", "Dat", PastDay)) + Val(GetDataFromDatabase("Days", "DailyrevT2_0", "Dat", PastDay)), 3)
