@@ -71,8 +71,8 @@ Module Main
         'Forever repeat a readkey wait statement to prevent program from closing.
         Do
             ' The timers raise Elapsed on thread-pool threads, so this loop is what keeps the
-            ' process alive.
-            Console.ReadKey()
+            ' process alive. Without a terminal ReadKey returns at once, so then it only waits.
+            If Console.IsInputRedirected Then Thread.Sleep(Timeout.Infinite) Else Console.ReadKey()
         Loop
     End Sub
 
