@@ -2750,7 +2750,7 @@ Partial Class Frm_parameters
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
         Me.Name = "Frm_parameters"
-        Me.ShowInTaskbar = False
+        Me.ShowInTaskbar = True
         Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
         Me.pnlInverters.ResumeLayout(False)
         Me.pnlInverters.PerformLayout()
