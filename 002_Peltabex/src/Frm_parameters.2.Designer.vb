@@ -289,6 +289,7 @@ Partial Class Frm_parameters
         Me.TxtUsername = New System.Windows.Forms.TextBox()
         Me.LblLogonName = New System.Windows.Forms.Label()
         Me.TxtFTPaddress = New System.Windows.Forms.TextBox()
+        Me.BtnFTPTest = New System.Windows.Forms.Button()
         Me.LblFTPaddress = New System.Windows.Forms.Label()
         Me.grpFTPParameters = New System.Windows.Forms.GroupBox()
         Me.ChkFTPTransferPeltabexPHP = New System.Windows.Forms.CheckBox()
@@ -2284,6 +2285,7 @@ Partial Class Frm_parameters
         Me.grpFTPSettings.Controls.Add(Me.TxtUsername)
         Me.grpFTPSettings.Controls.Add(Me.LblLogonName)
         Me.grpFTPSettings.Controls.Add(Me.TxtFTPaddress)
+        Me.grpFTPSettings.Controls.Add(Me.BtnFTPTest)
         Me.grpFTPSettings.Controls.Add(Me.LblFTPaddress)
         Me.grpFTPSettings.Controls.Add(Me.grpFTPParameters)
         resources.ApplyResources(Me.grpFTPSettings, "grpFTPSettings")
@@ -2333,6 +2335,12 @@ Partial Class Frm_parameters
         '
         resources.ApplyResources(Me.TxtFTPaddress, "TxtFTPaddress")
         Me.TxtFTPaddress.Name = "TxtFTPaddress"
+        '
+        'BtnFTPTest
+        '
+        resources.ApplyResources(Me.BtnFTPTest, "BtnFTPTest")
+        Me.BtnFTPTest.Name = "BtnFTPTest"
+        Me.BtnFTPTest.UseVisualStyleBackColor = True
         '
         'LblFTPaddress
         '

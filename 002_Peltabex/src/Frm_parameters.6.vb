@@ -298,7 +298,7 @@ Partial Class Frm_parameters
         FTPPanelChanged()
     End Sub
 
-    Private Sub BtnFTPTest_Click(sender As Object, e As System.EventArgs)
+    Private Sub BtnFTPTest_Click(sender As Object, e As System.EventArgs) Handles BtnFTPTest.Click
         ' disable all other options
         Me.Enabled = False
         Dim FTPUpNOK As Boolean

@@ -47,6 +47,7 @@ Partial Class Frm_parameters
     Friend WithEvents TxtUsername As TextBox
     Friend WithEvents LblLogonName As Label
     Friend WithEvents TxtFTPaddress As TextBox
+    Friend WithEvents BtnFTPTest As Button
     Friend WithEvents LblFTPaddress As Label
     Friend WithEvents TabWebserver As TabPage
     Friend WithEvents grpTransferPeltabexData As GroupBox

@@ -171,6 +171,8 @@ Module mod_Languages
                                         .LnkSonnenErtragProfileaddress.Text = TranslateString
                                     Case "lblnumberoffilesinqueue"
                                         .LblNumberOfFilesInQueue.Text = TranslateString
+                                    Case "btnftptest"
+                                        .BtnFTPTest.Text = TranslateString
                                     Case "grpftpparameters"
                                         .grpFTPParameters.Text = TranslateString
                                     Case "chkftpbinarymode"

@@ -215,7 +215,7 @@ Public Class SolarLogTests
     End Sub
 
     <Fact>
-    Public Sub FtpTestUploadsTheFileWithTheSettings()
+    Public Sub FtpTestButtonUploadsWithTheSettings()
         Dim Listener As New TcpListener(IPAddress.Loopback, 0)
         Listener.Start()
         Dim Port = CType(Listener.LocalEndpoint, IPEndPoint).Port
@@ -234,15 +234,38 @@ Public Class SolarLogTests
                         Tries += 1 : Threading.Thread.Sleep(100)
                     End Try
                 Loop Until Tries > 100
-                File.WriteAllText(Path.Combine(Root, "DATA", "Solarlog", "Test.dat"), vbLf)
-                StrGeneral(12) = "ftp://127.0.0.1:" & Port & "/" : StrGeneral(13) = "user" : StrGeneral(14) = "pass"
+                LoadLanguageFile("en", False)
                 StrGeneral(22) = "1" : StrGeneral(23) = "1" : StrGeneral(25) = "5000"
-                Assert.True(FTPUp("Test.dat"))
+                Dim Settings = Global.Peltabex.My.MyProject.Forms.Frm_parameters
+                ' The button answers in a message box: a timer on this thread reads and closes it.
+                Dim Message As String = Nothing
+                Dim Closer As New Windows.Forms.Timer With {.Interval = 200}
+                AddHandler Closer.Tick, Sub()
+                                            For Each Box As Windows.Forms.Form In Windows.Forms.Application.OpenForms
+                                                If Box.Modal Then
+                                                    Message = CStr(Box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Box))
+                                                    Box.Close()
+                                                    Exit For
+                                                End If
+                                            Next
+                                        End Sub
+                ' The settings window is not shown here (its Load is the start with the licence
+                ' check), so the click is raised the way the button raises it.
+                Dim ClickTest = Function(Address As String, Password As String) As String
+                                    Settings.TxtFTPaddress.Text = Address : Settings.TxtUsername.Text = "user" : Settings.TxtPassword.Text = Password
+                                    Message = Nothing
+                                    Closer.Start()
+                                    GetType(Windows.Forms.Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Settings.BtnFTPTest, New Object() {EventArgs.Empty})
+                                    Closer.Stop()
+                                    Return Message
+                                End Function
+
+                Assert.Equal(Translate("FTPTestSuccessful"), ClickTest("ftp://127.0.0.1:" & Port & "/", "pass"))
                 Assert.Equal(vbLf, File.ReadAllText(Path.Combine(FtpRoot, "Test.dat")))
-                StrGeneral(14) = "wrong"
-                Assert.False(FTPUp("Test.dat"))
-                StrGeneral(12) = "127.0.0.1:" & Port & "/" : StrGeneral(14) = "pass"
-                Assert.False(FTPUp("Test.dat"))
+                Assert.Equal(Translate("FTPTestUnSuccessful"), ClickTest("ftp://127.0.0.1:" & Port & "/", "wrong"))
+                ' An address typed without "ftp://" is tried again with it, and kept so when that works.
+                Assert.Equal(Translate("FTPTestSuccessful"), ClickTest("127.0.0.1:" & Port & "/", "pass"))
+                Assert.Equal("FTP://127.0.0.1:" & Port & "/", Settings.TxtFTPaddress.Text)
             Finally
                 Server.Kill()
             End Try
