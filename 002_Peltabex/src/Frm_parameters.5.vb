@@ -42,6 +42,9 @@ Partial Friend Class Frm_parameters
         End Select
         StrSolarboiler(10) = CmbLCDStopbits.Text
         StrSolarboiler(14) = TxtIntervalZBLCD.Text
+        StrSolarboiler(15) = TxtIdxSolarboilerP.Text
+        StrSolarboiler(16) = TxtIdxSolarboilerC.Text
+        StrSolarboiler(17) = TxtIdxSolarboilerB.Text
         ' The text must convert to a positive whole number of milliseconds, or this assignment
         ' throws. The timer takes the new interval before the database write below.
         Frm_Main.TmrSolarboiler.Interval = StrSolarboiler(14)
@@ -330,7 +333,7 @@ Partial Friend Class Frm_parameters
             StrGeneral(37) = Nothing ' Domoticz HTTP address
             StrGeneral(39) = Nothing ' Domoticz Idx current consumption power
             StrGeneral(38) = Nothing ' Domoticz Idx total power inverters
-            StrGeneral(40) = Nothing ' Domoticz Idx Solar boiler power
+            StrGeneral(40) = Nothing ' Domoticz Idx smart meter
         End If
         TxtStartDate.Text = StrGeneral(4)
         TxtTariffT1.Text = StrGeneral(1)
@@ -367,7 +370,7 @@ Partial Friend Class Frm_parameters
         TxtDomoticzHttpAddress.Text = StrGeneral(37)
         TxtIdxCurrentConsumptionPower.Text = StrGeneral(39)
         TxtIdxTotalPowerInverters.Text = StrGeneral(38)
-        TxtDomoticzIdx.Text = StrGeneral(40)
+        TxtIdxSmartMeter.Text = StrGeneral(40)
         TxtIdxSolarboilerP.Text = StrSolarboiler(15)
         TxtIdxSolarboilerC.Text = StrSolarboiler(16)
         TxtIdxSolarboilerB.Text = StrSolarboiler(17)
@@ -466,7 +469,7 @@ Partial Friend Class Frm_parameters
         StrGeneral(15) = TxtSonnenertragProfileaddress.Text
         StrGeneral(39) = TxtIdxCurrentConsumptionPower.Text
         StrGeneral(38) = TxtIdxTotalPowerInverters.Text
-        StrGeneral(40) = TxtDomoticzIdx.Text
+        StrGeneral(40) = TxtIdxSmartMeter.Text
         StrSolarboiler(15) = TxtIdxSolarboilerP.Text
         StrSolarboiler(16) = TxtIdxSolarboilerC.Text
         StrSolarboiler(17) = TxtIdxSolarboilerB.Text

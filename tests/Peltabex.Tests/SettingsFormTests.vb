@@ -30,6 +30,28 @@ Partial Public Class DatabaseMembersTests
     End Sub
 
     ''' <summary>
+    ''' The smart meter's Domoticz number from the Domoticz page and the solar boiler's three from
+    ''' the boiler tab, each saved by its own tab's save.
+    ''' </summary>
+    <Fact>
+    Public Sub DomoticzNumbersOfMeterAndBoilerSurviveARestart()
+        Dim Settings As Frm_parameters = Global.Peltabex.My.MyProject.Forms.Frm_parameters
+        Settings.LoadGeneralParameters()
+        Settings.TxtIdxSmartMeter.Text = "40"
+        Settings.UpdateGeneralSettings()
+        Settings.CmbBrand.Text = "Dutch Solar Systems"
+        Settings.TxtIntervalZBLCD.Text = "10000"
+        Settings.TxtIdxSolarboilerP.Text = "31"
+        Settings.TxtIdxSolarboilerC.Text = "32"
+        Settings.TxtIdxSolarboilerB.Text = "33"
+        Settings.UpdateSolarBoilerSettings()
+        Restart()
+
+        Assert.Equal("40", StrGeneral(40))
+        Assert.Equal({"31", "32", "33"}, {StrSolarboiler(15), StrSolarboiler(16), StrSolarboiler(17)})
+    End Sub
+
+    ''' <summary>
     ''' The GroWatt, OK4, Mastervolt, SolarEdge, Chint and Tress searches leave the read interval
     ''' empty; the inverter is stored with the one the Soladin form gives, so its poll timer gets one.
     ''' </summary>
