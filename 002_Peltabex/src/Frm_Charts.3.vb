@@ -189,7 +189,7 @@ Partial Friend Class Frm_Charts
                     StrMaxDailyYield(InverterCounter) = TempValue
                 End If
                 'For days with zero yield the min. yield should not be detected
-                If StringToDouble(TempValue) < StringToDouble(StrMinDailyYield(InverterCounter)) And StringToDouble(TempValue) > 0 And StrYearlyData(DataCounter, DatumInDaysTable) <> Format(Now, "mmdd") Then
+                If StringToDouble(TempValue) < StringToDouble(StrMinDailyYield(InverterCounter)) And StringToDouble(TempValue) > 0 And StrYearlyData(DataCounter, DatumInDaysTable) <> Format(Now, "yyMMdd") Then
                     StrMinDailyYieldDate(InverterCounter) = Mid(StrYearlyData(DataCounter, DatumInDaysTable), 5, 2) & "-" &
                                                             Mid(StrYearlyData(DataCounter, DatumInDaysTable), 3, 2)
                     StrMinDailyYield(InverterCounter) = TempValue

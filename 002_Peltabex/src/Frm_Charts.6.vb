@@ -590,14 +590,14 @@ Partial Friend Class Frm_Charts
                                 ' Strict comparisons keep the earliest of equal days. MaxkWh
                                 ' starts at "0", so an all-zero year leaves MaxMonth empty. MinkWh
                                 ' starts at "999", so only days under 999 kWh can become the
-                                ' least.
+                                ' least; today's unfinished day never does.
                                 If DummyDouble > StringToDouble(MaxkWh) Then
                                     ' The date is shown as day-month, so "230315" gives "15-03".
                                     MaxMonth = Mid(StrYearlyData(intMonth, DatumInDaysTable), 5, 2) & "-" & Mid(StrYearlyData(intMonth, DatumInDaysTable), 3, 2)
                                     MaxkWh = DummyDouble
                                 End If
 
-                                If DummyDouble < StringToDouble(MinkWh) Then
+                                If DummyDouble < StringToDouble(MinkWh) And StrYearlyData(intMonth, DatumInDaysTable) <> Format(Now, "yyMMdd") Then
                                     MinMonth = Mid(StrYearlyData(intMonth, DatumInDaysTable), 5, 2) & "-" & Mid(StrYearlyData(intMonth, DatumInDaysTable), 3, 2)
                                     MinkWh = DummyDouble
                                 End If
@@ -732,7 +732,7 @@ Partial Friend Class Frm_Charts
                                 MaxkWh = DummyDouble
                             End If
 
-                            If DummyDouble < StringToDouble(MinkWh) Then
+                            If DummyDouble < StringToDouble(MinkWh) And StrYearlyData(intMonth, DatumInDaysTable) <> Format(Now, "yyMMdd") Then
                                 MinMonth = Mid(StrYearlyData(intMonth, DatumInDaysTable), 5, 2) & "-" & Mid(StrYearlyData(intMonth, DatumInDaysTable), 3, 2)
                                 MinkWh = DummyDouble
                             End If

@@ -441,11 +441,8 @@ Partial Friend Class Frm_Main
         If ChkDailyChart.Checked Then
             LblstatusMessages.Visible = False
             TxtStatusMessages.Visible = False
-            ' Uses the saved bitmap if it loads. Otherwise the chart is rebuilt and loaded again.
-            If Not ReloadPicDagopbrengst(SolarLogDirectory & "daychart_total.bmp") Then
-                CalculateDailyBitmapChartInverter(False)
-                ReloadPicDagopbrengst(SolarLogDirectory & "daychart_total.bmp")
-            End If
+            ' Drawn anew from today's Minutes, so a picture saved by an earlier run is not shown.
+            CalculateDailyBitmapChartInverter(True)
         Else
             LblstatusMessages.Visible = True
             TxtStatusMessages.Visible = True

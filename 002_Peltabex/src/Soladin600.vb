@@ -1,15 +1,14 @@
 Module Soladin600
     ''' <summary>
-    ''' Serialises all inverter traffic through the Soladin600CommunicationActive flag: callers poll
-    ''' every 20 ms until it is clear, then take it. The instruction is matched case-insensitively,
-    ''' an unknown instruction sends nothing, and Dag is only used by "readhistory".
+    ''' Serialises all inverter traffic through the Soladin600CommunicationActive flag. Its holder is
+    ''' further down this same thread's stack (events are let through during an exchange), so a
+    ''' caller that finds it set leaves without sending: a polling tick tries at its next tick. The
+    ''' instruction is matched case-insensitively, an unknown instruction sends nothing, and Dag is
+    ''' only used by "readhistory".
     ''' </summary>
     Public Sub CommunicationSoladin(ByRef Instruction As String, ByRef InverterID As Integer, Optional ByRef Dag As Integer = 0)     '*************************************************************************************************************************************************************
+        If Soladin600CommunicationActive Then Exit Sub
         Try
-            Do While Soladin600CommunicationActive
-                Sleep(20, True, True)
-            Loop
-
             Sleep(100, False, False)
             Soladin600CommunicationActive = True
             Select Case Instruction.ToLower()

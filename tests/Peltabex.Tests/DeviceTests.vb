@@ -154,6 +154,55 @@ Public Class DeviceTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A Soladin on COM95 and a Windmaster on COM96: the Windmaster timer ticks inside the Soladin
+    ''' tick's DoEvents, while the Soladin link is held further down the stack, and its tick also
+    ''' sends "readpeakpower" through CommunicationSoladin. A watchdog frees a tick that waits there.
+    ''' </summary>
+    <Fact>
+    Public Sub SoladinAndWindmasterOnSerialLinksArePolledInTurn()
+        Dim Main As Frm_Main = Forms.Frm_Main
+        Dim Links As New List(Of Process)
+        Dim Waited As Boolean
+        Dim Watchdog As New System.Windows.Forms.Timer With {.Interval = 15000}
+        AddHandler Watchdog.Tick, Sub()
+                                      Waited = True
+                                      Soladin600CommunicationActive = False
+                                  End Sub
+        NumberOfPVSystems = 2 : FORPvSys = 1 : BlSunBelowHorizon = False : BlCancelSearchSoladin = False
+        ReDim GetInverterDebugData(FORPvSys) : ReDim dblAverage(MaxNumberOfInverters, NumberOfAverageVariables)
+        Try
+            For Row As Integer = 0 To 1
+                Dim Link As String = Path.Combine(Environment.CurrentDirectory, "COM" & (95 + Row))
+                Links.Add(Process.Start(New ProcessStartInfo("socat", "pty,link=" & Link & ",raw,echo=0 tcp:127.0.0.1:" & StandIn.Ports({"soladin", "windmaster"}(Row))) With {.UseShellExecute = False}))
+                For Column As Integer = 0 To UBound(StrInverter, 2) : StrInverter(Row, Column) = "" : Next
+                StrInverter(Row, 2) = {cnstGroupSoladin, cnstGroupWindmaster}(Row)
+                StrInverter(Row, 4) = (95 + Row).ToString : StrInverter(Row, 5) = "1" : StrInverter(Row, 8) = "5000"
+                StrInverter(Row, 70) = "1" : StrInverter(Row, 76) = "0" : NoConnectionInverters(Row) = 0
+                For Poging As Integer = 1 To 50
+                    If File.Exists(Link) Then Exit For
+                    Thread.Sleep(100)
+                Next
+            Next
+            InitComports(False)
+            Main.TmrWindmaster500.Interval = 50 : Main.TmrWindmaster500.Start() : Watchdog.Start()
+            Main.GetType().GetMethod("TmrSoladin600_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main, {Nothing, EventArgs.Empty})
+        Finally
+            Main.TmrWindmaster500.Stop() : Watchdog.Stop()
+            CloseComport("95") : CloseComport("96")
+            For Row As Integer = 0 To Links.Count - 1
+                Links(Row).Kill()
+                File.Delete(Path.Combine(Environment.CurrentDirectory, "COM" & (95 + Row)))
+            Next
+        End Try
+
+        Assert.False(Waited, "a tick waited on the Soladin link that its own thread held")
+        Assert.Equal("4", StrInverter(0, 66))
+        Assert.Equal("540.00", StrInverter(0, 65))
+        Assert.Equal("4", StrInverter(1, 66))
+        Assert.Equal("450.00", StrInverter(1, 65))
+    End Sub
+
     <Fact>
     Public Sub SearchWhereNothingAnswersEndsWithTheConnectionError()
         Dim Stil As New TcpListener(IPAddress.Loopback, 0)

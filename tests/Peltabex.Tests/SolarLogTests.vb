@@ -203,6 +203,10 @@ Public Class SolarLogTests
             AddMinute(StrToday & Format(Slot \ 12, "00") & Format((Slot Mod 12) * 5, "00"), 2000, 2100, 300, 35, 1)
         Next
         Dim Main = Global.Peltabex.My.MyProject.Forms.Frm_Main
+        ' A blank picture that an earlier run saved: ticking the box shows today's chart, not it.
+        Using Earlier As New Bitmap(400, 200)
+            Earlier.Save(Path.Combine(Root, "DATA", "Solarlog", "daychart_total.bmp"), Imaging.ImageFormat.Bmp)
+        End Using
         Main.ChkDailyChart.Checked = False
         Main.ChkDailyChart.Checked = True
 
@@ -212,6 +216,17 @@ Public Class SolarLogTests
         Dim IsBlue = Function(X As Integer) Enumerable.Range(0, Chart.Height).Any(Function(Y) Chart.GetPixel(X, Y).B > 200 And Chart.GetPixel(X, Y).R < 80 And Chart.GetPixel(X, Y).G < 80)
         Assert.True(IsBlue(CInt(Chart.Width * 0.3)))
         Assert.False(IsBlue(CInt(Chart.Width * 0.8)))
+
+        ' The year view: every earlier day of this year brought 2 kWh, today so far 0.01 kWh.
+        For Day As Integer = 0 To Now.DayOfYear - 2
+            WriteToDatabase("Days", Format(New Date(Now.Year, 1, 1).AddDays(Day), "yyMMdd") & "','0.22','0.20','0.00','0.000','2.000','6.50','500.00")
+        Next
+        WriteToDatabase("Days", StrToday & "','0.22','0.20','0.00','0.000','0.010','0.50','100.00")
+        NumberOfInverterVariablesInYearTable = 4 : NumberOfLooseVariablesInDaysTables = 3 : SetNumberOfVariablesInDaysTable() : DagvanJaar = Now.DayOfYear - 1
+        LoadLanguageFile("en", False)
+        Main.MnuMonthlyYearlyCharts.PerformClick()
+        Assert.Equal(If(Now.DayOfYear > 1, "01-01 (2.00) kWh.", ""), Global.Peltabex.My.MyProject.Forms.Frm_Charts.TxtLeastProducedAt.Text)
+        Global.Peltabex.My.MyProject.Forms.Frm_Charts.Close()
     End Sub
 
     <Fact>
