@@ -388,7 +388,8 @@ Partial Class Frm_parameters
     End Sub
 
     Private Sub FTP_TextChanged(sender As Object, e As System.EventArgs) Handles TxtPeltabexWebserverPort.TextChanged, TxtPeltabexP1Port.TextChanged, TxtAddressP1Client.TextChanged,
-                                                                                 TxtFTPTimeOut.TextChanged, TxtDomoticzHttpAddress.TextChanged, TxtSonnenertragProfileaddress.TextChanged, TxtIdxCurrentConsumptionPower.TextChanged, TxtIdxTotalPowerInverters.TextChanged, TxtIdxSolarboilerP.TextChanged
+                                                                                 TxtFTPTimeOut.TextChanged, TxtDomoticzHttpAddress.TextChanged, TxtSonnenertragProfileaddress.TextChanged, TxtIdxCurrentConsumptionPower.TextChanged, TxtIdxTotalPowerInverters.TextChanged, TxtIdxSolarboilerP.TextChanged,
+                                                                                 TxtIdxSolarboilerC.TextChanged, TxtIdxSolarboilerB.TextChanged, TxtIdxSmartMeter.TextChanged
         FTPPanelChanged()
     End Sub
 
