@@ -1,6 +1,5 @@
 Imports System.Diagnostics
 Imports System.Net
-Imports System.Net.Sockets
 Imports Peltabex
 Imports Peltabex.mod_Declarations
 
@@ -24,20 +23,9 @@ Public Class AutoUpdateTests
         File.WriteAllText(Path.Combine(Downl, "update.dat"), "1.8.0.49" & vbLf & "whatsnew.txt" & vbLf & "[Languages]" & vbLf & "en.ini" & vbLf)
         File.WriteAllText(Path.Combine(Downl, "1.8.0.49", "whatsnew.txt"), "new version")
         File.WriteAllText(Path.Combine(Downl, "1.8.0.49", "Languages", "en.ini"), "new language")
-        Dim Free As New TcpListener(IPAddress.Loopback, 0)
-        Free.Start()
-        Dim Port = CType(Free.LocalEndpoint, IPEndPoint).Port
-        Free.Stop()
+        Dim Port As Integer = DeviceStandIn.FreePort()
         Server = Process.Start(New ProcessStartInfo("python3", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "update_server.py") & """ """ & Path.Combine(Root, "web") & """ " & Port) With {.UseShellExecute = False})
-        For Tries = 1 To 50
-            Try
-                Using Probe As New TcpClient("127.0.0.1", Port)
-                End Using
-                Exit For
-            Catch ex As SocketException
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
+        DeviceStandIn.WaitForPort(Port)
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & Port)
         BackUpDirectory = Root & "\DATA\Backup\"
         StrGeneral(19) = "1"

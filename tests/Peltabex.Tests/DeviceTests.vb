@@ -55,7 +55,7 @@ Public Class DeviceStandIn
         Luisteraar.Stop()
     End Function
 
-    Private Shared Sub WaitForPort(Port As Integer)
+    Friend Shared Sub WaitForPort(Port As Integer)
         For Poging As Integer = 1 To 100
             Try
                 Using Client As New TcpClient("127.0.0.1", Port)

@@ -26,26 +26,37 @@ Public Class MainWindowTests
 
     ''' <summary>
     ''' Runs Body on a new STA thread with the main window shown on its start page (a new
-    ''' database, no inverters) and hides the forms of that thread afterwards.
+    ''' database, no inverters).
     ''' </summary>
     Private Shared Sub WithMainWindow(Body As Action)
+        OnUiThread(
+            Sub()
+                BlNewDatabase = True
+                NumberOfPVSystems = 0
+                FORPvSys = -1
+                NumberOfSmartMeters = 0
+                StartPageCounter = 0
+                TrlNext = "Next"
+                TrlPrevious = "Previous"
+                MaximuMnumberOfComPorts = 0
+                ComportAvailable(0) = "1"
+                For Column As Integer = 0 To NumberOfVariablesInInvertersTable
+                    StrInverter(0, Column) = ""
+                Next
+                Global.Peltabex.My.MyProject.Forms.Frm_Main.Show()
+                Body()
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Runs Body on a new STA thread, which gets its own default forms, hides the forms of that
+    ''' thread afterwards and throws what Body threw.
+    ''' </summary>
+    Friend Shared Sub OnUiThread(Body As Action)
         Dim Failure As Exception = Nothing
         Dim UiThread As New Thread(
             Sub()
                 Try
-                    BlNewDatabase = True
-                    NumberOfPVSystems = 0
-                    FORPvSys = -1
-                    NumberOfSmartMeters = 0
-                    StartPageCounter = 0
-                    TrlNext = "Next"
-                    TrlPrevious = "Previous"
-                    MaximuMnumberOfComPorts = 0
-                    ComportAvailable(0) = "1"
-                    For Column As Integer = 0 To NumberOfVariablesInInvertersTable
-                        StrInverter(0, Column) = ""
-                    Next
-                    Global.Peltabex.My.MyProject.Forms.Frm_Main.Show()
                     Body()
                 Catch ex As Exception
                     Failure = ex

@@ -1,6 +1,4 @@
 Imports System.Reflection
-Imports System.Threading
-Imports System.Windows.Forms
 Imports Microsoft.Win32
 Imports Peltabex
 
@@ -112,35 +110,22 @@ Partial Public Class DatabaseMembersTests
         Restart()
         BlNewDatabase = False
         LoadLanguageFile("en", False)
-        Dim Failure As Exception = Nothing
         ' A thread of its own gets its own default forms.
-        Dim UiThread As New Thread(
+        MainWindowTests.OnUiThread(
             Sub()
                 Dim Settings As Frm_parameters = Global.Peltabex.My.MyProject.Forms.Frm_parameters
-                Try
-                    Dim LicenceLoad As MethodInfo = GetType(Frm_parameters).GetMethod("Frm_parameters_Load", BindingFlags.NonPublic Or BindingFlags.Instance)
-                    RemoveHandler Settings.Load, DirectCast([Delegate].CreateDelegate(GetType(EventHandler), Settings, LicenceLoad), EventHandler)
-                    AddHandler Settings.Load, Sub() Settings.Startup()
-                    Settings.Show()
-                    Dim Tabs As Integer = Settings.TabParameters.TabCount
+                Dim LicenceLoad As MethodInfo = GetType(Frm_parameters).GetMethod("Frm_parameters_Load", BindingFlags.NonPublic Or BindingFlags.Instance)
+                RemoveHandler Settings.Load, DirectCast([Delegate].CreateDelegate(GetType(EventHandler), Settings, LicenceLoad), EventHandler)
+                AddHandler Settings.Load, Sub() Settings.Startup()
+                Settings.Show()
+                Dim Tabs As Integer = Settings.TabParameters.TabCount
 
-                    Global.Peltabex.My.MyProject.Forms.Frm_Main.MnuSettings.PerformClick()
-                    Settings.BtnCloseForm.PerformClick()
-                    Global.Peltabex.My.MyProject.Forms.Frm_Main.MnuSettings.PerformClick()
+                Global.Peltabex.My.MyProject.Forms.Frm_Main.MnuSettings.PerformClick()
+                Settings.BtnCloseForm.PerformClick()
+                Global.Peltabex.My.MyProject.Forms.Frm_Main.MnuSettings.PerformClick()
 
-                    Assert.Equal(Tabs, Settings.TabParameters.TabCount)
-                Catch ex As Exception
-                    Failure = ex
-                Finally
-                    For Each OpenForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                        If Not OpenForm.InvokeRequired Then OpenForm.Hide()
-                    Next
-                End Try
+                Assert.Equal(Tabs, Settings.TabParameters.TabCount)
             End Sub)
-        UiThread.SetApartmentState(ApartmentState.STA)
-        UiThread.Start()
-        UiThread.Join()
-        If Failure IsNot Nothing Then Throw New Exception(Failure.Message, Failure)
     End Sub
 
 End Class
