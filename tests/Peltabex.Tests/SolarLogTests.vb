@@ -30,7 +30,7 @@ Public Class SolarLogTests
         Dim Catalog As New ADOX.Catalog()
         Catalog.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataDirectory & "peltabex.mdb")
         conDatabase = Activator.CreateInstance(conDatabase.GetType(), "Provider=microsoft.jet.oledb.4.0;data source=" & DataDirectory & "peltabex.mdb")
-        NumberOfPVSystems = 1 : FORPvSys = 0 : NumberOfSmartMeters = 0 : NumberOfVariablesInMinutesTable = 15
+        NumberOfPVSystems = 1 : FORPvSys = 0 : NumberOfSmartMeters = 0 : NumberOfVariablesInMinutesTable = 15 : FirstVariableInverterInDaysTable = 4
         BlNewDatabase = True : StrToday = Format(Now, "yyMMdd")
         For i = 0 To StrGeneral.Length - 1 : StrGeneral(i) = "" : Next
         For i = 0 To StrSolarLog.Length - 1 : StrSolarLog(i) = "" : Next
