@@ -408,6 +408,19 @@ Partial Friend Class Frm_parameters
         End If
     End Sub
 
+    ' Counts the other Mono processes whose command line names this exe. A listed process may
+    ' have ended by the time it is read.
+    Private Function OtherMonoCopies() As Integer
+        Dim ExeName As String = System.Diagnostics.Process.GetCurrentProcess.MainModule.ModuleName
+        Return Array.FindAll(System.Diagnostics.Process.GetProcessesByName("mono-sgen"), Function(p)
+            Try
+                Return File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ChrW(0)).Any(Function(a) String.Equals(Path.GetFileName(a), ExeName, StringComparison.OrdinalIgnoreCase))
+            Catch ex As Exception
+                Return False
+            End Try
+        End Function).Length
+    End Function
+
     Private Sub Frm_parameters_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
 
@@ -419,9 +432,9 @@ Partial Friend Class Frm_parameters
             Call SaveDebugText("Peltabex Version " & ApplicationVersion & " Started.", False)
 
             ' Waits while another process with the same name is running. It polls once a second
-            ' and ends the program after 60 tries.
+            ' and ends the program after 60 tries. Under Mono the other copy is listed as "mono-sgen".
             Do Until System.Diagnostics.Process.GetProcessesByName(System.IO.Path.GetFileNameWithoutExtension(
-            System.Diagnostics.Process.GetCurrentProcess.MainModule.ModuleName)).Length <= 1
+            System.Diagnostics.Process.GetCurrentProcess.MainModule.ModuleName)).Length + OtherMonoCopies() <= 1
                 If System.IO.Path.GetFileNameWithoutExtension(System.Diagnostics.Process.GetCurrentProcess.MainModule.ModuleName) = "bin\peltabex.exe" Then Exit Do
                 System.Threading.Thread.Sleep(1000)
                 Dim TeSterRn As Integer
