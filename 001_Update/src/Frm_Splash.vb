@@ -40,9 +40,11 @@ Public NotInheritable Class Frm_Splash
         tmrTimer1.Enabled = False
         If SoftwareUpdate() Then
         End If
-        Dim StartUp As System.Diagnostics.Process = New System.Diagnostics.Process()
-        StartUp.StartInfo.FileName = StartString
-        StartUp.Start()
+        If StartString <> "" Then
+            Dim StartUp As System.Diagnostics.Process = New System.Diagnostics.Process()
+            StartUp.StartInfo.FileName = StartString
+            StartUp.Start()
+        End If
         End
     End Sub
 
@@ -82,9 +84,9 @@ Public NotInheritable Class Frm_Splash
 
 
         Try
-            Dim ConnectionObject As New Net.WebClient()
+            Using ConnectionObject As New Net.WebClient()
 
-            Dim BronInfo As New StreamReader(ConnectionObject.OpenRead(url & UpdateFile))
+            Using BronInfo As New StreamReader(ConnectionObject.OpenRead(url & UpdateFile))
 
             ' Haal de nieuwe versie van de remote file op
             NewVersion = BronInfo.ReadLine
@@ -100,6 +102,8 @@ Public NotInheritable Class Frm_Splash
                 KillDirTree(SettingsFilePath & NewVersion)
                 UpDateDone = True
             End If
+            End Using
+            End Using
         Catch ex As Exception
             UpDateDone = False
         End Try
