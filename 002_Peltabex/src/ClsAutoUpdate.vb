@@ -27,7 +27,7 @@ Public Class ClsAutoUpdate
                         StrNewVersion = StrMap
 
                         ' Nieuwe versie? --> toches gewoon plaats laten maken voor backup
-                        If Val(StrNewVersion.Replace(".", "")) > Val(ApplicationVersion.Replace(".", "")) Then
+                        If IsNewerVersion(StrNewVersion, ApplicationVersion) Then
                             If Frm_Splash.Visible = True Then
                                 Frm_Splash.TxtBericht.Text = Translate("ConnectedWithDownloadServer") & "..."
                             End If
@@ -99,6 +99,17 @@ Public Class ClsAutoUpdate
         Frm_Splash.TxtBericht.Text = ""
 
         AutoUpdate = BoolDownloaded
+    End Function
+
+    Private Shared Function IsNewerVersion(ByVal StrNew As String, ByVal StrOld As String) As Boolean
+        Dim StrNewParts() As String = StrNew.Split("."c)
+        Dim StrOldParts() As String = StrOld.Split("."c)
+        For i As Integer = 0 To Math.Max(StrNewParts.Length, StrOldParts.Length) - 1
+            Dim DblNew As Double = If(i < StrNewParts.Length, Val(StrNewParts(i)), 0.0)
+            Dim DblOld As Double = If(i < StrOldParts.Length, Val(StrOldParts(i)), 0.0)
+            If DblNew <> DblOld Then Return DblNew > DblOld
+        Next
+        Return False
     End Function
 
     Private Shared Function PathInFolder(ByVal StrFolder As String, ByVal StrPath As String) As String
