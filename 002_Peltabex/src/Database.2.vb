@@ -432,11 +432,12 @@ Partial Module Database
 
                         'Input
                         Frm_Main.OpdrachtenUitvoeren()
-                        ' Fields are read at a stride of 3 from column 1. A month without a row
-                        ' leaves its dblMonthlyData entries as they were, since nothing is reset
-                        ' here.
+                        ' Each inverter holds 4 columns after the smart-meter block, and the first
+                        ' two are summed. A month without a row leaves its dblMonthlyData entries
+                        ' as they were, since nothing is reset here.
                         dblMonthlyData(IntO, IntP) = _
-                            Val(rdrMaanden.Item(1 + (IntP * 3)))
+                            Val(rdrMaanden.Item(If(NumberOfSmartMeters > 0, 11, 1) + (IntP * 4))) + _
+                            Val(rdrMaanden.Item(If(NumberOfSmartMeters > 0, 11, 1) + 1 + (IntP * 4)))
 
                     Next IntP
 
