@@ -6,16 +6,19 @@ Partial Module Database
         BlDatabasePending = True
         OpenDatabase()
         Dim selectCommand As New OleDbCommand("SELECT * FROM Webqueue WHERE Queue LIKE 'Domoticz%'", conDatabase)
-        Dim Reader As OleDbDataReader = selectCommand.ExecuteReader()
+        Dim Reader As OleDbDataReader = Nothing
         Try
+            Reader = selectCommand.ExecuteReader()
             While Reader.Read()
                 NoOfItems += 1
             End While
         Catch ex As Exception
             SaveDebugText("Error in GetMinutesFromDatabase: " & ex.Message)
         End Try
-        Reader.Close()
-        Reader.Dispose()
+        If Reader IsNot Nothing Then
+            Reader.Close()
+            Reader.Dispose()
+        End If
         selectCommand.Dispose()
         BlDatabasePending = False
         Return NoOfItems
@@ -31,6 +34,7 @@ Partial Module Database
                     selectCommand.ExecuteNonQuery()
                     DeleteWebQueue = True
                 Catch ex As Exception
+                    SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message)
                 End Try
                 selectCommand.Dispose()
             End If
@@ -42,12 +46,14 @@ Partial Module Database
     Public Function GetDataFromDatabase(ByVal Table As String, ByVal Column As String, ByVal Row As String, ByVal Query As String, Optional ByVal ReturnZero As Boolean = False) As String
         Dim returnvalue As String = Nothing
         Dim SqlSTr As String = "SELECT " & Column & " FROM " & Table & " WHERE " & Row & "=?"
+        Dim selectCommand As OleDbCommand = Nothing
+        Dim Reader As OleDbDataReader = Nothing
         Try
             BlDatabasePending = True
             OpenDatabase()
-            Dim selectCommand As New OleDbCommand(SqlSTr, conDatabase)
+            selectCommand = New OleDbCommand(SqlSTr, conDatabase)
             selectCommand.Parameters.AddWithValue("@Query", If(Query, ""))
-            Dim Reader As OleDbDataReader = selectCommand.ExecuteReader()
+            Reader = selectCommand.ExecuteReader()
             Try
                 Dim NewTime As DateTime = Now.AddMilliseconds(2000)
                 While Reader.Read()
@@ -59,12 +65,15 @@ Partial Module Database
                 SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message & vbCr & SqlSTr)
             End Try
             Application.DoEvents()
-            Reader.Close()
-            Reader.Dispose()
-            selectCommand.Dispose()
-            BlDatabasePending = False
         Catch ex As Exception
             SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message & vbCr & SqlSTr)
+        Finally
+            If Reader IsNot Nothing Then
+                Reader.Close()
+                Reader.Dispose()
+            End If
+            If selectCommand IsNot Nothing Then selectCommand.Dispose()
+            BlDatabasePending = False
         End Try
 
         If String.IsNullOrEmpty(returnvalue) And ReturnZero Then returnvalue = "0"
@@ -223,7 +232,7 @@ Partial Module Database
                     End Using
                     If Varname <> "" Then
                         Varname = "(" & Mid(Varname, 1, Len(Varname) - 1) & ")"
-                        VarValue = Mid(VarValue, 1, Len(VarValue) - 2)
+                        VarValue = Mid(VarValue, 1, Len(VarValue) - 1)
                         WriteToDatabase("LCD", VarValue, Varname)
                     End If
                 End If
@@ -266,7 +275,7 @@ Partial Module Database
                     End Using
                     If Len(Varname) > 0 Then
                         Varname = "(" & Mid(Varname, 1, Len(Varname) - 1) & ")"
-                        VarValue = Mid(VarValue, 1, Len(VarValue) - 2)
+                        VarValue = Mid(VarValue, 1, Len(VarValue) - 1)
                         WriteToDatabase("Solarboiler", VarValue, Varname)
                     End If
                 End If
