@@ -39,7 +39,7 @@ Partial Module Database
                                         sValueString = sValueString & Mid(sResultaat, lpos + 2, Len(sResultaat) - (lpos + 1)) & ","
                                     Else
                                         sFieldsString = "(" & Mid(sFieldsString, 1, Len(sFieldsString) - 1) & ")"
-                                        sValueString = Mid(sValueString, 1, Len(sValueString) - 2)
+                                        sValueString = Mid(sValueString, 1, Len(sValueString) - 1)
 
                                         WriteToDatabase("SmartMeter", sValueString, sFieldsString)
                                         sValueString = ""
@@ -79,6 +79,7 @@ Partial Module Database
 		sPath = BackUpDirectory & "Days.csv"
 		If My.Computer.FileSystem.FileExists(sPath) Then
 			VariablesFoundInBaseVarsJS = ImportCSV("Days", sPath)
+			FillDaysTable = VariablesFoundInBaseVarsJS
 		Else
 
 
@@ -166,7 +167,7 @@ Partial Module Database
 
 													If sResultaat <> "" Then
 														If iInverter <> FORPvSys Then
-															sWertString = sWertString & (Val(Mid(sResultaat, 1, lPos - 1))).ToString("F2").Replace(",", ".") & "','"
+															sWertString = sWertString & (Val(sResultaat)).ToString("F2").Replace(",", ".") & "','"
 														Else
 															sWertString = sWertString & (Val(Mid(sResultaat, 1, Len(sResultaat) - 1))).ToString("F2").Replace(",", ".")
 														End If
@@ -248,6 +249,7 @@ Partial Module Database
 						End Using
 					End If
 				End If
+				FillDaysTable = True
 			Catch ex As Exception
 				SaveDebugText("Error in " & MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
 			End Try
