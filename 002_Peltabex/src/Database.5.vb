@@ -38,7 +38,7 @@ Partial Module Database
                         Dim NumberOfItems As Integer = 9
                         Dim Timer As Double
                         Dim LineFeed As Integer
-                        Dim ArrResults(9) As String
+                        Dim ArrResults(11) As String
                         Dim ArrOriginalValues(9) As String
                         Dim LineInput As String
                         Dim LineOutput As String
@@ -64,6 +64,7 @@ Partial Module Database
                             File = SolarLogDirectory & Txt
                             InFile = SolarLogDirectory & "Temp.dat"
                             Dim MaxPvPOfTheDay(FORPvSys) As String
+                            t = False
                             'Open file min??????.js
                             Using srMinutes As New StreamReader(File)
                                 Using srTemp As New StreamWriter(InFile)
@@ -90,7 +91,7 @@ Partial Module Database
                                             End If
                                             'Check LineInput string for correct ending (;) Otherwise no match-field in database!
                                             TxtOriginal = Mid(TxtOriginal, 1, Len(TxtOriginal) - 1) & "|"
-                                            If Mid(LineInput, 1, Len(LineInput) - 1) <> ";" Then LineInput = LineInput & ";"
+                                            If Right(LineInput, 1) <> ";" Then LineInput = LineInput & ";"
                                             'REMARK: ALL ENTRIES IN SolarLogs are BACKWARD IN TIME! Most recent entry is the first one, oldest record is the last.
                                             For r = 0 To FORPvSys
                                                 Frm_Main.OpdrachtenUitvoeren()
@@ -325,8 +326,9 @@ Partial Module Database
         BlDatabasePending = True
         OpenDatabase()
         Try
-            Dim oleComm8 As New OleDbCommand(Txtwrite, conDatabase)
-            oleComm8.ExecuteNonQuery()
+            Using oleComm8 As New OleDbCommand(Txtwrite, conDatabase)
+                oleComm8.ExecuteNonQuery()
+            End Using
         Catch ex As Exception
             DeleteRecord = True
             SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message & vbCr & Txtwrite, False)
