@@ -207,13 +207,12 @@ Partial Module Database
         ' Matches every key that starts with today's date.
         datCommand.Parameters.AddWithValue("@Dat", StrToday & "%")
 
-        Dim datReader As OleDbDataReader
-
-        datReader = datCommand.ExecuteReader()
+        Dim datReader As OleDbDataReader = Nothing
 
         Dim StartPosition As Integer
 
         Try
+            datReader = datCommand.ExecuteReader()
             ' Over de resultaten itereren en de data in een lijst plaatsen
             If DoesColumnExist("Days", "DailyConsumed_T1") Then StartPosition = 7
 
@@ -229,7 +228,7 @@ Partial Module Database
                 lngAantalKolommen = (NumberOfVariablesInMinutesTable * (FORPvSys + 1)) + StartPosition ' Eerste kol is datum+tijd, tweede Balancestatus.
 
                 ' Each inverter has a block of NumberOfVariablesInMinutesTable columns. Counter+1
-                ' holds the value SaveMinutesData wrote from dblAverage index 1, and Counter+5 the
+                ' holds the value SaveMinutesData wrote from dblAverage index 1, and Counter+4 the
                 ' one from index 4.
                 For Counter = 1 + StartPosition To lngAantalKolommen Step NumberOfVariablesInMinutesTable
 
@@ -238,7 +237,7 @@ Partial Module Database
                     If RecordTijdstip >= 0 And RecordTijdstip <= shMinYieldCounter Then
                         StrMinutenOpbrengst(RecordTijdstip, CounterVar) = Convert.ToString(datReader(Counter + 1)) ' Opbrengst
 
-                        If Val(datReader(Counter + 5)) > 0.0 Then ' BalanceStatus
+                        If Val(datReader(Counter + 4)) > 0.0 Then ' BalanceStatus
                             StrMinutenOpbrengst(RecordTijdstip, CounterVar + 1) = "1"
                         Else
                             StrMinutenOpbrengst(RecordTijdstip, CounterVar + 1) = "0"
@@ -254,8 +253,10 @@ Partial Module Database
             SaveDebugText("Error in GetMinutesFromDatabase: " & ex.Message, False)
         End Try
 
-        datReader.Close()
-        datReader.Dispose()
+        If datReader IsNot Nothing Then
+            datReader.Close()
+            datReader.Dispose()
+        End If
 
         datCommand.Dispose()
 
@@ -537,6 +538,7 @@ Partial Module Database
             BlDatabasePending = True
             MyCatalog = New ADOX.Catalog()
             MyCatalog.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DatabaseFullPath)
+            MyCatalog.ActiveConnection.Close()
 
             NumberOfSmartMeterVariablesInMinutesTable = 5
             NumberOfSmartMeterVariablesInDaysTable = 10
@@ -581,7 +583,7 @@ Partial Module Database
                 SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message & vbCr & "Rename " & oldName & " TO " & newName, False)
             End Try
             cat.ActiveConnection = Nothing
-            con.Close()
+            If con.State <> ADODB.ObjectStateEnum.adStateClosed Then con.Close()
             con = Nothing
 
         End If

@@ -19,7 +19,19 @@ Namespace Global.ADODB
         Public Sub Close()
             If Sqlite IsNot Nothing Then Sqlite.Close()
         End Sub
+
+        Public ReadOnly Property State As ObjectStateEnum
+            Get
+                If Sqlite IsNot Nothing AndAlso Sqlite.State = ConnectionState.Open Then Return ObjectStateEnum.adStateOpen
+                Return ObjectStateEnum.adStateClosed
+            End Get
+        End Property
     End Class
+
+    Public Enum ObjectStateEnum
+        adStateClosed = 0
+        adStateOpen = 1
+    End Enum
 
 End Namespace
 
@@ -30,11 +42,14 @@ Namespace Global.ADOX
         ''' <summary>The ADODB.Connection the renames go through.</summary>
         Public Property ActiveConnection As Object
 
-        ''' <summary>Creates the database file named in the Jet connection string, with no tables.</summary>
+        ''' <summary>Creates the database file named in the Jet connection string, with no tables,
+        ''' and leaves it open as the ActiveConnection.</summary>
         Public Sub Create(ConnectString As String)
             Using NewFile As SqliteConnection = JetToSqlite.Connection(ConnectString, False)
                 NewFile.Open()
             End Using
+            ActiveConnection = New Global.ADODB.Connection()
+            ActiveConnection.Open(ConnectString)
         End Sub
 
         Public ReadOnly Property Tables(Name As String) As Table
