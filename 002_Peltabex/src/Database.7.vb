@@ -41,8 +41,10 @@ Partial Module Database
             End Try
             ' This runs after both success and failure. It releases the file before other code
             ' opens it again.
-            oCon.Close()
-            cat.ActiveConnection = Nothing
+            If oCon.State = ADODB.ObjectStateEnum.adStateOpen Then
+                oCon.Close()
+                cat.ActiveConnection = Nothing
+            End If
             oCon = Nothing
 
         End If
@@ -108,6 +110,7 @@ Partial Module Database
 
 
             Catch ex As Exception
+                SaveDebugText("Error in " & Reflection.MethodBase.GetCurrentMethod.Name & ": " & ex.Message)
                 ' If the original is still there, the partial copy is deleted so the original
                 ' stays the only database file.
                 If My.Computer.FileSystem.FileExists(DataDirectory & "peltabex.mdb") Then Kill(strNewDBName)
