@@ -207,6 +207,7 @@ Partial Module Database
             Call SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
             'could not open Database
         End Try
+        BlDatabasePending = False
     End Function
 
     ''' <summary>
@@ -296,7 +297,7 @@ Partial Module Database
                 ' Without ORDER BY the row order is up to the provider, so "last" means the last
                 ' row the reader delivers. With no match the result stays "".
                 While dbRead.Read
-                    FillLstValuesWithDataFromDatabase = dbRead(0)
+                    FillLstValuesWithDataFromDatabase = Convert.ToString(dbRead(0))
                 End While
             Catch ex As Exception
                 Call SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message & vbCr & SQL, False)
