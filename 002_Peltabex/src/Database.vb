@@ -43,6 +43,7 @@ Partial Module Database
             ReadSolarBoilerTable()
             CreateSolarLogTable()
             FillSolarLogTable()
+            ReadSolarLogTable()
             CreateDaysTable()
             FillDaysTable()
             CreateYearsTable()
@@ -402,6 +403,7 @@ Partial Module Database
         Dim cmdSmartMeter As OleDbCommand
         Dim drSmartMeter As OleDbDataReader
         Dim strSQL As String
+        Dim blReadFailed As Boolean
 
         ' When record ID 0 is missing nothing is read and NumberOfSmartMeters keeps its previous
         ' value.
@@ -439,6 +441,7 @@ Partial Module Database
                 End If
 
             Catch ex As Exception
+                blReadFailed = True
                 If Err.Number <> 9 Then ReadSmartMeterTable = True
                 SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
             End Try
@@ -465,7 +468,7 @@ Partial Module Database
 
         Frm_Splash.TxtBericht.Text = ""
 
-        If BlNewDatabase = False Then 'Om cDayTotalActivePEnergyEigenverbruik aan te kunnen passen. Zonder deze omweg blijft de oude waarde bestaan
+        If BlNewDatabase = False And Not blReadFailed Then 'Om cDayTotalActivePEnergyEigenverbruik aan te kunnen passen. Zonder deze omweg blijft de oude waarde bestaan
             ' With no meter on an existing database, every meter column is dropped from Days,
             ' Minutes, Months and Years, and its stored data goes with it. Each drop is guarded by
             ' DoesColumnExist, so later startups find nothing to do here.
