@@ -42,7 +42,7 @@ Public Class Frm_AddChintInverter
                 StrInverter(NumberOfPVSystems, 6) = TxtIPAddress.Text
                 StrInverter(NumberOfPVSystems, 7) = TxtPort.Text
             End If
-            StrInverter(NumberOfPVSystems, 4) = CmbComport.Text
+            If RdbComPort.Checked = True Then StrInverter(NumberOfPVSystems, 4) = CmbComport.Text
             StrInverter(NumberOfPVSystems, 2) = cnstGroupChint
             InitComports(True)
             CommunicationChint("searchchint", 0)
