@@ -100,7 +100,7 @@ Public Class Frm_AddDSSBoiler
             End If
 
             'For the Soladin Alfa booster we use the same settings we can find in the PV section
-            StrSolarboiler(3) = Me.CmbComport.Text
+            If Me.RdbComPort.Checked Then StrSolarboiler(3) = Me.CmbComport.Text
             StrSolarboiler(7) = "9600"       'Baud rate
             StrSolarboiler(8) = "8"           'Data bits
             StrSolarboiler(9) = "2"          'stop bits
