@@ -193,9 +193,9 @@ Public Class Frm_AddGroWattInverter
 
         BlCancelSearchGroWatt = False
 
-        ' Example: with NumberOfPVSystems = 5 and 3 new inverters, 5 - 2 = 3 > 0 and rows 5 to 8
+        ' Example: with NumberOfPVSystems = 5 and 3 new inverters, rows 5 to 8
         ' are cleared.
-        If NumberOfPVSystems - (NumberOfNewGroWattInverters - 1) > 0 Then
+        If NumberOfPVSystems >= 0 Then
             'delete unused data
             For PvSystem = NumberOfPVSystems To NumberOfPVSystems + NumberOfNewGroWattInverters
 
@@ -284,6 +284,7 @@ Public Class Frm_AddGroWattInverter
 
 			If RdbComPort.Checked = True Then
 
+				ComPort = CInt(CmbComport.Text)
 				StrInverter(NumberOfPVSystems, 4) = CStr(ComPort)
 				StrInverter(NumberOfPVSystems, 5) = "1"
 				StrInverter(NumberOfPVSystems, 6) = "000.000.000.000"
