@@ -170,9 +170,9 @@ Public Class Frm_AddMastervoltInverter
     Private Sub BtnCloseForm_Click(sender As Object, e As EventArgs) Handles BtnCloseForm.Click
         'New inverters should be hidden when the program goes back to the main form (inverters that have not been added to the csv file)
         If NumberOfNewMastervoltInverters > 0 Then
-            ' Example: with 5 PV systems and 2 new inverters, Teller is 4 and rows 5 to 7 are
+            ' Example: with 5 PV systems and 2 new inverters, Teller is 7 and rows 5 to 7 are
             ' cleared.
-            Dim Teller = NumberOfPVSystems - (NumberOfNewMastervoltInverters - 1)
+            Dim Teller = NumberOfPVSystems + NumberOfNewMastervoltInverters
             If Teller > 0 Then
                 Dim Tellerk = NumberOfPVSystems + NumberOfNewMastervoltInverters
                 For teller1 = NumberOfPVSystems To Tellerk
@@ -249,6 +249,7 @@ Public Class Frm_AddMastervoltInverter
             If RdbComPort.Checked Then
                 ' For a COM port search, column 5 is "1" and the IP address and port columns get
                 ' placeholder values. For a network search, columns 4 and 5 are "0".
+                ComPort = CInt(CmbComport.Text)
                 StrInverter(NumberOfPVSystems, 4) = CStr(ComPort)
                 StrInverter(NumberOfPVSystems, 5) = "1"
                 StrInverter(NumberOfPVSystems, 6) = "000.000.000.000"
