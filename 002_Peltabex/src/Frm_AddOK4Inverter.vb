@@ -297,6 +297,7 @@ Public Class Frm_AddOK4Inverter
 
             If RdbComPort.Checked Then
                 'Connection via comport
+                ComPort = CInt(CmbComport.Text)
                 StrInverter(NumberOfPVSystems, 4) = CStr(ComPort)
                 'connection: serial port
                 StrInverter(NumberOfPVSystems, 5) = "1"
