@@ -63,6 +63,8 @@ Public Class Frm_AddSmartMeter
                 Call CloseComport(CmbComport.Text)
                 Call ClearScreen()
                 Call RefreshScreen()
+                TmrTimeOut.Enabled = False
+                TmrReadSmartMeter.Enabled = False
                 BtnSearchSmartMeter.Text = Translate("btnSearchSmartMeter")
             End If
         End If
@@ -76,6 +78,7 @@ Public Class Frm_AddSmartMeter
             Exit Sub
         End If
         TmrReadSmartMeter.Enabled = False 'Timer has to be stopped
+        CloseComport(CmbComport.Text)  'Comport has to be closed
         Frm_Main.WindowState = FormWindowState.Normal
         Frm_Main.ShowMain()
     End Sub
@@ -333,6 +336,7 @@ Public Class Frm_AddSmartMeter
                     LblWaitForSignal.Text = Translate("LblWaitForSignal")
                 End If
                 TmrTimeOut.Enabled = False
+                TmrReadSmartMeter.Enabled = False
                 TimeoutCounter = 0
             End If
 
