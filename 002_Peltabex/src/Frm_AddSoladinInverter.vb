@@ -47,7 +47,7 @@ Public Class Frm_AddSoladinInverter
                 StrInverter(NumberOfPVSystems, 7) = TxtPort.Text
             End If
             StrInverter(NumberOfPVSystems, 8) = "5000"
-            StrInverter(NumberOfPVSystems, 4) = CmbComport.Text
+            If RdbComPort.Checked Then StrInverter(NumberOfPVSystems, 4) = CmbComport.Text
             StrInverter(NumberOfPVSystems, 2) = cnstGroupSoladin
             InitComports(True)
             CommunicationSoladin("SearchSoladin", 0, 0)
