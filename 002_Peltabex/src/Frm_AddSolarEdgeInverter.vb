@@ -155,7 +155,7 @@ Public Class Frm_AddSolarEdgeInverter
 
     Private Sub BtnCloseForm_Click(sender As Object, e As EventArgs) Handles BtnCloseForm.Click
         If (NumberOfNewSolarEdgeInverters > 0) Then
-            If ((NumberOfPVSystems - (NumberOfNewSolarEdgeInverters - 1)) > 0) Then
+            If NumberOfPVSystems >= 0 Then
                 ' This clears rows NumberOfPVSystems through NumberOfPVSystems + count inclusive.
                 ' For example, 5 with 2 new clears rows 5, 6 and 7.
                 For I As Integer = NumberOfPVSystems To NumberOfPVSystems + NumberOfNewSolarEdgeInverters
@@ -234,6 +234,7 @@ Public Class Frm_AddSolarEdgeInverter
 
             'Change to communication with GroupSolarEdge
             If (RdbComPort.Checked) Then
+                ComPort = CInt(CmbComport.Text)
                 StrInverter(NumberOfPVSystems, 4) = ComPort
                 StrInverter(NumberOfPVSystems, 5) = "1"
                 StrInverter(NumberOfPVSystems, 6) = "000.000.000.000"
