@@ -97,7 +97,7 @@ Partial Class Frm_Charts
             ' *** READ DAILY DATA IN ARRAY ***
 #End Region
 
-            If CmbInverterDay.Text <> Translate("AllOk4") And CmbInverterDay.Text <> TrlTotal And CmbInverterDay.Text <> Translate("AllSoladin600") And CmbInverterDay.Text <> Translate("AllChint") And CmbInverterDay.Text <> Translate("AllWindmaster500") And CmbInverterDay.Text <> Translate("AllMastervolt") And CmbInverterDay.Text <> Translate("AllGrowatt") And CmbInverterDay.Text <> Translate("AllSolarEdge") Then
+            If CmbInverterDay.Text <> Translate("AllOk4") And CmbInverterDay.Text <> TrlTotal And CmbInverterDay.Text <> Translate("AllSoladin600") And CmbInverterDay.Text <> Translate("AllChint") And CmbInverterDay.Text <> Translate("AllTress") And CmbInverterDay.Text <> Translate("AllWindmaster500") And CmbInverterDay.Text <> Translate("AllMastervolt") And CmbInverterDay.Text <> Translate("AllGrowatt") And CmbInverterDay.Text <> Translate("AllSolarEdge") Then
                 ChkPanelVoltage.Enabled = True
                 ChkTemperature.Enabled = True
 
@@ -394,12 +394,14 @@ Partial Class Frm_Charts
                 ' FileClose above is never reached. Setting LoadedDate stops the broken file from
                 ' being parsed again on every redraw. The flags are restored here because Exit Sub
                 ' skips the restore at the end.
+                Reset()
                 If Err.Number = 5 Then
-                    Reset()
                     LoadedDate = CalendarDate
                     MsgBox(Translate("WarningCorruptJSFile"), MsgBoxStyle.Critical, "Peltabex")
                     BlDoEventsEnabled = BackupBlDoEventsEnabled
                     DrawDailyGraphActive = False
+                    LblCalculating.Visible = False
+                    tbcCharts.Enabled = True
 
                     Exit Sub
                 End If
@@ -588,9 +590,9 @@ Partial Class Frm_Charts
                             End If
                         Next
                         CrdPower.Add(intCount, StringToDouble(sngTemp))
-                        CrdYield.Add(intCount, StringToDouble(sngYieldMax)) 'TEMP
                         If sngTemp > sngMaxDailyYield Then sngMaxDailyYield = sngTemp
                         If sngYield > sngYieldMax Then sngYieldMax = sngYield
+                        CrdYield.Add(intCount, StringToDouble(sngYieldMax)) 'TEMP
                         If dblBufferA > MaxPanelVoltage Then MaxPanelVoltage = dblBufferA
                         If dblBufferB > MaxTemperature Then MaxTemperature = dblBufferB
                         sngDailyYield = sngDailyYield + sngTemp
@@ -933,7 +935,9 @@ Partial Class Frm_Charts
             ' The pane is added only after all curves and axes are set. AxisChange recomputes the
             ' scales from the curves, so it must follow the additions.
             pnMasterPane.Add(pnGraph)
-            pnMasterPane.SetLayout(CreateGraphics, PaneLayout.SquareColPreferred)
+            Using g As Graphics = CreateGraphics()
+                pnMasterPane.SetLayout(g, PaneLayout.SquareColPreferred)
+            End Using
             grfCharts.AxisChange()
 #End Region
             ' *** FINISH ***
@@ -948,6 +952,8 @@ Partial Class Frm_Charts
 
             SaveDebugText("Error in " & MethodBase.GetCurrentMethod().Name & ": " & Errors.Message, False)
             ' *** FINISH ***
+            LblCalculating.Visible = False
+            tbcCharts.Enabled = True
 
         End Try
 
