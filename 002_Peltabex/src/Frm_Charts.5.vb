@@ -421,7 +421,9 @@ Partial Friend Class Frm_Charts
             grfCharts.Invalidate()
 
             myPaneMonth.Add(myPane)
-            myPaneMonth.SetLayout(Me.CreateGraphics(), PaneLayout.SquareColPreferred)
+            Using g As System.Drawing.Graphics = Me.CreateGraphics()
+                myPaneMonth.SetLayout(g, PaneLayout.SquareColPreferred)
+            End Using
             Me.grfCharts.AxisChange()
 
             TxtMostProducedAt.Text = "" : TxtLeastProducedAt.Text = ""
@@ -533,6 +535,7 @@ Partial Friend Class Frm_Charts
                         ' Group selection here uses Contains, a substring match on column 2, while
                         ' the chart uses equality on the same column.
                         If StrInverter(Invnumber, 2).Contains(mydate) _
+                          Or (InverterID = 995 And (StrInverter(Invnumber, 2) = cnstGroupMastervoltXS Or StrInverter(Invnumber, 2) = cnstGroupMastervoltQS)) _
                           Or mydate = "All" Then
                             DblTotalYearlyYield += StringToDouble(StrYearlyData(DayMonth, FirstVariableInverterInDaysTable + (Invnumber * NumberOfInverterVariablesInYearTable)))
                             DblTotalYearlyYield += StringToDouble(StrYearlyData(DayMonth, FirstVariableInverterInDaysTable + 1 + (Invnumber * NumberOfInverterVariablesInYearTable)))
@@ -560,6 +563,7 @@ Partial Friend Class Frm_Charts
                             DblValue = 0
                             For Invnumber As Integer = 0 To FORPvSys
                                 If StrInverter(Invnumber, 2).Contains(mydate) _
+                                  Or (InverterID = 995 And (StrInverter(Invnumber, 2) = cnstGroupMastervoltXS Or StrInverter(Invnumber, 2) = cnstGroupMastervoltQS)) _
                                   Or mydate = "All" Then
                                     DblValue += StringToDouble(StrYearlyData(DayMonth, FirstVariableInverterInDaysTable + (Invnumber * NumberOfInverterVariablesInYearTable)))
                                     DblValue += StringToDouble(StrYearlyData(DayMonth, FirstVariableInverterInDaysTable + 1 + (Invnumber * NumberOfInverterVariablesInYearTable)))
@@ -575,6 +579,7 @@ Partial Friend Class Frm_Charts
                 DblTotalsOpbrengst = DblTotalYearlyYield
                 For Invnumber As Integer = 0 To FORPvSys
                     If StrInverter(Invnumber, 2).Contains(mydate) _
+                      Or (InverterID = 995 And (StrInverter(Invnumber, 2) = cnstGroupMastervoltXS Or StrInverter(Invnumber, 2) = cnstGroupMastervoltQS)) _
                       Or mydate = "All" Then
                         DblTotalInstalledPower += StringToDouble(StrInverter(Invnumber, 14))
                     End If
@@ -602,6 +607,8 @@ Partial Friend Class Frm_Charts
 
         Catch ex As Exception
             SaveDebugText("Error in" & System.Reflection.MethodInfo.GetCurrentMethod.Name & ": " & ex.Message, False)
+            LblCalculating.Visible = False
+            Me.tbcCharts.Enabled = True
         End Try
         ' Both restores sit after the Try, so they also run after a caught exception.
         BlDoEventsEnabled = BlLocalDoEventsEnabled
