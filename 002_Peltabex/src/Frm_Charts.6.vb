@@ -386,7 +386,7 @@ Partial Friend Class Frm_Charts
                     For Pv = 0 To FORPvSys
                         ' Group membership here is a substring test on the inverter's group field,
                         ' while the total view's Select Case needs an exact match.
-                        If StrInverter(Pv, 2).Contains(StrGroupToShowValuesOf) Then
+                        If IsInShownGroup(StrInverter(Pv, 2), StrGroupToShowValuesOf) Then
                             DummyDouble = DummyDouble + dblMonthlyData(intMonth, Pv)
                         End If
                     Next
@@ -402,7 +402,7 @@ Partial Friend Class Frm_Charts
 
                 'if last year is the current year then write the redemption to the screen
                 For Pv = 0 To FORPvSys
-                    If StrJaaringelezen = Year(Now) And StrInverter(Pv, 2).Contains(StrGroupToShowValuesOf) Then
+                    If StrJaaringelezen = Year(Now) And IsInShownGroup(StrInverter(Pv, 2), StrGroupToShowValuesOf) Then
                         DagProductieOpgeslagen = DagProductieOpgeslagen + StringToDouble(StrInverter(Pv, 10))
                         GetMoneyAlreadyPayedBack = GetMoneyAlreadyPayedBack + StringToDouble(StrInverter(Pv, 68))
                     End If
@@ -503,7 +503,9 @@ Partial Friend Class Frm_Charts
             m_myPane.Add(myPane)
 
             ' Layout the GraphPanes using a default Pane Layout
-            m_myPane.SetLayout(Me.CreateGraphics, PaneLayout.SquareColPreferred)
+            Using grfLayout As System.Drawing.Graphics = Me.CreateGraphics()
+                m_myPane.SetLayout(grfLayout, PaneLayout.SquareColPreferred)
+            End Using
 
             ' Tell ZedGraph to calculate the axis ranges
             grfCharts.AxisChange()
@@ -683,7 +685,7 @@ Partial Friend Class Frm_Charts
 
                     For Pv = 0 To FORPvSys
                         ' For "All", every inverter from 0 to FORPvSys counts, whatever its group.
-                        If StrInverter(Pv, 2).Contains(StrGroupToShowValuesOf) Or StrGroupToShowValuesOf = "All" Then
+                        If IsInShownGroup(StrInverter(Pv, 2), StrGroupToShowValuesOf) Or StrGroupToShowValuesOf = "All" Then
 
                             ' Grab the data for the label
 
@@ -721,7 +723,7 @@ Partial Friend Class Frm_Charts
                             ' The day's sum over the selected inverters is rebuilt here for the
                             ' best/worst search.
                             For Pv = 0 To FORPvSys
-                                If StrInverter(Pv, 2).Contains(StrGroupToShowValuesOf) Or StrGroupToShowValuesOf = "All" Then
+                                If IsInShownGroup(StrInverter(Pv, 2), StrGroupToShowValuesOf) Or StrGroupToShowValuesOf = "All" Then
                                     DummyDouble = DummyDouble + StringToDouble(StrYearlyData(intMonth, FirstVariableInverterInDaysTable + Pv * NumberOfInverterVariablesInYearTable))
                                     DummyDouble = DummyDouble + StringToDouble(StrYearlyData(intMonth, FirstVariableInverterInDaysTable + 1 + Pv * NumberOfInverterVariablesInYearTable))
                                 End If
@@ -740,7 +742,7 @@ Partial Friend Class Frm_Charts
                     End If
                 Next
                 For Pv = 0 To FORPvSys
-                    If StrInverter(Pv, 2).Contains(StrGroupToShowValuesOf) Or StrGroupToShowValuesOf = "All" Then
+                    If IsInShownGroup(StrInverter(Pv, 2), StrGroupToShowValuesOf) Or StrGroupToShowValuesOf = "All" Then
                         'Find the total kWp
                         TotalkWp = TotalkWp + StringToDouble(StrInverter(Pv, 14))
                     End If
@@ -757,7 +759,7 @@ Partial Friend Class Frm_Charts
             ' Pv becomes the divisor for the daily average. For the current year, DayOfYear is
             ' compared with zero-based day indices, so adding one gives the number of days so far.
             If CmbYear.Text <> Trim(CStr(Year(Now))) Then
-                Pv = IsLeapYear(CmbYear.Text)
+                Pv = IsLeapYear(CmbYear.Text) + 1
             Else
                 Pv = DayOfYear + 1
             End If
@@ -809,11 +811,25 @@ Partial Friend Class Frm_Charts
             ' After a logged error, execution continues below the Try, so the running flag and the
             ' DoEvents setting are restored either way.
             SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
+            LblCalculating.Visible = False
+            tbcCharts.Enabled = True
+            BlDatabasePending = False
         End Try
 
         BlDoEventsEnabled = BlOldValueDoEventLoop
         DrawYearlyGraphActive = False
     End Sub
+
+    ''' <summary>
+    ''' Tells whether an inverter group field belongs to the shown group. The Mastervolt group
+    ''' covers both the XS and the QS group names.
+    ''' </summary>
+    Private Function IsInShownGroup(ByVal StrGroupField As String, ByVal StrGroup As String) As Boolean
+        If StrGroup = cnstGroupMastervoltXS + cnstGroupMastervoltQS Then
+            Return StrGroupField.Contains(cnstGroupMastervoltXS) Or StrGroupField.Contains(cnstGroupMastervoltQS)
+        End If
+        Return StrGroupField.Contains(StrGroup)
+    End Function
 
 
 End Class
