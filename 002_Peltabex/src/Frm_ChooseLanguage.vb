@@ -9,8 +9,8 @@ Public Class Frm_ChooseLanguage
     ''' </summary>
     Private Sub FrmChooseLanguage_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        ' Only a language button sets this flag, so closing any other way takes the End branch and
-        ' stops the whole application.
+        ' Only a language button sets this flag, so closing any other way while no database exists
+        ' takes the End branch and stops the whole application.
         If LanguageSelected Then
 
             'copy debug file
@@ -55,7 +55,7 @@ Public Class Frm_ChooseLanguage
 
             End If
 
-        Else
+        ElseIf Not My.Computer.FileSystem.FileExists(DataDirectory & "peltabex.mdb") Then
 
             End
 
