@@ -206,6 +206,9 @@ Public Class Frm_EditDatabase
                     higestValue = Val(LstValues.Items.Item(I))
                 End If
             Next
+            If higestValue <= 0 Then
+                Exit Sub
+            End If
             DivValue = (Val(TxtValue.Text)) / (Val(higestValue))
 
             For I = 0 To LstValues.Items.Count - 1
@@ -250,11 +253,12 @@ Public Class Frm_EditDatabase
                 ' Only rows flagged "True" are written; the rest keep their database value.
                 If DataArray(CurrentIndex, 2) Then
                     UpdateData(SelectedTable, SelectedColums & "='" & Replace(DataArray(CurrentIndex, 1), "'", "''") & "'", "Dat = '" & DataArray(CurrentIndex, 0) & "'")
+                    DataArray(CurrentIndex, 2) = "False"
                 End If
                 LstValues.SetItemChecked(CurrentIndex, False)
             Next
         End If
-        ReDim DataArray(1000, 2)
+        ReDim Preserve DataArray(1000, 2)
         DataArrayCounter = 0
         ' Totals and exports are rebuilt on close only after at least one save.
         RecalculateTotals = True
