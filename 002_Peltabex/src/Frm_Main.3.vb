@@ -28,7 +28,7 @@ Partial Class Frm_Main
         ' needs it.
         OldTabnumber = CurrentTabNumber  ' backup old tabnumber
         CurrentTabNumber = TabMain.SelectedIndex  ' set the focus to the current tab with the raw data 
-        CurrentTabName = TabMain.SelectedTab.Name
+        If CurrentTabNumber >= 0 Then CurrentTabName = TabMain.SelectedTab.Name
         ' SelectedIndex is -1 when no tab is selected; clamping to 0 keeps the StrInverter lookups
         ' in range.
         If CurrentTabNumber < 0 Then CurrentTabNumber = 0 : CurrentTabName = ""
@@ -76,7 +76,7 @@ Partial Class Frm_Main
 
         ' The boiler, overview and smart meter tabs are always re-evaluated, even when the stored
         ' group has not changed.
-        If CurrentInverterType <> StrInverter(CurrentTabNumber, 2) Or TabMain.SelectedTab.Text = cnstSolarBoiler Or TabMain.SelectedTab.Text = TrlOverview Or TabMain.SelectedTab.Text = cnstSmartMeter Then ' Soladin 600 
+        If CurrentInverterType <> StrInverter(CurrentTabNumber, 2) Or TabMain.TabPages(CurrentTabNumber).Text = cnstSolarBoiler Or TabMain.TabPages(CurrentTabNumber).Text = TrlOverview Or TabMain.TabPages(CurrentTabNumber).Text = cnstSmartMeter Then ' Soladin 600 
             If StrInverter(CurrentTabNumber, 2) = cnstGroupSoladin Then
                 ' A ScreenOn call is made only when coming from another group. The other panels
                 ' are hidden only if the inverter panel is not already showing.
@@ -143,7 +143,7 @@ Partial Class Frm_Main
                     stbLedDataOut.Visible = True
                     pnlInverters.Visible = True : pnlInverters.BringToFront()
                 End If
-            ElseIf TabMain.SelectedTab.Text = cnstSolarBoiler Then
+            ElseIf TabMain.TabPages(CurrentTabNumber).Text = cnstSolarBoiler Then
                 pnlInverters.Visible = False : pnlTotal.Visible = False : pnlSmartMeter.Visible = False
                 stbLedDataOut.Visible = True
                 pnlSolarboiler.Visible = True
@@ -151,7 +151,7 @@ Partial Class Frm_Main
                 ' Only "4" in StrSolarboiler(21) counts as connected; any other value shows not
                 ' connected.
                 If StrSolarboiler(21) = "4" Then SetStatusBar0(99, TrlConnected) Else SetStatusBar0(99, TrlNotConnected)
-            ElseIf TabMain.SelectedTab.Text = cnstSmartMeter Then
+            ElseIf TabMain.TabPages(CurrentTabNumber).Text = cnstSmartMeter Then
                 MultipleTranslations()
                 stbLedDataOut.Visible = True
                 ' The status bar is set only when the panel is first shown. Staying on this tab
