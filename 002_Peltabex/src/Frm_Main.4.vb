@@ -130,7 +130,7 @@ Partial Friend Class Frm_Main
                     TxtTotalConsumptionSmartMeter.Text = Val(strT1).ToString("F2").Replace(",", ".")
                     TxtTotalConsumptionT1.Text = Val(StrSmartMeter(51)).ToString("F2").Replace(",", ".")
                     TxtTotalConsumptionT2.Text = Val(StrSmartMeter(54)).ToString("F2").Replace(",", ".")
-                    TxtDailyConsumptionMoneySmartMeter.Text = ((Val(StrSmartMeter(40)) + Val(StrSmartMeter(41))) * Val(StrGeneral(1)) / 100).ToString("F2").Replace(",", ".")
+                    TxtDailyConsumptionMoneySmartMeter.Text = ((Val(StrSmartMeter(40)) * Val(StrGeneral(1)) + Val(StrSmartMeter(41)) * Val(StrGeneral(2))) / 100).ToString("F2").Replace(",", ".")
                     TxtTotalCO2EmittedSmartMeter.Text = (Val(strT1) * dblCO2kWh).ToString("F2").Replace(",", ".")
                     TxtTotalCO2EmittedT1.Text = (Val(StrSmartMeter(51)) * dblCO2kWh).ToString("F2").Replace(",", ".")
                     TxtTotalCO2EmittedT2.Text = (Val(StrSmartMeter(54)) * dblCO2kWh).ToString("F2").Replace(",", ".")
@@ -225,12 +225,12 @@ Partial Friend Class Frm_Main
                     TxtDailyFeedInT2.Text = Val(StrSmartMeter(47)).ToString("F2").Replace(",", ".")
                     TxtDailyFeedInMoneyT2.Text = (Val(StrSmartMeter(47)) * Val(StrGeneral(2)) / 100).ToString("F2").Replace(",", ".")
                     TxtTotalFeedInSmartMeter.Text = Val(strFeedInT1).ToString("F2").Replace(",", ".")
-                    TxtDailyFeedInMoneySmartMeter.Text = ((Val(StrSmartMeter(46)) + Val(StrSmartMeter(47))) * Val(StrGeneral(1)) / 100).ToString("F2").Replace(",", ".")
+                    TxtDailyFeedInMoneySmartMeter.Text = ((Val(StrSmartMeter(46)) * Val(StrGeneral(1)) + Val(StrSmartMeter(47)) * Val(StrGeneral(2))) / 100).ToString("F2").Replace(",", ".")
                     TxtTotalFeedInT1.Text = Val(StrSmartMeter(57)).ToString("F2").Replace(",", ".")
                     TxtTotalFeedInT2.Text = Val(StrSmartMeter(60)).ToString("F2").Replace(",", ".")
                     TxtTotalCO2SavedSmartMeter.Text = (Val(strFeedInT1) * dblCO2kWh).ToString("F2").Replace(",", ".")
-                    TxtTotalCO2SavedT1.Text = (Val(StrSmartMeter(29)) * dblCO2kWh).ToString("F2").Replace(",", ".")
-                    TxtTotalCO2SavedT2.Text = (Val(StrSmartMeter(30)) * dblCO2kWh).ToString("F2").Replace(",", ".")
+                    TxtTotalCO2SavedT1.Text = (Val(StrSmartMeter(57)) * dblCO2kWh).ToString("F2").Replace(",", ".")
+                    TxtTotalCO2SavedT2.Text = (Val(StrSmartMeter(60)) * dblCO2kWh).ToString("F2").Replace(",", ".")
 
                     If StrSmartMeter(34) = "1" Then
                         TxtCurrentPowerFeedInT1.Text = Val(StrSmartMeter(39)).ToString("F2").Replace(",", ".")
@@ -354,7 +354,7 @@ Partial Friend Class Frm_Main
             If intPercent < 51 Then
                 prbTotaalPercent.ForeColor = Color.FromArgb(255, CInt(intPercent * 2.55), 0)
             Else
-                prbTotaalPercent.ForeColor = Color.FromArgb(255 - CInt((intPercent - 50) * 2.55), 128 + CInt((intPercent - 50) * 2.55), 0)
+                prbTotaalPercent.ForeColor = Color.FromArgb(255 - CInt((intPercent - 50) * 2.55), Math.Min(255, 128 + CInt((intPercent - 50) * 2.55)), 0)
             End If
 
             prbTotaalPercent.Value = intPercent
@@ -362,7 +362,10 @@ Partial Friend Class Frm_Main
 #End Region
             ShowTotalCollectedDataOnScreenAktief = False
 
-        Catch
+        Catch ex As Exception
+
+            ShowTotalCollectedDataOnScreenAktief = False
+            SaveDebugText("Error in " + GetCurrentMethod.Name + ": " + ex.Message, False)
 
         End Try
 
@@ -379,7 +382,7 @@ Partial Friend Class Frm_Main
         If TabMain.RowCount = 0 Then Exit Sub
 
         CurrentTabNumber = TabMain.SelectedIndex
-        CurrentTabName = TabMain.SelectedTab.Name
+        If CurrentTabNumber >= 0 Then CurrentTabName = TabMain.SelectedTab.Name
 
         If InverterID <> CurrentTabNumber And InverterID <> -1 Then Exit Sub
 
