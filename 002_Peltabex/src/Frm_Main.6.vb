@@ -585,7 +585,7 @@ Partial Class Frm_Main
     End Sub
 
     Private Sub MnuDataFromOldDatabaseTooLStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuDataFromOldDatabaseTooLStripMenuItem.Click
-        OpenFileDialog.DefaultExt = "*.dat"
+        OpenFileDialog.DefaultExt = "dat"
         OpenFileDialog.InitialDirectory = WorkingDirectory
         OpenFileDialog.ShowDialog()
     End Sub
