@@ -61,7 +61,7 @@ Partial Friend Class Frm_Main
                 ' 20% gives (255, 51, 0).
                 prbCurrentPower.ForeColor = Color.FromArgb(255, Percentage * 2.55, 0)
             Case 51 To 100
-                prbCurrentPower.ForeColor = Color.FromArgb(255 - ((Percentage - 50) * 2.55), 128 + CInt((Percentage - 50) * 2.55), 0)
+                prbCurrentPower.ForeColor = Color.FromArgb(255 - ((Percentage - 50) * 2.55), Math.Min(255, 128 + CInt((Percentage - 50) * 2.55)), 0)
             Case Else
                 prbCurrentPower.ForeColor = Color.FromArgb(0, 255, 0)
         End Select
@@ -312,11 +312,11 @@ Partial Friend Class Frm_Main
     End Sub
 
     Private Sub MnuZonneboilerBerichten_Click(sender As Object, e As EventArgs) Handles MnuSolarboilerMessages.Click
-        If MnuSolarboilerMessages.Checked Then
+        If Not MnuSolarboilerMessages.Checked Then
             TxtStatusMessages.Text = ""
-            StrGeneral(GId_General.ShowSolarBoilerMessages) = "1"
-        Else
             StrGeneral(GId_General.ShowSolarBoilerMessages) = "0"
+        Else
+            StrGeneral(GId_General.ShowSolarBoilerMessages) = "1"
         End If
         CheckMessagesFlag()
         UpdateData("Gen", "ShowSolarBoilerMessages='" & StrGeneral(GId_General.ShowSolarBoilerMessages) & "'", "ID='0'")
