@@ -169,6 +169,7 @@ Public Class Frm_MergeSystems
         For I As Integer = 0 To NumOfSelectedInverters
             StrEnergy_2 += Val(StrInverter(CInt(StrSelectedInverters(I)), 11))
         Next I
+        StrEnergy_2 += Val(StrInverter(IDToSystem, 11))
 
         StrInverter(IDToSystem, 11) = StrEnergy_2.ToString().Replace(",", ".")
 
@@ -255,6 +256,9 @@ Public Class Frm_MergeSystems
         Catch ex As Exception
             ' An error ends the loop; dates already updated keep their merged values.
             SaveDebugText("Error in " & System.Reflection.MethodInfo.GetCurrentMethod().Name & ": " & ex.Message, False)
+        Finally
+            ReadDataReader.Close()
+            CommandObject.Dispose()
         End Try
     End Sub
 
@@ -272,8 +276,8 @@ Public Class Frm_MergeSystems
     Private Sub CheckButtonRelease()
         ' If either list has no selection, the button is off.
         If LstFirstInverter.SelectedItem IsNot Nothing AndAlso LstSecondInverter.SelectedItem IsNot Nothing Then
-            ' SelectedItem of the multi-select list is only its first selected entry.
-            If LstFirstInverter.SelectedItem.ToString() <> LstSecondInverter.SelectedItem.ToString() Then
+            ' Every selected entry of the multi-select list is checked against the target.
+            If Not LstFirstInverter.SelectedItems.Contains(LstSecondInverter.SelectedItem) Then
                 BtnStartMerging.Enabled = True
             Else
                 BtnStartMerging.Enabled = False
@@ -356,9 +360,12 @@ Public Class Frm_MergeSystems
                     StrFac1 += StrFac
                     StrInverterCount += 1
                 End If
-                ' StrInverterCount counts only the systems whose Fac was above 0.
-                UpdateData("Minutes", "Fac_" & IDToSystem & "='" & (StrFac1 / StrInverterCount).ToString("F2").Replace(",", ".") & "'",
-                                                  "Dat='" & ReadDataReader(0) & "'")
+                ' StrInverterCount counts only the systems whose Fac was above 0; with none, the
+                ' target's column is left as it is.
+                If StrInverterCount > 0 Then
+                    UpdateData("Minutes", "Fac_" & IDToSystem & "='" & (StrFac1 / StrInverterCount).ToString("F2").Replace(",", ".") & "'",
+                                                      "Dat='" & ReadDataReader(0) & "'")
+                End If
 
                 For I As Integer = 0 To NumOfSelectedInverters
                     StrV1dc += Val(GetDataFromDatabase("Minutes", "V1dc_" & StrSelectedInverters(I), "Dat", ReadDataReader(0), True))
@@ -433,6 +440,9 @@ Public Class Frm_MergeSystems
         Catch ex As Exception
             ' An error ends the loop; minutes already updated keep their merged values.
             SaveDebugText("Error in " & System.Reflection.MethodInfo.GetCurrentMethod().Name & ": " & ex.Message, False)
+        Finally
+            ReadDataReader.Close()
+            CommandObject.Dispose()
         End Try
     End Sub
 
