@@ -838,6 +838,7 @@ Partial Friend Class Frm_parameters
 
         'Sla zb interval op
         StrLCD(12) = TxtIntervalZBLCD.Text
+        If Val(StrLCD(12)) = 0 Then StrLCD(12) = "5000"
         Frm_Main.TmrLCD.Interval = StrLCD(12)
 
         StrLCD(13) = ChkAutoRotate.CheckState
