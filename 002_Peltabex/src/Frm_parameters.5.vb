@@ -384,10 +384,11 @@ Partial Friend Class Frm_parameters
             Frm_Main.MnuInverterMessages.Checked = False
         End If
 
-        ' Unlike the other message menus, a value other than "1" leaves the current check mark
-        ' unchanged.
+        ' Like the other message menus, a value other than "1" clears the check mark.
         If StrGeneral(10) = "1" Then
             Frm_Main.MnuSolarLogFtpMessages.Checked = True
+        Else
+            Frm_Main.MnuSolarLogFtpMessages.Checked = False
         End If
 
         If StrGeneral(11) = "1" Then
@@ -488,6 +489,7 @@ Partial Friend Class Frm_parameters
             ' Passing False means a missing "Peltabex" value raises no error, so unchecking is
             ' harmless when startup was never set.
             deleteKey.DeleteValue("Peltabex", False)
+            deleteKey.Close()
         End If
         UpdateGeneralSettingsDatabase(True)
         CheckTransferPeltabexTimer()
