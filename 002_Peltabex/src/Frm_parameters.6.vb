@@ -166,7 +166,7 @@ Partial Class Frm_parameters
     Private Sub TxtDomoticzHttpAddress_LostFocus(sender As Object, e As System.EventArgs)
         If TxtDomoticzHttpAddress.Text.Contains("443") Then
             Dim www As String = TxtDomoticzHttpAddress.Text
-            www.Replace("http://", "").Replace("https://", "").Replace("443", "")
+            www = www.Replace("http://", "").Replace("https://", "").Replace(":443", "").Replace("443", "")
             TxtDomoticzHttpAddress.Text = "https://" & www & "/"
         End If
         If Not TxtDomoticzHttpAddress.Text.EndsWith("/") Then TxtDomoticzHttpAddress.Text += "/"
@@ -269,7 +269,8 @@ Partial Class Frm_parameters
         If Mid(TxtFTPaddress.Text, 2, 1) = ":" Or Mid(TxtFTPaddress.Text, 1, 2) = "\\" Then
             Me.Btn2MinutesTest.Enabled = False
         Else
-            Me.Btn2MinutesTest.Enabled = True
+            Me.Btn2MinutesTest.Enabled = (ChkSuspendModus.CheckState = CheckState.Checked Or
+                ChkHibernateModus.CheckState = CheckState.Checked)
         End If
         FTPPanelChanged()
     End Sub
