@@ -324,17 +324,17 @@ Partial Friend Class Frm_parameters
     ''' <summary>
     ''' Writes back to the same indices that LoadSolarLogParameters reads, in the same month order,
     ''' so the two methods must change together. Index 4 is neither read nor written here. A comma
-    ''' typed inside a field adds a value and shifts every later month when the list is read again.
+    ''' typed inside a field is stored as a period, so each list keeps exactly twelve values.
     ''' </summary>
     Private Sub UpdateSolarLogSettings()
-        StrSolarLog(1) = TxtStartJan.Text & "," & TxtStartFeb.Text & "," & TxtStartMar.Text & "," & TxtStartApr.Text & "," & TxtStartMay.Text & "," & TxtStartJun.Text & "," & _
-            TxtStartJul.Text & "," & TxtStartAug.Text & "," & TxtStartSep.Text & "," & TxtStartOct.Text & "," & TxtStartNov.Text & "," & TxtStartDec.Text
+        StrSolarLog(1) = Replace(TxtStartJan.Text, ",", ".") & "," & Replace(TxtStartFeb.Text, ",", ".") & "," & Replace(TxtStartMar.Text, ",", ".") & "," & Replace(TxtStartApr.Text, ",", ".") & "," & Replace(TxtStartMay.Text, ",", ".") & "," & Replace(TxtStartJun.Text, ",", ".") & "," & _
+            Replace(TxtStartJul.Text, ",", ".") & "," & Replace(TxtStartAug.Text, ",", ".") & "," & Replace(TxtStartSep.Text, ",", ".") & "," & Replace(TxtStartOct.Text, ",", ".") & "," & Replace(TxtStartNov.Text, ",", ".") & "," & Replace(TxtStartDec.Text, ",", ".")
 
-        StrSolarLog(2) = TxtEndJan.Text & "," & TxtEndFeb.Text & "," & TxtEndMar.Text & "," & TxtEndApr.Text & "," & TxtEndMay.Text & "," & TxtEndJun.Text & "," & _
-            TxtEndJul.Text & "," & TxtEndAug.Text & "," & TxtEndSep.Text & "," & TxtEndOct.Text & "," & TxtEndNov.Text & "," & TxtEndDec.Text
+        StrSolarLog(2) = Replace(TxtEndJan.Text, ",", ".") & "," & Replace(TxtEndFeb.Text, ",", ".") & "," & Replace(TxtEndMar.Text, ",", ".") & "," & Replace(TxtEndApr.Text, ",", ".") & "," & Replace(TxtEndMay.Text, ",", ".") & "," & Replace(TxtEndJun.Text, ",", ".") & "," & _
+            Replace(TxtEndJul.Text, ",", ".") & "," & Replace(TxtEndAug.Text, ",", ".") & "," & Replace(TxtEndSep.Text, ",", ".") & "," & Replace(TxtEndOct.Text, ",", ".") & "," & Replace(TxtEndNov.Text, ",", ".") & "," & Replace(TxtEndDec.Text, ",", ".")
 
-        StrSolarLog(3) = TxtPercentageJan.Text & "," & TxtPercentageFeb.Text & "," & TxtPercentageMar.Text & "," & TxtPercentageApr.Text & "," & TxtPercentageMay.Text & "," & TxtPercentageJun.Text & "," & _
-            TxtPercentageJul.Text & "," & TxtPercentageAug.Text & "," & TxtPercentageSep.Text & "," & TxtPercentageOct.Text & "," & TxtPercentageNov.Text & "," & TxtPercentageDec.Text
+        StrSolarLog(3) = Replace(TxtPercentageJan.Text, ",", ".") & "," & Replace(TxtPercentageFeb.Text, ",", ".") & "," & Replace(TxtPercentageMar.Text, ",", ".") & "," & Replace(TxtPercentageApr.Text, ",", ".") & "," & Replace(TxtPercentageMay.Text, ",", ".") & "," & Replace(TxtPercentageJun.Text, ",", ".") & "," & _
+            Replace(TxtPercentageJul.Text, ",", ".") & "," & Replace(TxtPercentageAug.Text, ",", ".") & "," & Replace(TxtPercentageSep.Text, ",", ".") & "," & Replace(TxtPercentageOct.Text, ",", ".") & "," & Replace(TxtPercentageNov.Text, ",", ".") & "," & Replace(TxtPercentageDec.Text, ",", ".")
 
         StrSolarLog(5) = TxtHPTitel.Text
         StrSolarLog(6) = TxtHPBetreiber.Text
