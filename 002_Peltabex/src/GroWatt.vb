@@ -272,7 +272,7 @@ Module GroWatt
         tempValueD2 = ((CInt("&H" & Mid(StrUitvoer, 23, 2)) << 8) + CInt("&H" & Mid(StrUitvoer, 25, 2))) / 10
         StrInverter(InverterID, 50) = tempValueD2.ToString("F2").Replace(",", ".")
         'Berekenen vermogen
-        tempValueD3 = tempValueD2 / tempValueD1
+        If tempValueD1 <> 0 Then tempValueD3 = tempValueD2 / tempValueD1
         StrInverter(InverterID, 49) = tempValueD3.ToString("F2").Replace(",", ".")
         'Storing the maximum current
         If Val(StrInverter(InverterID, 50)) > Val(StrInverter(InverterID, 73)) Then StrInverter(InverterID, 73) = StrInverter(InverterID, 50)
