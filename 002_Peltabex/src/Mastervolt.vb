@@ -76,9 +76,9 @@ Module Mastervolt
             For sht_PVSystem = NumberOfPVSystems To (NumberOfPVSystems + sht_NumberOfInverters)
                 StrInverter(NumberOfPVSystems + sht_AddInverter, 0) = NumberOfPVSystems + sht_AddInverter
                 'Inverterserienummer
-                StrInverter(NumberOfPVSystems + sht_AddInverter, 25) = Mid(sht_Receive, 5 + (sht_AddInverter * 18), 4)
+                StrInverter(NumberOfPVSystems + sht_AddInverter, 25) = Mid(sht_Receive, 5 + ((sht_PVSystem - NumberOfPVSystems) * 18), 4)
                 'Inverter model en groep
-                Select Case Mid(sht_Receive, 11 + (sht_AddInverter * 18), 2)
+                Select Case Mid(sht_Receive, 11 + ((sht_PVSystem - NumberOfPVSystems) * 18), 2)
                     Case "DB"
                         StrInverter(NumberOfPVSystems + sht_AddInverter, 1) = "XS-2000"
                         StrInverter(NumberOfPVSystems + sht_AddInverter, 2) = cnstGroupMastervoltXS
@@ -142,7 +142,9 @@ Module Mastervolt
                 Next
                 If blnInverterExists = False Then
                     GetCurrentData(FORPvSys + sht_AddInverter)
+                    If StrInverter(FORPvSys + sht_AddInverter, 1) = "XS-6500" Then sht_AddInverter = sht_AddInverter + 1
                 End If
+                blnInverterExists = False
             Next
 
             Frm_Main.OpdrachtenUitvoeren()
@@ -302,12 +304,12 @@ Module Mastervolt
         If StrInverter(InverterID, 1) = "QS-3200" Then
             ' A QS-3200 reply holds two blocks of 62 characters, one for each side. The blocks are
             ' put in a fixed order: the one with the lower 4-character value at offset 7 comes
-            ' first. When they are swapped, the first two characters of each block are dropped.
+            ' first. When they are swapped, the two leading characters of the reply stay in front.
             If Len(strReceive) Mod 63 <> 0 Then Exit Sub
             Dim dblTemp As Double = HexNaarDec(Mid(strReceive, 7, 4), True)
 
             If dblTemp > HexNaarDec(Mid(strReceive, 69, 4), True) Then
-                strReceive = Mid(strReceive, 65, 62) & Mid(strReceive, 3, 62)
+                strReceive = Mid(strReceive, 1, 2) & Mid(strReceive, 65, 62) & Mid(strReceive, 3, 62)
             End If
         End If
 
@@ -525,7 +527,8 @@ Module Mastervolt
             strReceive = CheckConnectionStatus(Omvormernummer, Uitvoer, strReceive, strInverterSoort, shtFout)
 
         Catch ex As Exception
-
+            SaveDebugText("Error in " & Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)
+            strReceive = ""
         End Try
 
         Return strReceive
