@@ -123,6 +123,7 @@ Module Mod_Json
                 JSon = "InverterData"
             End If
             If Command.Contains("jsongetinverterstatus") Then
+                If Text.EndsWith("}" + Chr(13) + Chr(10)) Then Text = Text.Substring(0, Text.Length - 2) + NewLine
                 For PVSystem As Integer = 0 To FORPvSys
                     Dim t As Integer = PVSystem
 
@@ -145,9 +146,11 @@ Module Mod_Json
                         Text = Text + "   }" + Chr(13) + Chr(10)
                     End If
                 Next
+                End2 = Chr(34) + "," + Chr(13) + Chr(10)
                 JSon = "InverterStatus"
             End If
             If Command.Contains("jsongetsmartmeterdata") Then
+                If Text.EndsWith("}" + Chr(13) + Chr(10)) Then Text = Text.Substring(0, Text.Length - 2) + NewLine
                 Text = Text + "   {" + Chr(13) + Chr(10)
                 Text = Text + String.Format("{0}CurrentPowerInverters{1}{2}{3}", Pre, Middle,
                     JsonNumber(StrSmartMeter(37)), NewLine)
