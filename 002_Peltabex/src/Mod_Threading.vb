@@ -80,7 +80,7 @@ Public Class Mod_Threading
                     ' Prefills every slot with its time and zeros: slot 0 is "0000", slot 1 is
                     ' "0005", slot 12 is "0100".
                     For sh = 0 To shMinYieldCounter
-                        For i = 0 To 16 * (FORPvSys + 1)
+                        For i = 0 To IntAdditionalVariables + 16 * (FORPvSys + 1)
                             Select Case i
                                 Case 1
                                     StrValues(sh, i) = StrHours & StrDays
@@ -158,12 +158,13 @@ Public Class Mod_Threading
 
                             End With
                         End While
-                        cmdDatabase.Dispose()
-                        readerDatabase.Close()
                     Catch ex As Exception
                         ' A failing day is logged and the loop continues with the rows already
                         ' read for that day.
                         SaveDebugText("Error in " & System.Reflection.MethodInfo.GetCurrentMethod().Name & ": " & ex.Message, False)
+                    Finally
+                        readerDatabase.Close()
+                        cmdDatabase.Dispose()
                     End Try
                     BlDatabasePending = False
 
@@ -194,7 +195,7 @@ Public Class Mod_Threading
                     For sh = shMinYieldCounter To 0 Step -1
                         ExaminateMinuteValues = False
                         For k = 0 To FORPvSys
-                            For i = 2 To 15 + FORPvSys * 15
+                            For i = 2 To 15 + FORPvSys * 15 + IntAdditionalVariables
                                 If Val(StrValues(sh, i)) > 0 Then
                                     ExaminateMinuteValues = True
                                     Exit For
@@ -276,11 +277,11 @@ Public Class Mod_Threading
 
             End If
 
-            Frm_Main.MnuExportSolarLogData.Enabled = True
         Catch ex As Exception
             SaveDebugText("Error in " & System.Reflection.MethodInfo.GetCurrentMethod().Name & ": " & ex.Message, False)
         Finally
-            ' The flag is cleared even when the rebuild fails.
+            ' The flag is cleared and the menu re-enabled even when the rebuild fails.
+            Frm_Main.MnuExportSolarLogData.Enabled = True
             BlRebuildJSFilesActive = False
         End Try
 
