@@ -68,13 +68,13 @@ Public Class HTTPSession
                 Dim newThread As New Thread(New ThreadStart(AddressOf ProcessRequest))
                 If GoodIpEndPoint1.Address.ToString <> StrGeneral(34) Then newThread.Start()
 
-                If Not (P1Timer.Interval = 500) Then
-                    If GoodIpEndPoint1.Address.ToString = StrGeneral(34) Then
-                        P1NetworkActive = True
+                If GoodIpEndPoint1.Address.ToString = StrGeneral(34) Then
+                    If Not (P1Timer.Interval = 500) Then
                         AddHandler P1Timer.Elapsed, AddressOf OnP1Timer
                         P1Timer.Interval = 500
-                        P1Timer.Enabled = True
                     End If
+                    P1NetworkActive = True
+                    P1Timer.Enabled = True
                 End If
             Catch ex As Exception
                 If clientSocket.Connected Then
@@ -137,7 +137,7 @@ Public Class HTTPSession
             GoodIpEndPoint1 = CType(clientSocket.RemoteEndPoint(), System.Net.IPEndPoint).Address.ToString
 
             clientSocket.ReceiveTimeout = 5000
-            receivedSize = clientSocket.Receive(buffer, 0, Math.Min(clientSocket.Available, buffer.Length), SocketFlags.None)
+            receivedSize = clientSocket.Receive(buffer, 0, buffer.Length, SocketFlags.None)
 
             'decode the request (HTML Request) as ASCII String
             Dim request As String = Encoding.ASCII.GetString(buffer, 0, receivedSize)
@@ -196,13 +196,15 @@ Public Class HTTPSession
 
                 httpRequest = RootPath & httpRequest
                 SendHTMLResponse(httpRequest)
+                clientSocket.Dispose()
             Else
                 'GET commands is the only method that is supported.
                 httpRequest = RootPath & "Error\400.html"
                 SendHTMLResponse(httpRequest)
+                clientSocket.Dispose()
             End If
         Catch ex As Exception
-            If Err.Number <> 5 And receivedSize = 0 Then
+            If Err.Number <> 5 Or receivedSize > 0 Then
                 'Err 5 = Client connection crashed, client has closed and resets the connection.
                 SaveDebugText("Error in " & System.Reflection.MethodInfo.GetCurrentMethod.Name & ": " & ex.ToString, False)
                 If GoodIpEndPoint1 = StrGeneral(34) Then
