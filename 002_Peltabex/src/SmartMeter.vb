@@ -79,7 +79,7 @@ Module SmartMeter
 
             ' Slot 33 holds the version. It is re-read only while below 40, and set to "22" when
             ' the telegram has no version field and none is stored.
-            If ans.Contains("1-3:0.2.8") And CInt(StrSmartMeter(33)) < 40 Then
+            If ans.Contains("1-3:0.2.8") AndAlso (StrSmartMeter(33) = "" OrElse CInt(StrSmartMeter(33)) < 40) Then
                 a = InStr(1, ans, "1-3:0.2.8(", vbTextCompare) + 10
                 b = InStr(a, ans, ")", vbTextCompare) - a
                 If a > 0 And b > 0 Then StrSmartMeter(33) = Mid(ans, a, b)
@@ -152,11 +152,11 @@ Module SmartMeter
 
             a = InStr(1, ans, "96.13.1(", vbTextCompare) + 8
             b = InStr(a, ans, ")", vbTextCompare) - a
-            If a = 0 Or b <= 0 Then StrSmartMeter(16) = "" Else StrSmartMeter(16) = CStr(StringToDouble(Mid(ans, a, b))).Replace(",", ".")
+            If a = 8 Or b <= 0 Then StrSmartMeter(16) = "" Else StrSmartMeter(16) = CStr(StringToDouble(Mid(ans, a, b))).Replace(",", ".")
 
             a = InStr(1, ans, "96.13.0(", vbTextCompare) + 8
             b = InStr(a, ans, ")", vbTextCompare) - a
-            If a = 0 Or b <= 0 Then StrSmartMeter(17) = "" Else StrSmartMeter(17) = CStr(StringToDouble(Mid(ans, a, b))).Replace(",", ".")
+            If a = 8 Or b <= 0 Then StrSmartMeter(17) = "" Else StrSmartMeter(17) = CStr(StringToDouble(Mid(ans, a, b))).Replace(",", ".")
 
             If ans.Contains("24.1.0") Then
 
