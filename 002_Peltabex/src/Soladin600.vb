@@ -155,7 +155,7 @@ Module Soladin600
         StrInverter(InverterID, 45) = (HexNaarDec(Mid(UitvRec, 25, 4), True) / 100).ToString("F2").Replace(",", ".")                  'AC-Voltage
         StrInverter(InverterID, 46) = HexNaarDec(Mid(UitvRec, 29, 4), True).ToString("F2").Replace(",", ".")                           'AC-Current
         StrInverter(InverterID, 65) = HexNaarDec(Mid(UitvRec, 37, 4), True).ToString("F2").Replace(",", ".")                           'Energy delivered
-        StrInverter(InverterID, 47) = (Val(StrInverter(InverterID, 65)) / Val(StrInverter(InverterID, 46))).ToString("F2").Replace(",", ".")               'Real AC Power
+        If Val(StrInverter(InverterID, 46)) <> 0 Then StrInverter(InverterID, 47) = (Val(StrInverter(InverterID, 65)) / Val(StrInverter(InverterID, 46))).ToString("F2").Replace(",", ".")               'Real AC Power
         ' Scaled by 10, e.g. hex 0800 = 2048 gives "204.80".
         StrInverter(InverterID, 48) = (HexNaarDec(Mid(UitvRec, 17, 4), True) / 10).ToString("F2").Replace(",", ".")                    'DC-Voltage
         StrInverter(InverterID, 49) = (HexNaarDec(Mid(UitvRec, 21, 4), True) / 100).ToString("F2").Replace(",", ".")                  'DC-Current
