@@ -52,10 +52,12 @@ Module SolarEdge
         Dim NumberOfBytesToReceive = 999
         Buffer = SendToSolaredge(BufferSearchSolarEdge, NumberOfBytesToReceive, 9999)
         If Buffer = Nothing Then Return 0
-        Dim NumberOfNewSolarEdgeInverters As Integer = Buffer.Length Mod 498
+        Dim NumberOfNewSolarEdgeInverters As Integer = Buffer.Length \ 498 - 1
+        Dim FullBuffer As String = Buffer
         For i = 0 To NumberOfNewSolarEdgeInverters
             ' Each inverter's reply is 498 hex characters, which is 249 bytes.
-            Dim PieceOfData = Mid(Buffer, 1 + i * 498, 498)
+            Dim PieceOfData = Mid(FullBuffer, 1 + i * 498, 498)
+            Buffer = PieceOfData
             Dim Identical As Boolean = False
             ' Characters 215 to 230 are register 40053, the same field GetData(40053) reads.
             Dim SerialNumber As String = HexToAscii(Mid(PieceOfData, 215, 16), False)
