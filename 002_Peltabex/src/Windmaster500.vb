@@ -98,7 +98,7 @@ Module Windmaster500
         StrInverter(InverterID, 46) = (HexNaarDec(Mid(rData, 29, 4), True)).ToString("F2").Replace(",", ".")
         'Totaal tot nu toe
         StrInverter(InverterID, 65) = (HexNaarDec(Mid(rData, 37, 4), True)).ToString("F2").Replace(",", ".")
-        StrInverter(InverterID, 47) = (Val(StrInverter(InverterID, 65)) / Val(StrInverter(InverterID, 46))).ToString("F2").Replace(",", ".")
+        If Val(StrInverter(InverterID, 46)) <> 0 Then StrInverter(InverterID, 47) = (Val(StrInverter(InverterID, 65)) / Val(StrInverter(InverterID, 46))).ToString("F2").Replace(",", ".")
         'Volt en Amperetraling
         'Uac
         StrInverter(InverterID, 48) = (HexNaarDec(Mid(rData, 17, 4), True) / 10).ToString("F2").Replace(",", ".")
