@@ -49,7 +49,7 @@ Public Class Frm_AddTressInverter
             End If
 
             'set comport
-            StrInverter(NumberOfPVSystems, 4) = CmbComport.Text
+            If RdbComPort.Checked = True Then StrInverter(NumberOfPVSystems, 4) = CmbComport.Text
             'lId_Inverter
             StrInverter(NumberOfPVSystems, 2) = cnstGroupTress
             ' init Commports
