@@ -39,6 +39,7 @@ Module libInverterSpecifics
                     If StrInverter(InverterID, 1) = "CPS SC2.8KTL" Then MaxPower = 2800
                     If StrInverter(InverterID, 1) = "CPS SC4.0KTL" Then MaxPower = 4000
                     If StrInverter(InverterID, 1) = "CPS SC4.6KTL" Then MaxPower = 4600
+                    If StrInverter(InverterID, 1) = "6000x" Then MaxPower = 4600
                     If StrInverter(InverterID, 1) = "G3O-4600/1" Then MaxPower = 4600
                     Efficiency(0) = 81.74
                     Efficiency(1) = 89.6
@@ -323,7 +324,7 @@ Module libInverterSpecifics
                     intStap = 100 / (Efficiency(GekendeStap1) + (Increment * Stap5))
                     intStap5 = intStap5 + intStap
                 Next
-                If Res - Int(Res) > 0 Then intStap5 = intStap5 + Res - Int(Res) + intStap
+                If Res - Int(Res) > 0 Then intStap5 = intStap5 + (Res - Int(Res)) * intStap
                 ' DC power at the lower known point, plus the summed per-watt DC. For the example
                 ' above, the first part is 100 * 100 / 81.74 = 122.34.
                 Pdc = MaxPower * GekendeStap2 * (100 / Efficiency(GekendeStap1)) + intStap5
@@ -970,7 +971,6 @@ Module libInverterSpecifics
                     End If
                     If Mid(WrkFoutCodeInverter, 16, 1) = "1" And Mid(WrkFoutCodeOpgeslagen, 16, 1) = "1" Then
                         If ColorTranslator.ToOle(FM.PicHardWareFailure.BackColor) = Kleur Then FM.PicHardWareFailure.BackColor = ColorTranslator.FromOle(KleurRood) : FoutMelding = "Hardware failure" : SaveDebugText(WrkInverterNaam & FoutMelding, False) : ErrorMessages = TijdStip & FoutMelding & vbNewLine & ErrorMessages
-                        FM.PicHardWareFailure.BackColor = ColorTranslator.FromOle(Kleur)
                     End If
 
                     ' The starting bit is handled only while BlSoladin600Opstarten is False. Once
@@ -1015,6 +1015,7 @@ Module libInverterSpecifics
                     FM.PicImax.BackColor = ColorTranslator.FromOle(Kleur)
                     FM.PicPMax.BackColor = ColorTranslator.FromOle(Kleur)
                     FM.PicStarting.BackColor = ColorTranslator.FromOle(Kleur)
+                    FM.PicHardWareFailure.BackColor = ColorTranslator.FromOle(Kleur)
                     ' "System Running" is logged once when a startup flag is set, and the flag is
                     ' cleared so it is not logged again.
                     If BlSoladin600Opstarten = True Or BlWindmaster500Opstarten = True Then
@@ -1099,8 +1100,8 @@ Module libInverterSpecifics
             FM.PicNoGrid.BackColor = If(Mid(WrkFoutCodeInverter, 6, 1) = "0", SystemColors.InactiveCaption, ColorTranslator.FromOle(64))
             FM.PicUacToBig.BackColor = If(Mid(WrkFoutCodeInverter, 5, 1) = "0", SystemColors.InactiveCaption, ColorTranslator.FromOle(64))
             FM.PicUacToLow.BackColor = If(Mid(WrkFoutCodeInverter, 4, 1) = "0", SystemColors.InactiveCaption, ColorTranslator.FromOle(64))
-            FM.PicFacToLow.BackColor = If(Mid(WrkFoutCodeInverter, 3, 1) = "0", SystemColors.InactiveCaption, ColorTranslator.FromOle(64))
-            FM.PicFacToBig.BackColor = If(Mid(WrkFoutCodeInverter, 2, 1) = "0", SystemColors.InactiveCaption, ColorTranslator.FromOle(64))
+            FM.PicFacToLow.BackColor = If(Mid(WrkFoutCodeInverter, 2, 1) = "0", SystemColors.InactiveCaption, ColorTranslator.FromOle(64))
+            FM.PicFacToBig.BackColor = If(Mid(WrkFoutCodeInverter, 3, 1) = "0", SystemColors.InactiveCaption, ColorTranslator.FromOle(64))
             FM.PicTemperatureToBig.BackColor = If(Mid(WrkFoutCodeInverter, 1, 1) = "0", SystemColors.InactiveCaption, ColorTranslator.FromOle(64))
 
             FM = Nothing
@@ -1207,15 +1208,15 @@ Module libInverterSpecifics
             End If
 
             If FM.PicFacToLow.BackColor = SystemColors.InactiveCaption Then
-                Mid(WrkFoutCodeOpslag, 3, 1) = "0"
-            Else
-                Mid(WrkFoutCodeOpslag, 3, 1) = "1"
-            End If
-
-            If FM.PicFacToBig.BackColor = SystemColors.InactiveCaption Then
                 Mid(WrkFoutCodeOpslag, 2, 1) = "0"
             Else
                 Mid(WrkFoutCodeOpslag, 2, 1) = "1"
+            End If
+
+            If FM.PicFacToBig.BackColor = SystemColors.InactiveCaption Then
+                Mid(WrkFoutCodeOpslag, 3, 1) = "0"
+            Else
+                Mid(WrkFoutCodeOpslag, 3, 1) = "1"
             End If
 
             If FM.PicTemperatureToBig.BackColor = SystemColors.InactiveCaption Then
