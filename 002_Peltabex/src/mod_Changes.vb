@@ -564,7 +564,7 @@ Module mod_Changes
         'Rename columns in Gen, Inverter and LCD
         FunctionError += BoolToInt(Database.RenameColumn("Gen", "ShowConverterMessages", "ShowInverterMessages"))
         FunctionError += BoolToInt(Database.RenameColumn("Gen", "ftpAddresssSonnenertragData", "fTPAddressSonnenertragData"))
-        FunctionError += BoolToInt(Database.RenameColumn("Gen", "ftpAddresssSonnenertragData", "fTPAddressSonnenertragData"))
+        FunctionError += BoolToInt(Database.RenameColumn("Gen", "fTPAddressSonnenertragData", "FTPAddressSolarLogData"))
         FunctionError += BoolToInt(Database.RenameColumn("Gen", "fTPAdressSonnenertragData", "FTPAddressSolarLogData"))
         FunctionError += BoolToInt(Database.RenameColumn("Gen", "ShowSonnenertragMessages", "ShowSolarLogMessages"))
         FunctionError += BoolToInt(Database.RenameColumn("Gen", "Profileadress", "ProfileAddress"))
@@ -797,8 +797,16 @@ Module mod_Changes
                         End If
 
                     Catch ex As Exception
-
+                        NextDate = StringToDate(Datum, True)
+                        NextDate = NextDate.AddDays(1)
+                        Datum = Format(NextDate, "yyMMdd")
                     End Try
+
+                    Myreader.Close()
+                    Myreader.Dispose()
+                    Myreader = Nothing
+                    Mycommand.Dispose()
+                    Mycommand = Nothing
 
                 End While
 
@@ -873,7 +881,16 @@ Module mod_Changes
                             End If
 
                         Catch ex As Exception
+                            NextDate = StringToDate(DateString, True)
+                            NextDate = NextDate.AddDays(1)
+                            DateString = Format(NextDate, "yyMMdd")
                         End Try
+
+                        Myreader.Close()
+                        Myreader.Dispose()
+                        Myreader = Nothing
+                        Mycommand.Dispose()
+                        Mycommand = Nothing
                     End While
                 End If
             End If
@@ -1064,6 +1081,12 @@ Module mod_Changes
                         End While
                     Catch ex As Exception
                     End Try
+
+                    Myreader.Close()
+                    Myreader.Dispose()
+                    Myreader = Nothing
+                    Mycommand.Dispose()
+                    Mycommand = Nothing
                 Next
             End If
         Catch
@@ -1111,7 +1134,7 @@ Module mod_Changes
                                     Data &= Convert.ToString(Myreader.Item(2 + (F * AantalKolommen))) & "','" & Convert.ToString(Myreader.Item(3 + (F * AantalKolommen))) & "','"
                                     Data &= Convert.ToString(Myreader.Item(4 + (F * AantalKolommen))) & "','" & Convert.ToString(Myreader.Item(5 + (F * AantalKolommen))) & "','"
                                     Data &= Convert.ToString(Myreader.Item(6 + (F * AantalKolommen))) & "','" & Convert.ToString(Myreader.Item(7 + (F * AantalKolommen))) & "','"
-                                    Data &= Convert.ToString(Myreader.Item(8 + (F * AantalKolommen))) & "','" & Convert.ToString(Myreader.Item(AantalKolommen + (F * AantalKolommen))) & "','"
+                                    Data &= Convert.ToString(Myreader.Item(8 + (F * AantalKolommen))) & "','" & Convert.ToString(Myreader.Item(9 + (F * AantalKolommen))) & "','"
                                     Data &= Convert.ToString(Myreader.Item(10 + (F * AantalKolommen))) & "','" & Convert.ToString(Myreader.Item(11 + (F * AantalKolommen))) & "','"
                                     Data &= Convert.ToString(Myreader.Item(12 + (F * AantalKolommen))) & "','" & Convert.ToString(Myreader.Item(13 + (F * AantalKolommen))) & "','"
                                     Data &= Convert.ToString(Myreader.Item(14 + (F * AantalKolommen))) & "','" & Convert.ToString(Myreader.Item(AantalKolommen + (F * AantalKolommen))) & "','"
@@ -1138,6 +1161,10 @@ Module mod_Changes
                             End If
 
                         Catch ex As Exception
+                            Myreader.Close()
+                            NextDate = StringToDate(Datum, True)
+                            NextDate = NextDate.AddDays(1)
+                            Datum = Format(NextDate, "yyMMdd")
                         End Try
                     End While
                 End If
@@ -1287,15 +1314,14 @@ Module mod_Changes
                                                 ' both have the same length and format, e.g. "0.205"
                                                 ' < "0.220".
                                                 If Tariefdal < tariefNormaal Then
-                                                    ' The swap goes through one joined string and
-                                                    ' assumes each rate is exactly five characters.
-                                                    ' Example: tariefNormaal "0.220" and Tariefdal
-                                                    ' "0.205" give "0.2200.205". Afterwards Tariefdal is
+                                                    ' The two rates are swapped through a temporary
+                                                    ' string. Example: tariefNormaal "0.220" and
+                                                    ' Tariefdal "0.205". Afterwards Tariefdal is
                                                     ' "0.220" and tariefNormaal is "0.205", so Tariefdal
                                                     ' holds the higher rate.
-                                                    tariefNormaal = tariefNormaal & Tariefdal
-                                                    Tariefdal = Mid(tariefNormaal, 1, 5)
-                                                    tariefNormaal = Mid(tariefNormaal, 6, 5)
+                                                    Dim TariefTemp As String = tariefNormaal
+                                                    tariefNormaal = Tariefdal
+                                                    Tariefdal = TariefTemp
                                                 End If
                                                 Exit For
                                             End If
@@ -1311,6 +1337,10 @@ Module mod_Changes
                                     Dim DailyRev1 = Convert.ToString(Myreader.Item(2 + (F * AantalKolommen)))
                                     Dim DailyPeak = Convert.ToString(Myreader.Item(3 + (F * AantalKolommen)))
                                     Dim DailyHours = Convert.ToString(Myreader.Item(4 + (F * AantalKolommen)))
+                                    If Val(Convert.ToString(Myreader.Item(1))) = 0 Then
+                                        DailyRev1 = Database.GetDataFromDatabase("DaysOld", "Dailyrev_" & F, "Dat", Datum, True)
+                                        DailyPeak = Database.GetDataFromDatabase("DaysOld", "Peak_" & F, "Dat", Datum, True)
+                                    End If
                                     ' Convert the empty field to string of 0.00 to pervent conversion error when days with zero power generated are written in the days table
                                     If Val(DailyRev1) = 0 Then
                                         DailyRev1 = "0.00"
@@ -1346,6 +1376,9 @@ Module mod_Changes
                             End If
 
                         Catch ex As Exception
+                            NextDate = StringToDate(Datum, True)
+                            NextDate = NextDate.AddDays(1)
+                            Datum = Format(NextDate, "yyMMdd")
                         End Try
 
                         Myreader.Close()
