@@ -169,6 +169,7 @@ Module Main
                         FileCopy(ServerData(1), ServerData(2))
                     Catch ex As Exception
                         SaveDebugText("Error while copying file: " & ex.Message)
+                        ReturnValue = False
                     End Try
                     'Send over Network or ftp
                 Else
@@ -366,12 +367,23 @@ Module Main
                     End If
 
                 Catch ex As Exception
-                    ' ReturnValue stays True in this Catch, so after any exception the entry is
-                    ' deleted below and not written back.
+                    ' A 403 keeps the entry queued for the one-hour retry. A network error is
+                    ' written back below; after any other exception the entry is deleted below
+                    ' and not written back.
+                    If ex.Message.Contains("403") Then
+                        SaveDebugText("Data not successfully uploaded to PVOUtput.org: " & ex.Message)
+                        SaveDebugText("Will retry it in one hour.")
+                        RetryCounter = 61
+                        CommunicationActive = False
+                        PVOutputTimerBusy = False
+                        PVOutputTimer.Start()
+                        Exit Sub
+                    End If
                     If ex.Message.Contains("400") Then
                         SaveDebugText("Command " & Command & " contains invalid data. Data will be erased.")
                     Else
                         SaveDebugText("Error in PVOutputTimerTick: " & ReadData & " : " & ex.Message & " : " & Command)
+                        If TypeOf ex Is WebException Then ReturnValue = False
                     End If
                     NumberOfErrors = NumberOfErrors + 1
                 End Try
@@ -441,6 +453,7 @@ Module Main
 
                 'Data have been read
                 Dim Command As String = ReadCommand.Replace("domoticz ", "") 'get command in right format
+                ReadData = ""
 
                 Try
                     'get system id
@@ -575,9 +588,17 @@ Module Main
         End Try
     End Sub
 
+    Private ReadOnly CommunicationLock As New Object
+
     Private Sub CheckCommunicationActive()
-        'Wait until other reading proces returns false.
-        Do Until CommunicationActive = False
+        'Wait until other reading proces returns false, then claim it for this caller.
+        Do
+            SyncLock CommunicationLock
+                If Not CommunicationActive Then
+                    CommunicationActive = True
+                    Exit Sub
+                End If
+            End SyncLock
             Sleep(100)
         Loop
     End Sub
