@@ -97,7 +97,7 @@ Module GroWatt
                     ' The serial text comes from hex characters 13 to 32, i.e. 10 reply bytes.
                     StrInverter(CntAantalNieuw, 32) = HexToText(Mid(Terugkomst, 13, 20), True)
                     StrInverter(CntAantalNieuw, 25) = TeZoekenAdres.ToString("X2")
-                    StrInverter(CntAantalNieuw, 4) = .CmbComport.Text
+                    StrInverter(CntAantalNieuw, 4) = If(.RdbComPort.Checked, .CmbComport.Text, "0")
                     StrInverter(CntAantalNieuw, 5) = If(.RdbComPort.Checked, "1", "0")
                     ' Status "4" is required by the Get routines below; without it they exit
                     ' without sending.

@@ -162,7 +162,7 @@ Module Mastervolt
                 Else
                     StrInverter(sht_PVSystem, 5) = "0"
                 End If
-                StrInverter(sht_PVSystem, 4) = Frm_AddMastervoltInverter.CmbComport.Text
+                StrInverter(sht_PVSystem, 4) = If(Frm_AddMastervoltInverter.RdbComPort.Checked, Frm_AddMastervoltInverter.CmbComport.Text, "0")
                 StrInverter(sht_PVSystem, 6) = Frm_AddMastervoltInverter.TxtIPaddress.Text
                 StrInverter(sht_PVSystem, 7) = Frm_AddMastervoltInverter.TxtPort.Text
                 StrInverter(sht_PVSystem, 9) = Format(Now, "ddMMyyyy")
@@ -185,7 +185,7 @@ Module Mastervolt
                     Else
                         StrInverter(sht_PVSystem, 5) = "0"
                     End If
-                    StrInverter(sht_PVSystem, 4) = Frm_AddMastervoltInverter.CmbComport.Text
+                    StrInverter(sht_PVSystem, 4) = If(Frm_AddMastervoltInverter.RdbComPort.Checked, Frm_AddMastervoltInverter.CmbComport.Text, "0")
                     StrInverter(sht_PVSystem, 6) = Frm_AddMastervoltInverter.TxtIPaddress.Text
                     StrInverter(sht_PVSystem, 7) = Frm_AddMastervoltInverter.TxtPort.Text
                     StrInverter(sht_PVSystem, 9) = Format(Now, "ddMMyyyy")

@@ -102,7 +102,7 @@ Module OK4
 
                         StrInverter(SearchOK4, 25) = Modbus_ID
 
-                        StrInverter(SearchOK4, 4) = .CmbComport.Text
+                        StrInverter(SearchOK4, 4) = If(.RdbComPort.Checked, .CmbComport.Text, "0")
 
                         ' Column 5 is "1" for the serial port and "0" for TCP. SendToOK4 chooses
                         ' the link from it.
