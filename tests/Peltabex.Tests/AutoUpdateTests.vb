@@ -38,6 +38,16 @@ Public Class AutoUpdateTests
         Assert.Equal("new language", File.ReadAllText(Path.Combine(Root, "DATA", "Backup", "1.8.0.49", "Languages", "en.ini")))
     End Sub
 
+    <Fact>
+    Public Sub NewerVersionWithFewerDigitsIsDownloaded()
+        Dim Downl = Path.Combine(Root, "web", "downl")
+        File.WriteAllText(Path.Combine(Downl, "update.dat"), "1.8.1.0" & vbLf & "whatsnew.txt" & vbLf)
+        Directory.CreateDirectory(Path.Combine(Downl, "1.8.1.0"))
+        File.WriteAllText(Path.Combine(Downl, "1.8.1.0", "whatsnew.txt"), "new version")
+        Assert.True(New ClsAutoUpdate().AutoUpdate())
+        Assert.Equal("new version", File.ReadAllText(Path.Combine(Root, "DATA", "Backup", "1.8.1.0", "whatsnew.txt")))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If Not Server.HasExited Then Server.Kill()
         WebRequest.DefaultWebProxy = OldProxy

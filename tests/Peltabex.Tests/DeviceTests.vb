@@ -354,9 +354,14 @@ Public Class DeviceTests
         StrSmartMeter(2) = "0"
         StrSmartMeter(3) = "127.0.0.1"
         StrSmartMeter(4) = StandIn.Ports("p1").ToString
+        ' An upgraded database stores no DSMR version yet.
+        StrSmartMeter(33) = ""
 
         Assert.True(SmartMeter.CommunicationSmartMeter())
         Assert.Equal("Iskra", StrSmartMeter(5))
+        Assert.Equal("50", StrSmartMeter(33))
+        ' The telegram has no 96.13.1 field.
+        Assert.Equal("", StrSmartMeter(16))
         Assert.Equal("2", StrSmartMeter(34))
         Assert.True(Val(StrSmartMeter(51)) >= 1234.567)
         Assert.True(Val(StrSmartMeter(39)) > 0)
@@ -373,6 +378,7 @@ Public Class DeviceTests
             Forms.Frm_Main.GetType().GetMethod("TmrSmartMeter_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Forms.Frm_Main, {Nothing, EventArgs.Empty})
             Assert.Equal(Val(StrSmartMeter(51)).ToString("F2"), Forms.Frm_Main.TxtTotalConsumptionT1.Text)
             Assert.NotNull(New Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(JsonWebCommand("jsongetsmartmeterdata")))
+            Assert.NotNull(New Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(JsonWebCommand("jsongetinverterdata&jsongetsmartmeterdata")))
         Finally
             Tabs.TabPages.Clear() : CurrentTabNumber = 0
             Forms.Frm_Main = Nothing

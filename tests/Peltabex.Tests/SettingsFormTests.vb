@@ -87,6 +87,10 @@ Partial Public Class DatabaseMembersTests
         ' The target picked in the left list as well drops out of it, which leaves nothing to merge.
         Merge.LstSecondInverter.SelectedIndex = 1
         Assert.False(Merge.BtnStartMerging.Enabled)
+        ' Picked in the left list again beside another system, the target is still not merged into itself.
+        Merge.LstFirstInverter.SetSelected(0, True)
+        Merge.LstFirstInverter.SetSelected(1, True)
+        Assert.False(Merge.BtnStartMerging.Enabled)
         Merge.Hide()
 
         Dim Remove As Frm_RemoveDevice = Global.Peltabex.My.MyProject.Forms.Frm_RemoveDevice

@@ -99,6 +99,30 @@ Public Class SolarLogTests
         Assert.Equal(990.0, Val(GetDataFromDatabase("Minutes", "Pac_0", "Dat", PastDay & "0815")))
     End Sub
 
+    ''' <summary>days_hist.js of a smart meter and two inverters: each inverter's peak is read from its own field.</summary>
+    <Fact>
+    Public Sub ImportReadsEachPeakOfADaysLineBesideTheMeter()
+        NumberOfSmartMeters = 1 : FORPvSys = 1 : NumberOfPVSystems = 2
+        DropTable("Days") : CreateDaysTable()
+        File.WriteAllLines(SolarLogDirectory & "days_hist.js", {"da[dx++]=""03.06.24|1000;2000|12345;2345|6000;1500"""})
+        File.WriteAllText(SolarLogDirectory & "tariff_hours.js", "")
+        GetType(Database).GetField("VariablesFoundInBaseVarsJS", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, True)
+        FillDaysTable()
+        Assert.Equal(2345.0, Val(GetDataFromDatabase("Days", "Peak_0", "Dat", PastDay)))
+        Assert.Equal(1500.0, Val(GetDataFromDatabase("Days", "Peak_1", "Dat", PastDay)))
+    End Sub
+
+    ''' <summary>Two minute files: each one's day gets its yield, not only the first file's.</summary>
+    <Fact>
+    Public Sub ImportGivesTheDayOfEachMinuteFileItsYield()
+        File.WriteAllLines(SolarLogDirectory & "min240603.js", {"m[mi++]=""03.06.24 08:20:00|1000;1100;1500;300;35""", "m[mi++]=""03.06.24 08:15:00|990;1089;1400;299;34"""})
+        File.WriteAllLines(SolarLogDirectory & "min240604.js", {"m[mi++]=""04.06.24 08:20:00|1000;1100;2500;300;35""", "m[mi++]=""04.06.24 08:15:00|990;1089;2400;299;34"""})
+        GetType(Database).GetField("VariablesFoundInBaseVarsJS", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, True)
+        FillMinutesTable(False)
+        Assert.Equal(1.5, Val(GetDataFromDatabase("Days", "DailyrevT1_0", "Dat", "240603")) + Val(GetDataFromDatabase("Days", "DailyrevT2_0", "Dat", "240603")), 3)
+        Assert.Equal(2.5, Val(GetDataFromDatabase("Days", "DailyrevT1_0", "Dat", "240604")) + Val(GetDataFromDatabase("Days", "DailyrevT2_0", "Dat", "240604")), 3)
+    End Sub
+
     <Fact>
     Public Sub QueueRowsHaveTheFormsPeltabexWebServicesParses()
         StrGeneral(37) = "http://127.0.0.1:8080/" : StrGeneral(38) = "21" : StrGeneral(39) = "22" : StrGeneral(40) = "23"

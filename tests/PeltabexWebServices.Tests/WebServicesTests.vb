@@ -87,6 +87,15 @@ Public Class WebServicesTests
     End Sub
 
     <Fact>
+    Public Sub PVOutputRowStaysQueuedWhilePVOutputCannotBeReached()
+        Const Url = "http://pvoutput.org/service/r1/addstatus.jsp?key=apikey&sid=12345&d=20251203&t=12%3A00&v1=1250&v2=1180"
+        CallMain("WriteQueueToDatabase", "pvoutput " & Url)
+        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & FreePort())
+        MainModule.GetMethod("PVOutputTimerTick", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {Nothing, Nothing})
+        Assert.Equal("pvoutput " & Url, Queued("pvoutput"))
+    End Sub
+
+    <Fact>
     Public Sub DomoticzRowIsSentToDomoticz()
         Dim Url = "http://127.0.0.1:" & WebPort & "/json.htm?type=command&param=udevice&idx=21&svalue=1250"
         CallMain("WriteQueueToDatabase", "domoticz " & Url)

@@ -43,6 +43,7 @@ Public Class SoftwareUpdateTests
         Info.EnvironmentVariables("MONO_IOMAP") = "all"
         Using Updater = Process.Start(Info)
             Assert.True(Updater.WaitForExit(60000), "Update.exe did not end")
+            Assert.Equal(0, Updater.ExitCode)
         End Using
         Dim Waited = 0
         Do Until File.Exists(Path.Combine(Root, "restarted")) OrElse Waited > 50
@@ -57,6 +58,13 @@ Public Class SoftwareUpdateTests
         Assert.Equal("new language", File.ReadAllText(Path.Combine(Install, "sub", "en.ini")))
         Assert.False(Directory.Exists(Backup))
         Assert.True(File.Exists(Path.Combine(Root, "restarted")))
+    End Sub
+
+    <Fact>
+    Public Sub WithoutUpdateIniTheUpdaterStartsNothingAndEnds()
+        File.Delete(Path.Combine(Install, "Languages", "Update.ini"))
+        RunUpdater("1.8.0.49" & vbLf & "Peltabex.exe" & vbLf)
+        Assert.False(File.Exists(Path.Combine(Root, "restarted")))
     End Sub
 
     <Fact>
