@@ -378,7 +378,8 @@ Public Class DeviceTests
             Forms.Frm_Main.GetType().GetMethod("TmrSmartMeter_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Forms.Frm_Main, {Nothing, EventArgs.Empty})
             Assert.Equal(Val(StrSmartMeter(51)).ToString("F2"), Forms.Frm_Main.TxtTotalConsumptionT1.Text)
             Assert.NotNull(New Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(JsonWebCommand("jsongetsmartmeterdata")))
-            Assert.NotNull(New Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(JsonWebCommand("jsongetinverterdata&jsongetsmartmeterdata")))
+            StrInverter(0, 65) = "100.00"
+            Assert.NotNull(New Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(JsonWebCommand("jsongetinverterstatus&jsongetsmartmeterdata")))
         Finally
             Tabs.TabPages.Clear() : CurrentTabNumber = 0
             Forms.Frm_Main = Nothing

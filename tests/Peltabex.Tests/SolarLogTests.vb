@@ -112,13 +112,15 @@ Public Class SolarLogTests
         Assert.Equal(1500.0, Val(GetDataFromDatabase("Days", "Peak_1", "Dat", PastDay)))
     End Sub
 
-    ''' <summary>Two minute files: each one's day gets its yield, not only the first file's.</summary>
+    ''' <summary>Two minute files after days_hist.js: each one's day gets its yield, not only the first file's.</summary>
     <Fact>
     Public Sub ImportGivesTheDayOfEachMinuteFileItsYield()
+        File.WriteAllLines(SolarLogDirectory & "days_hist.js", {"da[dx++]=""04.06.24|0;0""", "da[dx++]=""03.06.24|0;0"""})
+        File.WriteAllText(SolarLogDirectory & "tariff_hours.js", "")
         File.WriteAllLines(SolarLogDirectory & "min240603.js", {"m[mi++]=""03.06.24 08:20:00|1000;1100;1500;300;35""", "m[mi++]=""03.06.24 08:15:00|990;1089;1400;299;34"""})
         File.WriteAllLines(SolarLogDirectory & "min240604.js", {"m[mi++]=""04.06.24 08:20:00|1000;1100;2500;300;35""", "m[mi++]=""04.06.24 08:15:00|990;1089;2400;299;34"""})
         GetType(Database).GetField("VariablesFoundInBaseVarsJS", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, True)
-        FillMinutesTable(False)
+        FillDaysTable() : FillMinutesTable(False)
         Assert.Equal(1.5, Val(GetDataFromDatabase("Days", "DailyrevT1_0", "Dat", "240603")) + Val(GetDataFromDatabase("Days", "DailyrevT2_0", "Dat", "240603")), 3)
         Assert.Equal(2.5, Val(GetDataFromDatabase("Days", "DailyrevT1_0", "Dat", "240604")) + Val(GetDataFromDatabase("Days", "DailyrevT2_0", "Dat", "240604")), 3)
     End Sub
