@@ -312,54 +312,54 @@ Partial Friend Class Frm_Charts
                     ' Only inverters whose group matches one of these cases add to the total bars;
                     ' any other group adds nothing.
                     For intMonth = 0 To 11
-                        Dim Sum_FronIust_Growatt600 As Double = 0
-                        Dim Sum_FronIust_Windmaster500 As Double = 0
-                        Dim Sum_FronIust_OK4 As Double = 0
-                        Dim Sum_FronIust_Chint As Double = 0
-                        Dim Sum_FronIust_Tress As Double = 0
-                        Dim Sum_FronIust_Mastervolt As Double = 0
-                        Dim Sum_FronIust_Growatt As Double = 0
-                        Dim Sum_FronIust_SolarEdge As Double = 0
+                        Dim SumSoladin600 As Double = 0
+                        Dim SumWindmaster500 As Double = 0
+                        Dim SumOK4 As Double = 0
+                        Dim SumChint As Double = 0
+                        Dim SumTress As Double = 0
+                        Dim SumMastervolt As Double = 0
+                        Dim SumGroWatt As Double = 0
+                        Dim SumSolarEdge As Double = 0
                         ' From here on Pv is reused as the inverter index. Its year value is not
                         ' read again after the day loop, and later it becomes the day count for
                         ' the average.
                         For Pv = 0 To FORPvSys
                             Select Case StrInverter(Pv, 2)
                                 Case cnstGroupSoladin
-                                    Sum_FronIust_Growatt600 += dblMonthlyData(intMonth, Pv)
+                                    SumSoladin600 += dblMonthlyData(intMonth, Pv)
                                 Case cnstGroupWindmaster
-                                    Sum_FronIust_Windmaster500 += dblMonthlyData(intMonth, Pv)
+                                    SumWindmaster500 += dblMonthlyData(intMonth, Pv)
                                 Case cnstGroupOK4
-                                    Sum_FronIust_OK4 += dblMonthlyData(intMonth, Pv)
+                                    SumOK4 += dblMonthlyData(intMonth, Pv)
                                 Case cnstGroupChint
-                                    Sum_FronIust_Chint += dblMonthlyData(intMonth, Pv)
+                                    SumChint += dblMonthlyData(intMonth, Pv)
                                 Case cnstGroupTress
-                                    Sum_FronIust_Tress += dblMonthlyData(intMonth, Pv)
+                                    SumTress += dblMonthlyData(intMonth, Pv)
                                 Case cnstGroupMastervoltXS, cnstGroupMastervoltQS
-                                    Sum_FronIust_Mastervolt += dblMonthlyData(intMonth, Pv)
+                                    SumMastervolt += dblMonthlyData(intMonth, Pv)
                                 Case cnstGroupGroWatt
-                                    Sum_FronIust_Growatt += dblMonthlyData(intMonth, Pv)
+                                    SumGroWatt += dblMonthlyData(intMonth, Pv)
                                 Case cnstGroupSolarEdge
-                                    Sum_FronIust_SolarEdge += dblMonthlyData(intMonth, Pv)
+                                    SumSolarEdge += dblMonthlyData(intMonth, Pv)
                             End Select
                         Next Pv
 
                         'Create lists
-                        InverterList.Add(intMonth, Sum_FronIust_Growatt600)
-                        Windmaster500List.Add(intMonth, Sum_FronIust_Windmaster500)
-                        InverterProductionOK4List.Add(intMonth, Sum_FronIust_OK4)
-                        InverterProductionChintList.Add(intMonth, Sum_FronIust_Chint)
-                        InverterProductionTressList.Add(intMonth, Sum_FronIust_Tress)
-                        InverterProductionMastervoltList.Add(intMonth, Sum_FronIust_Mastervolt)
-                        InverterProductionGroWattList.Add(intMonth, Sum_FronIust_Growatt)
-                        SolarEdgeList.Add(intMonth, Sum_FronIust_SolarEdge)
+                        InverterList.Add(intMonth, SumSoladin600)
+                        Windmaster500List.Add(intMonth, SumWindmaster500)
+                        InverterProductionOK4List.Add(intMonth, SumOK4)
+                        InverterProductionChintList.Add(intMonth, SumChint)
+                        InverterProductionTressList.Add(intMonth, SumTress)
+                        InverterProductionMastervoltList.Add(intMonth, SumMastervolt)
+                        InverterProductionGroWattList.Add(intMonth, SumGroWatt)
+                        SolarEdgeList.Add(intMonth, SumSolarEdge)
 
                         'Add all types together to get the total production of all inverters
-                        TotalsList.Add(intMonth, Sum_FronIust_Growatt600 + Sum_FronIust_Windmaster500 + Sum_FronIust_OK4 + Sum_FronIust_Chint + Sum_FronIust_Tress + Sum_FronIust_Mastervolt + Sum_FronIust_Growatt + Sum_FronIust_SolarEdge)
+                        TotalsList.Add(intMonth, SumSoladin600 + SumWindmaster500 + SumOK4 + SumChint + SumTress + SumMastervolt + SumGroWatt + SumSolarEdge)
 
                         'Find out the maximum produced during the month
-                        If Sum_FronIust_Growatt600 + Sum_FronIust_Windmaster500 + Sum_FronIust_OK4 + Sum_FronIust_Chint + Sum_FronIust_Tress + Sum_FronIust_Mastervolt + Sum_FronIust_Growatt + Sum_FronIust_SolarEdge > MaxProduced Then
-                            MaxProduced = Sum_FronIust_Growatt600 + Sum_FronIust_Windmaster500 + Sum_FronIust_OK4 + Sum_FronIust_Chint + Sum_FronIust_Tress + Sum_FronIust_Mastervolt + Sum_FronIust_Growatt + Sum_FronIust_SolarEdge
+                        If SumSoladin600 + SumWindmaster500 + SumOK4 + SumChint + SumTress + SumMastervolt + SumGroWatt + SumSolarEdge > MaxProduced Then
+                            MaxProduced = SumSoladin600 + SumWindmaster500 + SumOK4 + SumChint + SumTress + SumMastervolt + SumGroWatt + SumSolarEdge
                         End If
 
                     Next
