@@ -187,7 +187,7 @@ Partial Module Database
 #Region "Repair and upkeep"
 
     ''' <summary>
-    ''' Carries out DATA\Repair.dat, queued by RemoveInverter, RemameInverter, RemoveSmartMeter and
+    ''' Carries out DATA\Repair.dat, queued by RemoveInverter, RenameInverter, RemoveSmartMeter and
     ''' AddRepairFooter, one line at a time (Action,Table,Argument[,Argument]), then deletes it.
     ''' Startup counted the Days columns before this runs, so they are counted again.
     ''' </summary>

@@ -432,7 +432,7 @@ Partial Module Database
     ''' change of its record. The target names must be free when the repair runs, so inverter N-1
     ''' has to be gone or already renamed by then.
     ''' </summary>
-    Sub RemameInverter(ByVal InverterID As Integer)
+    Sub RenameInverter(ByVal InverterID As Integer)
         Try
             Using writer As New System.IO.StreamWriter(DataDirectory & "Repair.dat", True)
                 'Minutes

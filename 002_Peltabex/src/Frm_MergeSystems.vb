@@ -104,7 +104,7 @@ Public Class Frm_MergeSystems
                         RemoveInverter(I)
                         'Rename the other inverters (delete gap)
                         For J As Integer = I + 1 To NewFORPvSys
-                            RemameInverter(J)
+                            RenameInverter(J)
                             For K As Integer = 0 To NumberOfVariablesInInvertersTable
                                 StrInverter(J - 1, K) = StrInverter(J, K)
                             Next K

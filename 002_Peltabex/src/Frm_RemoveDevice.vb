@@ -39,7 +39,7 @@ Public Class Frm_RemoveDevice
                 RemoveInverter(Device)
                 ' The inverters after the removed one move down one number.
                 For I As Integer = Device + 1 To FORPvSys
-                    RemameInverter(I)
+                    RenameInverter(I)
                 Next I
             Else
                 RemoveSmartMeter()

@@ -385,7 +385,7 @@ Public Class DatabaseMembersTests
 
         ' As a merge of inverter 0 into inverter 1 queues it.
         RemoveInverter(0)
-        RemameInverter(1)
+        RenameInverter(1)
         FORPvSys = 0
         AddRepairFooter()
         Assert.True(File.Exists(DataDirectory & "Repair.dat"))
