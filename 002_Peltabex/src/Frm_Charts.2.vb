@@ -32,7 +32,7 @@ Partial Friend Class Frm_Charts
     Public WithEvents LblOperatingHours As Label
     Public WithEvents LblYear As Label
 
-    Private Sub GetExsistingDays()
+    Private Sub GetExistingDays()
         Dim TmpFile As String
 
         TmpFile = Dir(SolarLogDirectory & "\min*.js")

@@ -25,7 +25,7 @@ Partial Friend Class Frm_Charts
     ''' </summary>
     Private Sub Frm_Statistieken_Load(eventSender As Object, eventArgs As EventArgs) Handles MyBase.Load
         Visible = True
-        GetExsistingDays()
+        GetExistingDays()
         TranslateChartsForm()
         Initialize()
         TmrRecalculate.Enabled = True

@@ -20,7 +20,7 @@ Module Main
     Private FTPTimerInterval As Integer = 2000 'In milliseconds
     Private DomoticzTimerInterval As Integer = 1000 'In milliseconds
     Private FTPTimerTicker As Integer = 0 'In use to count ticks to see if the timer was blocked or is polling must habit.
-    Private DomoitczTimerTicker As Integer = 0 'In use to count ticks to see if the timer was blocked or is polling must habit.
+    Private DomoticzTimerTicker As Integer = 0 'In use to count ticks to see if the timer was blocked or is polling must habit.
     Private RetryCounter As Integer 'Counter to create delay.
 
     Private conDatabase As OleDbConnection
@@ -425,11 +425,11 @@ Module Main
         'domoticz http://192.168.0.31:1971/json.htm?type=command&param=udevice&idx=21&svalue=100 'command, idx, svalue
         'domoticz http://192.168.0.31:1971/json.htm?type=command&param=udevice&idx=22&nvalue=17&svalue=-1029.3 'command, idx, nvalue, svalue
 
-        DomoitczTimerTicker += 1
+        DomoticzTimerTicker += 1
         ' This is the same watchdog as in the FTP timer: 30 skipped ticks clear the busy and
         ' restart flags, which is 30 s at the 1000 ms base interval.
-        If DomoitczTimerTicker = 30 Then
-            DomoitczTimerTicker = 0
+        If DomoticzTimerTicker = 30 Then
+            DomoticzTimerTicker = 0
             DomoticzTimerBusy = False
             RestartActive = False
         End If
@@ -546,7 +546,7 @@ Module Main
             SaveDebugText("Error at sub " & MethodBase.GetCurrentMethod().Name & ": " & ex.Message)
         End Try
 
-        DomoitczTimerTicker = 0
+        DomoticzTimerTicker = 0
         CommunicationActive = False
         DomoticzTimerBusy = False
         DomoticzTimer.Start()
