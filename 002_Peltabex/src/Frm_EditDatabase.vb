@@ -161,7 +161,7 @@ Public Class Frm_EditDatabase
         End If
     End Sub
 
-    Private Sub BtnClearSelectedItems_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnToggleSelectedItems.Click
+    Private Sub BtnToggleSelectedItems_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BtnToggleSelectedItems.Click
         Dim IsEmpty As Boolean = True
         ' If anything is checked, everything is unchecked; if nothing is checked, everything is
         ' checked.

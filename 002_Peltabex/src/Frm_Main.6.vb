@@ -275,7 +275,7 @@ Partial Class Frm_Main
         If StrGeneral(16) = "1" And InvertersRunning(True) Then MakePeltabexScripts()
     End Sub
 
-    Private Sub ATooLStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuAddTressInverter.Click
+    Private Sub MnuAddTressInverter_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuAddTressInverter.Click
         HideMain()
         Frm_AddTressInverter.Visible = True
     End Sub
@@ -579,7 +579,7 @@ Partial Class Frm_Main
         Frm_AddSolarEdgeInverter.Visible = True
     End Sub
 
-    Private Sub AddDSSSolarBoilerTooLStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuAddDSSBoiler.Click
+    Private Sub MnuAddDSSBoiler_Click(ByVal sender As Object, ByVal e As EventArgs) Handles MnuAddDSSBoiler.Click
         HideMain()
         Frm_AddDSSBoiler.Visible = True
     End Sub

@@ -476,7 +476,7 @@ Partial Class Frm_parameters
         InverterPanelChanged()
     End Sub
 
-    Private Sub TxtDomitczIdx_LostFocus(sender As Object, e As System.EventArgs) Handles TxtDomoticzIdx.LostFocus
+    Private Sub TxtDomoticzIdx_LostFocus(sender As Object, e As System.EventArgs) Handles TxtDomoticzIdx.LostFocus
         ' An empty index does not mark the inverter panel as changed.
         If TxtDomoticzIdx.Text <> "" Then InverterPanelChanged()
     End Sub
