@@ -808,8 +808,8 @@ Partial Class Frm_Charts
             ' The power curve is always added first. When power is hidden the CurveList is cleared
             ' right away, which must happen before the optional curves below are added or they
             ' would be removed too.
-            Dim Crvold As LineItem = pnGraph.AddCurve(StrOut3, CrdPower, Color.Yellow, SymbolType.None)
-            Crvold.Line.Width = 2
+            Dim Curve As LineItem = pnGraph.AddCurve(StrOut3, CrdPower, Color.Yellow, SymbolType.None)
+            Curve.Line.Width = 2
             If blShowPower Then    ' *** OPTIONSTRIP: YES/NO SYSTEM YIELD ***
                 pnGraph.YAxis.IsVisible = True
             Else                  ' *** OPTIONSTRIP: YES/NO SYSTEM YIELD ***
@@ -821,7 +821,7 @@ Partial Class Frm_Charts
                 ' The area under the power curve is filled only when it is the sole curve, so the
                 ' fill cannot cover other lines.
                 If blShowYield = False And blShowPanelVoltage = False And blShowTemperature = False Then
-                    Crvold.Line.Fill = New Fill(Color.Yellow, Color.Yellow)
+                    Curve.Line.Fill = New Fill(Color.Yellow, Color.Yellow)
                 End If
                 pnGraph.YAxis.Title.Text = Translate("PowerWatt")
                 pnGraph.YAxis.Scale.FontSpec.FontColor = Color.Yellow
@@ -842,10 +842,10 @@ Partial Class Frm_Charts
 
             ' *** OPTIONSTRIP: YES/NO LOGGERS ***
             If blShowYield = True Then
-                Crvold = pnGraph.AddCurve(Translate("Yield"), CrdYield, Color.Red, SymbolType.None)
-                Crvold.Line.Width = 2
+                Curve = pnGraph.AddCurve(Translate("Yield"), CrdYield, Color.Red, SymbolType.None)
+                Curve.Line.Width = 2
                 ' Yield is drawn against the right-hand axis, independent of the power scale.
-                Crvold.IsY2Axis = True
+                Curve.IsY2Axis = True
                 pnGraph.Y2Axis.Title.Text = Translate("Yield") & " (kWh.)"
                 pnGraph.Y2Axis.IsVisible = True
                 pnGraph.Y2Axis.Scale.FontSpec.FontColor = Color.Red
@@ -864,11 +864,11 @@ Partial Class Frm_Charts
 
             ' *** OPTIONSTRIP: YES/NO PANEL VOLTAGE ***
             If blShowPanelVoltage = True And InverterID < 990 Then
-                Crvold = pnGraph.AddCurve(Translate("PanelVoltage"), CrdPanelVoltage, Color.Green, SymbolType.None)
-                Crvold.Line.Width = 2
+                Curve = pnGraph.AddCurve(Translate("PanelVoltage"), CrdPanelVoltage, Color.Green, SymbolType.None)
+                Curve.Line.Width = 2
                 ' Index 1 of YAxisList is the axis added a few lines below; index 0 is the pane's
                 ' default Y axis. This pairing relies on that axis being the only one added.
-                Crvold.YAxisIndex = 1
+                Curve.YAxisIndex = 1
                 Dim yAxisPeltaBexPanelVoltage = New YAxis(Translate("PanelVoltage") & " (Volt)")
                 pnGraph.YAxisList.Add(yAxisPeltaBexPanelVoltage)
                 yAxisPeltaBexPanelVoltage.Scale.FontSpec.FontColor = Color.Green
@@ -890,12 +890,12 @@ Partial Class Frm_Charts
 
             ' *** OPTIONSTRIP: YES/NO TEMPERATURE ***
             If blShowTemperature = True And InverterID < 990 Then
-                Crvold = pnGraph.AddCurve(Translate("Temperature"), CrdTemperature, Color.Black, SymbolType.None)
-                Crvold.Line.Width = 2
-                Crvold.IsY2Axis = True
+                Curve = pnGraph.AddCurve(Translate("Temperature"), CrdTemperature, Color.Black, SymbolType.None)
+                Curve.Line.Width = 2
+                Curve.IsY2Axis = True
                 ' Index 1 of Y2AxisList is the temperature axis added below; index 0 is the
                 ' default Y2 axis used by the yield curve.
-                Crvold.YAxisIndex = 1
+                Curve.YAxisIndex = 1
                 Dim yAxisPeltaBexTemperature As New Y2Axis(Translate("Temperature") & " (°C)")
                 yAxisPeltaBexTemperature.IsVisible = True
                 yAxisPeltaBexTemperature.Scale.FontSpec.FontColor = Color.Black

@@ -437,11 +437,11 @@ Partial Friend Class Frm_parameters
             System.Diagnostics.Process.GetCurrentProcess.MainModule.ModuleName)).Length + OtherMonoCopies() <= 1
                 If System.IO.Path.GetFileNameWithoutExtension(System.Diagnostics.Process.GetCurrentProcess.MainModule.ModuleName) = "bin\peltabex.exe" Then Exit Do
                 System.Threading.Thread.Sleep(1000)
-                Dim TeSterRn As Integer
+                Dim WaitCounter As Integer
                 ' A Dim without initializer inside a loop keeps its value between iterations in
                 ' VB, so this counts across passes.
-                TeSterRn += 1
-                If TeSterRn = 60 Then End
+                WaitCounter += 1
+                If WaitCounter = 60 Then End
             Loop
 
             If My.Computer.FileSystem.FileExists(DataDirectory & "peltabex.mdb") Then

@@ -317,7 +317,7 @@ Module GroWatt
         Const FoutGeenVerbinding = 4
         Const FoutCRC = 5
         Dim CntError As Integer = 0
-        Dim CntGewarscht As Integer = 0
+        Dim CntPogingen As Integer = 0
         Dim Uitkomst As String = ""
         Dim TitelBericht = "GRW-"
         Dim HexOmvormerAdres As String
@@ -335,7 +335,7 @@ Module GroWatt
         Uitvoer = Uitvoer & CRCGroWatt(Uitvoer)
 
         ' At most 3 attempts. The loop ends early when the reply has exactly the expected length.
-        Do Until NumberOfBytesToReceive = Uitkomst.Length Or CntGewarscht = 3
+        Do Until NumberOfBytesToReceive = Uitkomst.Length Or CntPogingen = 3
 
             ' When the add form is hidden, the port settings come from the inverter's row; when it
             ' is shown, they come from the form's controls.
@@ -365,7 +365,7 @@ Module GroWatt
                     End If
                 End If
             End If
-            CntGewarscht += 1
+            CntPogingen += 1
             ' In 999 mode the first reply longer than 5 characters is accepted. Over TCP a "10060"
             ' reply ends the retries at once.
             If (NumberOfBytesToReceive = 999 And Uitkomst.Length > 5) Or (StrInverter(Omvormernummer, 5) = "0" And Uitkomst = "10060") Then
