@@ -137,15 +137,15 @@ Public Class Frm_MergeSystems
     Private Sub MergeSystems()
         'Add tables data of minutes and days
         BlDoEventsEnabled = True
-        Dim StrEnergy_1 As Double
-        Dim StrEnergy_2 As Double
-        Dim StrOPII_1 As Double
-        Dim StrOPII_2 As Double
-        Dim StrRevenue_1 As Double
-        Dim StrRevenue_2 As Double
-        Dim StrpeakII_1 As Double
-        Dim StrpeakII_2 As Double
-        Dim StrCo2Sav_3 As Double
+        Dim SumPurchasePrice As Double
+        Dim SumMaxMeasuredPower As Double
+        Dim SumPConnectedString1 As Double
+        Dim SumPmaxString1 As Double
+        Dim SumPConnectedString2 As Double
+        Dim SumPmaxString2 As Double
+        Dim SumPConnectedString3 As Double
+        Dim SumPmaxString3 As Double
+        Dim SumTotalHours As Double
         'First only select systems with later starting
         For I As Integer = 0 To NumOfSelectedInverters
             ' The target takes the start date from column 9 of any merged system whose converted
@@ -158,44 +158,44 @@ Public Class Frm_MergeSystems
 
         'Also Change Day and Month Production
         For I As Integer = 0 To NumOfSelectedInverters
-            StrEnergy_1 += Val(StrInverter(CInt(StrSelectedInverters(I)), 10))
+            SumPurchasePrice += Val(StrInverter(CInt(StrSelectedInverters(I)), 10))
         Next I
         ' The target's own total is added to the sum of the merged systems.
-        StrEnergy_1 += Val(StrInverter(IDToSystem, 10))
+        SumPurchasePrice += Val(StrInverter(IDToSystem, 10))
         ' Double.ToString follows the current culture; replacing the comma keeps the stored text
         ' readable by Val, which only accepts a period. Example: "12,5" becomes "12.5".
-        StrInverter(IDToSystem, 10) = StrEnergy_1.ToString().Replace(",", ".")
+        StrInverter(IDToSystem, 10) = SumPurchasePrice.ToString().Replace(",", ".")
 
         For I As Integer = 0 To NumOfSelectedInverters
-            StrEnergy_2 += Val(StrInverter(CInt(StrSelectedInverters(I)), 11))
+            SumMaxMeasuredPower += Val(StrInverter(CInt(StrSelectedInverters(I)), 11))
         Next I
-        StrEnergy_2 += Val(StrInverter(IDToSystem, 11))
+        SumMaxMeasuredPower += Val(StrInverter(IDToSystem, 11))
 
-        StrInverter(IDToSystem, 11) = StrEnergy_2.ToString().Replace(",", ".")
+        StrInverter(IDToSystem, 11) = SumMaxMeasuredPower.ToString().Replace(",", ".")
 
         For I As Integer = 0 To NumOfSelectedInverters
-            StrOPII_1 += Val(StrInverter(CInt(StrSelectedInverters(I)), 14))
-            StrRevenue_1 += Val(StrInverter(CInt(StrSelectedInverters(I)), 15))
-            StrpeakII_1 += Val(StrInverter(CInt(StrSelectedInverters(I)), 16))
+            SumPConnectedString1 += Val(StrInverter(CInt(StrSelectedInverters(I)), 14))
+            SumPConnectedString2 += Val(StrInverter(CInt(StrSelectedInverters(I)), 15))
+            SumPConnectedString3 += Val(StrInverter(CInt(StrSelectedInverters(I)), 16))
         Next I
-        StrInverter(IDToSystem, 14) = (Val(StrOPII_1) + Val(StrInverter(IDToSystem, 14))).ToString().Replace(",", ".")
-        StrInverter(IDToSystem, 15) = (Val(StrRevenue_1) + Val(StrInverter(IDToSystem, 15))).ToString().Replace(",", ".")
-        StrInverter(IDToSystem, 16) = (Val(StrpeakII_1) + Val(StrInverter(IDToSystem, 16))).ToString().Replace(",", ".")
+        StrInverter(IDToSystem, 14) = (Val(SumPConnectedString1) + Val(StrInverter(IDToSystem, 14))).ToString().Replace(",", ".")
+        StrInverter(IDToSystem, 15) = (Val(SumPConnectedString2) + Val(StrInverter(IDToSystem, 15))).ToString().Replace(",", ".")
+        StrInverter(IDToSystem, 16) = (Val(SumPConnectedString3) + Val(StrInverter(IDToSystem, 16))).ToString().Replace(",", ".")
 
         For I As Integer = 0 To NumOfSelectedInverters
-            StrOPII_2 += Val(StrInverter(CInt(StrSelectedInverters(I)), 17))
-            StrRevenue_2 += Val(StrInverter(CInt(StrSelectedInverters(I)), 18))
-            StrpeakII_2 += Val(StrInverter(CInt(StrSelectedInverters(I)), 19))
+            SumPmaxString1 += Val(StrInverter(CInt(StrSelectedInverters(I)), 17))
+            SumPmaxString2 += Val(StrInverter(CInt(StrSelectedInverters(I)), 18))
+            SumPmaxString3 += Val(StrInverter(CInt(StrSelectedInverters(I)), 19))
         Next I
 
-        StrInverter(IDToSystem, 17) = (Val(StrOPII_2) + Val(StrInverter(IDToSystem, 17))).ToString().Replace(",", ".")
-        StrInverter(IDToSystem, 18) = (Val(StrRevenue_2) + Val(StrInverter(IDToSystem, 18))).ToString().Replace(",", ".")
-        StrInverter(IDToSystem, 19) = (Val(StrpeakII_2) + Val(StrInverter(IDToSystem, 19))).ToString().Replace(",", ".")
+        StrInverter(IDToSystem, 17) = (Val(SumPmaxString1) + Val(StrInverter(IDToSystem, 17))).ToString().Replace(",", ".")
+        StrInverter(IDToSystem, 18) = (Val(SumPmaxString2) + Val(StrInverter(IDToSystem, 18))).ToString().Replace(",", ".")
+        StrInverter(IDToSystem, 19) = (Val(SumPmaxString3) + Val(StrInverter(IDToSystem, 19))).ToString().Replace(",", ".")
 
         For I As Integer = 0 To NumOfSelectedInverters
-            StrCo2Sav_3 += Val(StrInverter(CInt(StrSelectedInverters(I)), 37))
+            SumTotalHours += Val(StrInverter(CInt(StrSelectedInverters(I)), 37))
         Next I
-        StrInverter(IDToSystem, 37) = Val(StrCo2Sav_3 + Val(StrInverter(IDToSystem, 37))).ToString().Replace(",", ".")
+        StrInverter(IDToSystem, 37) = Val(SumTotalHours + Val(StrInverter(IDToSystem, 37))).ToString().Replace(",", ".")
 
         Database.OpenDatabase()
         'Days data first
@@ -208,7 +208,7 @@ Public Class Frm_MergeSystems
                 Frm_Splash.TxtBericht.Text = StrMsgboxText & " (" & ReadDataReader(0) & ")"
                 Dim StrRevT1 As Double = 0 'Revenue day
                 Dim StrRevT2 As Double = 0 'Revenue total
-                Dim StrOPYR As Double = 0 'OP YR Pac
+                Dim MaxOperatingHours As Double = 0 'OP YR Pac
                 Dim StrPeak As Double = 0 ' Peak power
                 For I As Integer = 0 To NumOfSelectedInverters
                     StrRevT1 += Val(GetDataFromDatabase("Days", "DailyrevT1_" & StrSelectedInverters(I), "Dat", ReadDataReader(0), True))
@@ -232,15 +232,15 @@ Public Class Frm_MergeSystems
                 ' Operating hours take the largest value of all systems, not the sum. Example: 8
                 ' and 6 give 8.
                 For I As Integer = 0 To NumOfSelectedInverters
-                    If Val(GetDataFromDatabase("Days", "OperatingHours_" & StrSelectedInverters(I), "Dat", ReadDataReader(0), True)) > StrOPYR Then
-                        StrOPYR = Val(GetDataFromDatabase("Days", "OperatingHours_" & StrSelectedInverters(I), "Dat", ReadDataReader(0), True))
+                    If Val(GetDataFromDatabase("Days", "OperatingHours_" & StrSelectedInverters(I), "Dat", ReadDataReader(0), True)) > MaxOperatingHours Then
+                        MaxOperatingHours = Val(GetDataFromDatabase("Days", "OperatingHours_" & StrSelectedInverters(I), "Dat", ReadDataReader(0), True))
                     End If
                 Next I
-                If Val(GetDataFromDatabase("Days", "OperatingHours_" & IDToSystem, "Dat", ReadDataReader(0), True)) > StrOPYR Then
-                    StrOPYR = Val(GetDataFromDatabase("Days", "OperatingHours_" & IDToSystem, "Dat", ReadDataReader(0), True))
+                If Val(GetDataFromDatabase("Days", "OperatingHours_" & IDToSystem, "Dat", ReadDataReader(0), True)) > MaxOperatingHours Then
+                    MaxOperatingHours = Val(GetDataFromDatabase("Days", "OperatingHours_" & IDToSystem, "Dat", ReadDataReader(0), True))
                 End If
-                If Val(StrOPYR) > 0 Then
-                    UpdateData("Days", "OperatingHours_" & IDToSystem & "='" & StrOPYR.ToString.Replace(",", ".") & "'",
+                If Val(MaxOperatingHours) > 0 Then
+                    UpdateData("Days", "OperatingHours_" & IDToSystem & "='" & MaxOperatingHours.ToString.Replace(",", ".") & "'",
                                                       "Dat='" & ReadDataReader(0) & "'")
                 End If
 
