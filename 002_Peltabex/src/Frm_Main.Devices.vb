@@ -189,14 +189,14 @@ Partial Friend Class Frm_Main
     Public Sub SetWindmaster500Timer(InverterID As Integer)
         Try
             If TmrWindmaster500.Interval = 100 Then TmrWindmaster500.Interval = CInt(GetDataFromDatabase("Inverter", "CommunicationInterval", "ID", InverterID, True))
-            If Val(StrInverter(InverterID, SId_Inverter.SystemVoltage)) < 60 And Not BlFoutmelding And Val(StrInverter(InverterID, SId_Inverter.VacLast)) > 0 Then
+            If Val(StrInverter(InverterID, INV.V1dc)) < 60 And Not BlFoutmelding And Val(StrInverter(InverterID, INV.Vac)) > 0 Then
                 TmrWindmaster500.Interval = 1000
             Else
                 TmrWindmaster500.Interval = CInt(GetDataFromDatabase("Inverter", "CommunicationInterval", "ID", InverterID, True))
             End If
-            If CInt(StrInverter(InverterID, SId_Inverter.TmrIntervalSoladin)) < 1000 Then
-                StrInverter(InverterID, SId_Inverter.TmrIntervalSoladin) = "2000"
-                TmrWindmaster500.Interval = CInt(StrInverter(InverterID, SId_Inverter.TmrIntervalSoladin))
+            If CInt(StrInverter(InverterID, INV.CommunicationInterval)) < 1000 Then
+                StrInverter(InverterID, INV.CommunicationInterval) = "2000"
+                TmrWindmaster500.Interval = CInt(StrInverter(InverterID, INV.CommunicationInterval))
             End If
         Catch ex As Exception
             SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)

@@ -13,20 +13,20 @@ Partial Friend Class Frm_Main
     ''' </summary>
     Public Sub CalculateDailyYield()
         If CurrentTabNumber > NumberOfPVSystems - 1 Then Exit Sub
-        Dim TodayEnergy As String = StrInverter(CurrentTabNumber, SId_Inverter.DailyEnergy)
-        Dim YieldPower As Double = Val(StrInverter(CurrentTabNumber, SId_Inverter.Joule1)) + Val(StrInverter(CurrentTabNumber, SId_Inverter.Joule2))
+        Dim TodayEnergy As String = StrInverter(CurrentTabNumber, INV.EdayInverter)
+        Dim YieldPower As Double = Val(StrInverter(CurrentTabNumber, INV.EdayT1Calculated)) + Val(StrInverter(CurrentTabNumber, INV.EdayT2Calculated))
 
-        ' The shown yield is never lower than EnergyAsked. For example, Joule1 1.2 plus Joule2 0.8
-        ' gives 2.0, which rises to 2.5 if EnergyAsked is 2.5.
-        If YieldPower < Val(StrInverter(CurrentTabNumber, SId_Inverter.EnergyAsked)) Then YieldPower = Val(StrInverter(CurrentTabNumber, SId_Inverter.EnergyAsked))
-        ' In VB, comparing with Nothing treats "" as equal, so an empty DailyEnergy also falls
+        ' The shown yield is never lower than EdayInverter. For example, EdayT1Calculated 1.2 plus
+        ' EdayT2Calculated 0.8 gives 2.0, which rises to 2.5 if EdayInverter is 2.5.
+        If YieldPower < Val(StrInverter(CurrentTabNumber, INV.EdayInverter)) Then YieldPower = Val(StrInverter(CurrentTabNumber, INV.EdayInverter))
+        ' In VB, comparing with Nothing treats "" as equal, so an empty EdayInverter also falls
         ' back to the stored day row.
         If TodayEnergy <> Nothing Then
             ' Replacing "," with "." keeps the dot separator that Val reads back below, even under
             ' cultures that use a comma for decimals.
             TxtDailyYieldUpperScreen.Text = YieldPower.ToString("F2").Replace(",", ".")
             If Val(TxtDailyYieldUpperScreen.Text) > 0 Then
-                TxtDailyYieldMoney.Text = Val(StrInverter(CurrentTabNumber, SId_Inverter.EuroEnergy)).ToString("F2").Replace(",", ".")
+                TxtDailyYieldMoney.Text = Val(StrInverter(CurrentTabNumber, INV.DailyYieldCurrency)).ToString("F2").Replace(",", ".")
             Else
                 TxtDailyYieldMoney.Text = "0.00"
             End If
@@ -239,7 +239,7 @@ Partial Friend Class Frm_Main
             If ShowIfNoInvertersAreFound Then SaveDebugText("No Solaredge inverters connected", False)
         End If
 
-        If StrSolarboiler(SId_Boiler.Solarboiler) = "0" Then
+        If StrSolarboiler(SLB.ID) = "0" Then
             Select Case Solarboiler
                 Case 0
                     If TmrSolarboiler.Enabled Then
@@ -292,40 +292,40 @@ Partial Friend Class Frm_Main
             TxtStatusMessages.Text = ""
             ' The menu's Checked state is read after the click has changed it. Unchecking also
             ' clears the message box, and the choice is saved to the Gen row with ID 0.
-            StrGeneral(GId_General.ShowInverterMessages) = "0"
+            StrGeneral(GEN.ShowInverterMessages) = "0"
         Else
-            StrGeneral(GId_General.ShowInverterMessages) = "1"
+            StrGeneral(GEN.ShowInverterMessages) = "1"
         End If
         CheckMessagesFlag()
-        UpdateData("Gen", "ShowInverterMessages='" & StrGeneral(GId_General.ShowInverterMessages) & "'", "ID='0'")
+        UpdateData("Gen", "ShowInverterMessages='" & StrGeneral(GEN.ShowInverterMessages) & "'", "ID='0'")
     End Sub
 
     Private Sub MnuSolarLog_Click(sender As Object, e As EventArgs) Handles MnuSolarLogFtpMessages.Click
         If Not MnuSolarLogFtpMessages.Checked Then
             TxtStatusMessages.Text = ""
-            StrGeneral(GId_General.ShowSolarLogMessages) = "0"
+            StrGeneral(GEN.ShowSolarLogMessages) = "0"
         Else
-            StrGeneral(GId_General.ShowSolarLogMessages) = "1"
+            StrGeneral(GEN.ShowSolarLogMessages) = "1"
         End If
         CheckMessagesFlag()
-        UpdateData("Gen", "ShowSolarLogMessages='" & StrGeneral(GId_General.ShowSolarLogMessages) & "'", "ID='0'")
+        UpdateData("Gen", "ShowSolarLogMessages='" & StrGeneral(GEN.ShowSolarLogMessages) & "'", "ID='0'")
     End Sub
 
     Private Sub MnuZonneboilerBerichten_Click(sender As Object, e As EventArgs) Handles MnuSolarboilerMessages.Click
         If Not MnuSolarboilerMessages.Checked Then
             TxtStatusMessages.Text = ""
-            StrGeneral(GId_General.ShowSolarBoilerMessages) = "0"
+            StrGeneral(GEN.ShowSolarBoilerMessages) = "0"
         Else
-            StrGeneral(GId_General.ShowSolarBoilerMessages) = "1"
+            StrGeneral(GEN.ShowSolarBoilerMessages) = "1"
         End If
         CheckMessagesFlag()
-        UpdateData("Gen", "ShowSolarBoilerMessages='" & StrGeneral(GId_General.ShowSolarBoilerMessages) & "'", "ID='0'")
+        UpdateData("Gen", "ShowSolarBoilerMessages='" & StrGeneral(GEN.ShowSolarBoilerMessages) & "'", "ID='0'")
     End Sub
 
     Private Sub CheckMessagesFlag()
         ' When all three message types are on, the caption becomes TrlNone, so the next click on
         ' the combined item turns them all off.
-        If StrGeneral(GId_General.ShowInverterMessages) = "1" And StrGeneral(GId_General.ShowSolarLogMessages) = "1" And StrGeneral(GId_General.ShowSolarBoilerMessages) = "1" Then
+        If StrGeneral(GEN.ShowInverterMessages) = "1" And StrGeneral(GEN.ShowSolarLogMessages) = "1" And StrGeneral(GEN.ShowSolarBoilerMessages) = "1" Then
             MnuAllMessages.Text = TrlNone
         Else
             MnuAllMessages.Text = Translate("MnuAllMessages")
@@ -396,25 +396,25 @@ Partial Friend Class Frm_Main
         ' "turn all off". If the caption does not exactly equal Translate("MnuAllMessages"), every
         ' click takes the "off" branch.
         If MnuAllMessages.Text = Translate("MnuAllMessages") Then
-            StrGeneral(GId_General.ShowSolarBoilerMessages) = "1"
+            StrGeneral(GEN.ShowSolarBoilerMessages) = "1"
             MnuSolarboilerMessages.Checked = True
-            StrGeneral(GId_General.ShowInverterMessages) = "1"
+            StrGeneral(GEN.ShowInverterMessages) = "1"
             MnuInverterMessages.Checked = True
-            StrGeneral(GId_General.ShowSolarLogMessages) = "1"
+            StrGeneral(GEN.ShowSolarLogMessages) = "1"
             MnuSolarLogFtpMessages.Checked = True
             MnuAllMessages.Text = TrlNone
         Else
-            StrGeneral(GId_General.ShowSolarBoilerMessages) = "0"
+            StrGeneral(GEN.ShowSolarBoilerMessages) = "0"
             MnuSolarboilerMessages.Checked = False
-            StrGeneral(GId_General.ShowInverterMessages) = "0"
+            StrGeneral(GEN.ShowInverterMessages) = "0"
             MnuInverterMessages.Checked = False
-            StrGeneral(GId_General.ShowSolarLogMessages) = "0"
+            StrGeneral(GEN.ShowSolarLogMessages) = "0"
             MnuSolarLogFtpMessages.Checked = False
             MnuAllMessages.Text = Translate("MnuAllMessages")
         End If
-        UpdateData("Gen", "ShowInverterMessages='" & StrGeneral(GId_General.ShowInverterMessages) & "'", "ID='0'")
-        UpdateData("Gen", "ShowSolarLogMessages='" & StrGeneral(GId_General.ShowSolarLogMessages) & "'", "ID='0'")
-        UpdateData("Gen", "ShowSolarBoilerMessages='" & StrGeneral(GId_General.ShowSolarBoilerMessages) & "'", "ID='0'")
+        UpdateData("Gen", "ShowInverterMessages='" & StrGeneral(GEN.ShowInverterMessages) & "'", "ID='0'")
+        UpdateData("Gen", "ShowSolarLogMessages='" & StrGeneral(GEN.ShowSolarLogMessages) & "'", "ID='0'")
+        UpdateData("Gen", "ShowSolarBoilerMessages='" & StrGeneral(GEN.ShowSolarBoilerMessages) & "'", "ID='0'")
     End Sub
 
     Private Sub MnuMaandEnJaarGrafieken_Click(sender As Object, e As EventArgs) Handles MnuMonthlyYearlyCharts.Click
@@ -465,8 +465,8 @@ Partial Friend Class Frm_Main
     Private Sub BtnResetPeakPowerLowerScreen_Click(sender As Object, e As EventArgs) Handles BtnResetPeakPowerLowerScreen.Click
         ' The reset flag is set for every category. Only the listed categories are also reset and
         ' cleared on screen straight away.
-        StrInverter(CurrentTabNumber, SId_Inverter.ResetDailyPeak) = "1"
-        Select Case StrInverter(CurrentTabNumber, SId_Inverter.Category)
+        StrInverter(CurrentTabNumber, INV.ResetPMax) = "1"
+        Select Case StrInverter(CurrentTabNumber, INV.InverterGroup)
             Case cnstGroupOK4, cnstGroupChint, cnstGroupMastervoltXS, cnstGroupMastervoltQS, cnstGroupTress, cnstGroupGroWatt, cnstGroupSolarEdge
                 'allow reset on global units
                 ResetDailyPeak(CurrentTabNumber)
@@ -521,11 +521,11 @@ Partial Friend Class Frm_Main
 
             For i = 0 To FORPvSys
                 ' Counts down once per second and stops at 0. While it is above 0, the inverter is
-                ' marked "2" for AskWhileNoConnection.
+                ' marked "2" for StatusMessage.
                 NoConnectionInverters(i) -= 1
                 If NoConnectionInverters(i) < 0 Then NoConnectionInverters(i) = 0
                 If NoConnectionInverters(i) > 0 Then
-                    StrInverter(i, SId_Inverter.AskWhileNoConnection) = "2"
+                    StrInverter(i, INV.StatusMessage) = "2"
                 End If
             Next
 
@@ -568,7 +568,7 @@ Partial Friend Class Frm_Main
                 Else
                     ' After today's sunrise the sleep target is the next day's sunrise, which is
                     ' computed into dtTempSunrise.
-                    CalculateSolarTimes(StringToDouble(StrGeneral(GId_General.LocationLatitude)), StringToDouble(StrGeneral(GId_General.LocationLongtitude)), Now.AddDays(1), False)
+                    CalculateSolarTimes(StringToDouble(StrGeneral(GEN.Latitude)), StringToDouble(StrGeneral(GEN.Longitude)), Now.AddDays(1), False)
                     SleepMode(dtTempSunrise, True)
                 End If
             Else
@@ -615,19 +615,19 @@ Partial Friend Class Frm_Main
             ' OmvormerTimers starts the timer at 100 ms. This call replaces that value with the
             ' stored communication interval.
             If TmrSoladin600.Interval = 100 Then TmrSoladin600.Interval = CInt(GetDataFromDatabase("Inverter", "CommunicationInterval", "ID", InverterID, True))
-            ' Polls every 1000 ms when SystemVoltage is below 60, VacLast is above 0 and no error
+            ' Polls every 1000 ms when V1dc is below 60, Vac is above 0 and no error
             ' is flagged. Otherwise the stored interval is used.
-            If Val(StrInverter(InverterID, SId_Inverter.SystemVoltage)) < 60 And Not BlFoutmelding And Val(StrInverter(InverterID, SId_Inverter.VacLast)) > 0 Then
+            If Val(StrInverter(InverterID, INV.V1dc)) < 60 And Not BlFoutmelding And Val(StrInverter(InverterID, INV.Vac)) > 0 Then
                 TmrSoladin600.Interval = 1000
             Else
                 TmrSoladin600.Interval = CInt(GetDataFromDatabase("Inverter", "CommunicationInterval", "ID", InverterID, True))
             End If
-            ' This step runs last, so it overrides both branches above. Any TmrIntervalSoladin
+            ' This step runs last, so it overrides both branches above. Any CommunicationInterval
             ' below 1000 is stored as 2000 and used as the interval. A non-numeric value throws
             ' and is only logged.
-            If CInt(StrInverter(InverterID, SId_Inverter.TmrIntervalSoladin)) < 1000 Then
-                StrInverter(InverterID, SId_Inverter.TmrIntervalSoladin) = "2000"
-                TmrSoladin600.Interval = CInt(StrInverter(InverterID, SId_Inverter.TmrIntervalSoladin))
+            If CInt(StrInverter(InverterID, INV.CommunicationInterval)) < 1000 Then
+                StrInverter(InverterID, INV.CommunicationInterval) = "2000"
+                TmrSoladin600.Interval = CInt(StrInverter(InverterID, INV.CommunicationInterval))
             End If
         Catch ex As Exception
             SaveDebugText("Error in " & System.Reflection.MethodBase.GetCurrentMethod().Name & ": " & ex.Message, False)

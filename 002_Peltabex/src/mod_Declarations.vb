@@ -592,41 +592,6 @@ Module mod_Declarations
         Public Const AverageCounter As Integer = 4
     End Structure
 
-    ''' <summary>
-    ''' The names the main window uses for StrInverter columns, mapped onto the INV indexes.
-    ''' </summary>
-    Public Structure SId_Inverter
-        Public Const Category As Integer = INV.InverterGroup
-        Public Const TmrIntervalSoladin As Integer = INV.CommunicationInterval
-        Public Const ResetDailyPeak As Integer = INV.ResetPMax
-        Public Const VacLast As Integer = INV.Vac
-        Public Const SystemVoltage As Integer = INV.V1dc
-        Public Const DailyEnergy As Integer = INV.EdayInverter
-        Public Const EnergyAsked As Integer = INV.EdayInverter
-        Public Const Joule1 As Integer = INV.EdayT1Calculated
-        Public Const Joule2 As Integer = INV.EdayT2Calculated
-        Public Const AskWhileNoConnection As Integer = INV.StatusMessage
-        Public Const EuroEnergy As Integer = INV.DailyYieldCurrency
-    End Structure
-
-    ''' <summary>
-    ''' The names the main window uses for StrGeneral indexes, mapped onto GEN.
-    ''' </summary>
-    Public Structure GId_General
-        Public Const LocationLatitude As Integer = GEN.Latitude
-        Public Const LocationLongtitude As Integer = GEN.Longitude
-        Public Const ShowInverterMessages As Integer = GEN.ShowInverterMessages
-        Public Const ShowSolarLogMessages As Integer = GEN.ShowSolarLogMessages
-        Public Const ShowSolarBoilerMessages As Integer = GEN.ShowSolarBoilerMessages
-    End Structure
-
-    ''' <summary>
-    ''' StrSolarboiler(SLB.ID) is "0" when a solar boiler is configured.
-    ''' </summary>
-    Public Structure SId_Boiler
-        Public Const Solarboiler As Integer = SLB.ID
-    End Structure
-
 #End Region
 
     'Taalafhankelijke variabelen
