@@ -135,7 +135,7 @@ Public Class Frm_AddGroWattInverter
 
         'search for this data in the table inverters and get the id
         For InverterTeller = NumberOfPVSystems To MaxNumberOfInverters
-            For InverterTellerCheck = 0 To CShort(Counter)
+            For InverterTellerCheck = 0 To Counter
                 If StrInverter(InverterTeller, 32) = ID(InverterTellerCheck) Then
                     If InverterTellerCheck = Counter Then
 

@@ -114,7 +114,7 @@ Public Class Frm_AddMastervoltInverter
         Dim Tellerl = MaxNumberOfInverters
         'Searches for all the selected inverters
         For teller1 = Teller To Tellerl
-            For Tellerk = 0 To CShort(NumberOfEntries)
+            For Tellerk = 0 To NumberOfEntries
                 If StrInverter(teller1, 32) = SerialNumbers(Tellerk) Then
                     ' The flag is True only when the matched serial is the last one in the checked
                     ' list. Which record happens to match first does not change this.

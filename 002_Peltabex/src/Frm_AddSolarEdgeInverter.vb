@@ -110,7 +110,7 @@ Public Class Frm_AddSolarEdgeInverter
         ' now check which one should be added
         '9 may 2010
         For I As Integer = NumberOfPVSystems To MaxNumberOfInverters
-            For InvIdx = 0 To CShort(Count)
+            For InvIdx = 0 To Count
                 If (StrInverter(I, 32) = Series(InvIdx)) Then
                     ' Only a match on the last checked serial is passed on as the last inverter to
                     ' add.

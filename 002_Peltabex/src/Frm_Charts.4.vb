@@ -417,7 +417,7 @@ Partial Class Frm_Charts
             ' First column of the selected inverter; for example, inverter 3 starts at column 16.
             ' It is used as is only when InverterID is below 990, and the group branch recomputes
             ' it per inverter.
-            Dim sngFirstInverterTag As Integer = CShort(1 + 5 * InverterID)
+            Dim sngFirstInverterTag As Integer = 1 + 5 * InverterID
 
             For intCount = 0 To ShMinYieldCounter
 
@@ -469,8 +469,7 @@ Partial Class Frm_Charts
                                     Else
                                         'Mastervolt XS
                                         standardname = cnstGroupMastervoltXS
-                                        Dim standardname2 As String = cnstGroupMastervoltQS
-                                        If StrName = standardname Or StrName = standardname2 Then
+                                        If StrName = standardname Or StrName = cnstGroupMastervoltQS Then
                                             If StringToDouble(StrMinYieldGraph(intCount, 2 + sngFirstInverterTag)) > MaxDailyYieldMastervolt Then
                                                 MaxDailyYieldMastervolt = StringToDouble(StrMinYieldGraph(intCount, 2 + sngFirstInverterTag))
                                             End If
@@ -522,7 +521,7 @@ Partial Class Frm_Charts
                         dblBufferB = 0
 
                         For I = 0 To FORPvSys
-                            sngFirstInverterTag = CShort(1 + (I * 5))
+                            sngFirstInverterTag = 1 + (I * 5)
                             ' NoChartShown serves here as a per-inverter match flag and is reset
                             ' after each use, so it is False again when the loop ends. The total
                             ' (999) takes every inverter. A group ID takes only inverters whose
@@ -733,7 +732,7 @@ Partial Class Frm_Charts
                         StrOut3 = "SolarEdge " & TrlTotal
                         pnGraph.YAxis.Scale.Max = MaxDailyYieldSolarEdge * NumberOfSolarEdgeInverters
                     End If
-                Case = 999                        'All inverters
+                Case = FOR_ALL_INVERTER           'All inverters
                     Dim sngInvertors As Double = 0
                     For I = 0 To FORPvSys
                         sngInvertors = sngInvertors + StringToDouble(StrInverter(I, 14)) + StringToDouble(StrInverter(I, 15)) + StringToDouble(StrInverter(I, 16))

@@ -678,8 +678,7 @@ Module Main
                 myCommand.ExecuteNonQuery()
                 ReturnValue = True
             Catch ex As Exception
-                Dim text As String = "Error in WriteQueueToDatabase: " & ex.Message & sql
-                SaveDebugText(text)
+                SaveDebugText("Error in WriteQueueToDatabase: " & ex.Message & sql)
             End Try
 
             myCommand.Dispose()
@@ -719,8 +718,7 @@ Module Main
                     Exit While
                 End While
             Catch ex As Exception
-                Dim text As String = "Error in GetDataFromDatabase: " & ex.Message & " (" & Data & ")"
-                SaveDebugText(text)
+                SaveDebugText("Error in GetDataFromDatabase: " & ex.Message & " (" & Data & ")")
             End Try
 
             myReader.Close()
@@ -787,8 +785,7 @@ Module Main
                     Exit While
                 End While
             Catch ex As Exception
-                Dim text As String = "Error in " & MethodBase.GetCurrentMethod().Name & ": " & Command
-                SaveDebugText(text)
+                SaveDebugText("Error in " & MethodBase.GetCurrentMethod().Name & ": " & Command)
             End Try
             myReader.Close()
             myReader.Dispose()
@@ -816,8 +813,7 @@ Module Main
                     Count = myReader(0)
                 End While
             Catch ex As Exception
-                Dim text As String = "Error in " & MethodBase.GetCurrentMethod().Name & ": " & ex.Message
-                SaveDebugText(text)
+                SaveDebugText("Error in " & MethodBase.GetCurrentMethod().Name & ": " & ex.Message)
             End Try
             myReader.Close()
             myReader.Dispose()
