@@ -18,21 +18,21 @@ Partial Friend Class Frm_Main
         Try
             For iCount As Integer = 0 To FORPvSys
 
-                If StrInverter(iCount, 2) = cnstGroupOK4 And NoConnectionInverters(iCount) <= 0 And Not BlCancelSearchOK4 And StrInverter(iCount, 4) <> "-1" Then
+                If StrInverter(iCount, INV.InverterGroup) = cnstGroupOK4 And NoConnectionInverters(iCount) <= 0 And Not BlCancelSearchOK4 And StrInverter(iCount, INV.ComPort) <> "-1" Then
 
-                    If StrInverter(iCount, 66) <> "4" Then
+                    If StrInverter(iCount, INV.StatusMessage) <> "4" Then
                         OK4.CommunicationOK4("ReadFirmware", iCount)
-                        StrInverter(iCount, 59) = "0" 'Reset the "READ" Check
+                        StrInverter(iCount, INV.TotalYieldInverter) = "0" 'Reset the "READ" Check
                     End If
 
                     If GetInverterDebugData(iCount) = True Then
-                        SaveInverterData(Nothing, StrInverter(iCount, 1), StrInverter(iCount, 3), False)
+                        SaveInverterData(Nothing, StrInverter(iCount, INV.Type), StrInverter(iCount, INV.Name), False)
 
                         Dim allOk As Boolean
                         Dim Opdrachten As String() = {"ReadFirmware", "ReadBatchNumber", "ReadPanelVoltage", "ReadMainsVoltage", "ReadMainsCurrent", "ReadTemperature", "ReadTotalDeliveredPower"}
                         For Each Opdracht As String In Opdrachten
                             OK4.CommunicationOK4(Opdracht, iCount)
-                            If StrInverter(iCount, 66) <> "4" Then ' Controleren of de connectie nog actief is
+                            If StrInverter(iCount, INV.StatusMessage) <> "4" Then ' Controleren of de connectie nog actief is
                                 allOk = True
                                 Exit For
                             End If
@@ -51,35 +51,35 @@ Partial Friend Class Frm_Main
                     OK4.CommunicationOK4("ReadTemperature", iCount)
                     OK4.CommunicationOK4("ReadTotalDeliveredPower", iCount)
 
-                    If StrInverter(iCount, 70) = "0" Then
+                    If StrInverter(iCount, INV.GotDailyRefs) = "0" Then
 
                         OK4.CommunicationOK4("ReadBatchNumber", iCount)
 
-                        If StrInverter(iCount, 66) = "4" Then
+                        If StrInverter(iCount, INV.StatusMessage) = "4" Then
                             MnuCharts.Enabled = True 'Now enable the menu - Is usefull to check if the first measurement is taken
-                            StrInverter(iCount, 38) = GetDataFromDatabase("Inverter", "DateLastRun", "ID", iCount, True) 'Read datelastrun only first time
-                            StrInverter(iCount, 70) = "1" 'Omdat we nu online kunnen is de huidige waarde niet juist. Deze wordt dan ook overgeslagen
+                            StrInverter(iCount, INV.DateLastRun) = GetDataFromDatabase("Inverter", "DateLastRun", "ID", iCount, True) 'Read datelastrun only first time
+                            StrInverter(iCount, INV.GotDailyRefs) = "1" 'Omdat we nu online kunnen is de huidige waarde niet juist. Deze wordt dan ook overgeslagen
                         End If
 
                     End If
 
-                    If StrInverter(iCount, 66) = "4" Then 'Bereken totale vermogen alleen indien status 4
+                    If StrInverter(iCount, INV.StatusMessage) = "4" Then 'Bereken totale vermogen alleen indien status 4
                         CalculateTotalDeliveredPower(iCount)
 
                         BerekenGemiddelde(iCount)
 
                         ' OmvormerTimers starts the timer at 100 ms; from the first reading on it
                         ' polls at the communication interval.
-                        If TmrOK4.Interval = 100 And Val(StrInverter(iCount, 8)) > 0 Then TmrOK4.Interval = CInt(Val(StrInverter(iCount, 8)))
+                        If TmrOK4.Interval = 100 And Val(StrInverter(iCount, INV.CommunicationInterval)) > 0 Then TmrOK4.Interval = CInt(Val(StrInverter(iCount, INV.CommunicationInterval)))
 
                         Call CalculateMaxMeasuredPower(iCount)
 
-                        If StrInverter(iCount, 23) = "1" Then StrInverter(iCount, 23) = "0"
+                        If StrInverter(iCount, INV.ResetPMax) = "1" Then StrInverter(iCount, INV.ResetPMax) = "0"
                     End If
 
                     Call ShowCurrentStatusInTab(iCount)
 
-                    If StrInverter(iCount, 66) = "2" Then dblAverage(iCount, 16) = 0.0#
+                    If StrInverter(iCount, INV.StatusMessage) = "2" Then dblAverage(iCount, AVG.LastTimeCalculated) = 0.0#
 
                 End If
 

@@ -41,10 +41,10 @@ Partial Friend Class Frm_Main
         Dim Percentage As Integer
 
         If StringToDouble(TxtCurrentPowerUpperScreen.Text) > 0 Then
-            If Val(StrInverter(CurrentTabNumber, 11)) > 0 Then
+            If Val(StrInverter(CurrentTabNumber, INV.MaxMeasuredPowerInverter)) > 0 Then
                 ' Integer assignment rounds the ratio. If inverter value 11 is 0 or less, any
                 ' positive power counts as 100%.
-                Percentage = (Val(TxtCurrentPowerUpperScreen.Text) / Val(StrInverter(CurrentTabNumber, 11))) * 100
+                Percentage = (Val(TxtCurrentPowerUpperScreen.Text) / Val(StrInverter(CurrentTabNumber, INV.MaxMeasuredPowerInverter))) * 100
             Else
                 Percentage = 100
             End If

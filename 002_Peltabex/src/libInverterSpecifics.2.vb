@@ -115,7 +115,7 @@ Partial Module libInverterSpecifics
             Dim T1 As Double = Val(StrInverter(InverterID, INV.EdayT1Calculated))
             Dim T2 As Double = Val(StrInverter(InverterID, INV.EdayT2Calculated))
             ' The same sums as ReadDailyYield and GetTotalYieldFromDatabase.
-            StrInverter(InverterID, INV.DailyYieldCurrency) = (((Val(StrGeneral(1)) * T1) + (Val(StrGeneral(2)) * T2)) / 100).ToString("F3").Replace(",", ".")
+            StrInverter(InverterID, INV.DailyYieldCurrency) = (((Val(StrGeneral(GEN.TariffT1)) * T1) + (Val(StrGeneral(GEN.TariffT2)) * T2)) / 100).ToString("F3").Replace(",", ".")
             StrInverter(InverterID, INV.TotalYieldSystemkWh) = (Val(StrInverter(InverterID, INV.DeliveredPowerBeforeStart)) + Val(StrInverter(InverterID, INV.DeliveredPowerSinceStart)) + T1 + T2).ToString("F3").Replace(",", ".")
             StrInverter(InverterID, INV.YieldThisYearSystem) = (Val(StrInverter(InverterID, INV.EYearInverterT1)) + T1 + Val(StrInverter(InverterID, INV.EYearInverterT2)) + T2).ToString("F3").Replace(",", ".")
             StrInverter(InverterID, INV.TotalCO2Saved) = (Val(StrInverter(InverterID, INV.TotalYieldSystemkWh)) * dblCO2kWh).ToString("F2").Replace(",", ".")
