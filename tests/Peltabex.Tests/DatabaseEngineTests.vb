@@ -27,7 +27,7 @@ Public Class DatabaseEngineTests
         ImplementChangesActive = False
         GetType(Database).GetField("VariablesFoundInBaseVarsJS", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, False)
         CheckDatabase()
-        ' The next start counts no meter columns in a Days table made without a meter (Frm_parameters.4.vb).
+        ' The next start counts no meter columns in a Days table made without a meter (Frm_parameters.Startup.vb).
         NumberOfSmartMeterVariablesInDaysTable = 0
         ' UpdateData adds the missing day first (CheckDayExistence), then sets the value.
         UpdateData("Days", "tariff_T1='0.21'", "Dat = '240101'")

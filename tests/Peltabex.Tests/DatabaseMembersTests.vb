@@ -1,7 +1,7 @@
 Imports Peltabex
 
 ''' <summary>
-''' The database and data members of 002 (Database.9.vb, Database.10.vb, libInverterSpecifics.2.vb)
+''' The database and data members of 002 (Database.SettingsRows.vb, Database.BackupAndImport.vb, libInverterSpecifics.StateAndTotals.vb)
 ''' through the program's own code, each test on a database it creates in a temporary folder.
 ''' They run behind the licence check: nothing here starts the program.
 ''' </summary>

@@ -17,7 +17,7 @@ Public Class DatabaseTests
         Directory.CreateDirectory(Path.GetDirectoryName(DatabaseFile))
         File.Delete(DatabaseFile)
 
-        ' 002 creates the database and its WebQueue table (Database.6.vb CreateDatabase, Database.7.vb).
+        ' 002 creates the database and its WebQueue table (Database.SaveAndSchema.vb CreateDatabase, Database.CreateTables.vb).
         Call New ADOX.Catalog().Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & DataDirectory & "peltabex.mdb")
         Dim Creator As Object = NewConnection()
         Creator.Open()

@@ -42,7 +42,7 @@ Public Class WebServicesTests
         Start("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & FtpPort & " -w -d """ & FtpFolder & """ -u peltabex -P secret", FtpPort)
         Start("/usr/bin/python3", """" & Path.Combine(Here, "pvoutput_domoticz.py") & """ " & WebPort & " """ & Received & """ apikey 12345 21,22", WebPort)
 
-        ' The database as 002 leaves it: the WebQueue and the FTP settings in Gen (Database.7.vb CreateGeneralTable).
+        ' The database as 002 leaves it: the WebQueue and the FTP settings in Gen (Database.CreateTables.vb CreateGeneralTable).
         Dim Mdb = "Provider=Microsoft.Jet.OLEDB.4.0;data source=" & Data & "\peltabex.mdb"
         Call New ADOX.Catalog().Create(Mdb)
         Dim Connection As Object = Activator.CreateInstance(MainModule.Assembly.GetType("System.Data.OleDb.OleDbConnection"), Mdb)
