@@ -534,8 +534,7 @@ Partial Friend Class Frm_Charts
                     For Invnumber As Integer = 0 To FORPvSys
                         ' Group selection here uses Contains, a substring match on column 2, while
                         ' the chart uses equality on the same column.
-                        If StrInverter(Invnumber, 2).Contains(mydate) _
-                          Or (InverterID = 995 And (StrInverter(Invnumber, 2) = cnstGroupMastervoltXS Or StrInverter(Invnumber, 2) = cnstGroupMastervoltQS)) _
+                        If IsInShownGroup(StrInverter(Invnumber, 2), mydate) _
                           Or mydate = "All" Then
                             DblTotalYearlyYield += StringToDouble(StrYearlyData(DayMonth, FirstVariableInverterInDaysTable + (Invnumber * NumberOfInverterVariablesInYearTable)))
                             DblTotalYearlyYield += StringToDouble(StrYearlyData(DayMonth, FirstVariableInverterInDaysTable + 1 + (Invnumber * NumberOfInverterVariablesInYearTable)))
@@ -562,8 +561,7 @@ Partial Friend Class Frm_Charts
                         If DayMonth <= DayOfYear Then
                             DblValue = 0
                             For Invnumber As Integer = 0 To FORPvSys
-                                If StrInverter(Invnumber, 2).Contains(mydate) _
-                                  Or (InverterID = 995 And (StrInverter(Invnumber, 2) = cnstGroupMastervoltXS Or StrInverter(Invnumber, 2) = cnstGroupMastervoltQS)) _
+                                If IsInShownGroup(StrInverter(Invnumber, 2), mydate) _
                                   Or mydate = "All" Then
                                     DblValue += StringToDouble(StrYearlyData(DayMonth, FirstVariableInverterInDaysTable + (Invnumber * NumberOfInverterVariablesInYearTable)))
                                     DblValue += StringToDouble(StrYearlyData(DayMonth, FirstVariableInverterInDaysTable + 1 + (Invnumber * NumberOfInverterVariablesInYearTable)))
@@ -578,8 +576,7 @@ Partial Friend Class Frm_Charts
 
                 DblTotalsOpbrengst = DblTotalYearlyYield
                 For Invnumber As Integer = 0 To FORPvSys
-                    If StrInverter(Invnumber, 2).Contains(mydate) _
-                      Or (InverterID = 995 And (StrInverter(Invnumber, 2) = cnstGroupMastervoltXS Or StrInverter(Invnumber, 2) = cnstGroupMastervoltQS)) _
+                    If IsInShownGroup(StrInverter(Invnumber, 2), mydate) _
                       Or mydate = "All" Then
                         DblTotalInstalledPower += StringToDouble(StrInverter(Invnumber, 14))
                     End If
