@@ -45,11 +45,9 @@ Namespace Global.ADOX
         ''' <summary>Creates the database file named in the Jet connection string, with no tables,
         ''' and leaves it open as the ActiveConnection.</summary>
         Public Sub Create(ConnectString As String)
-            Using NewFile As SqliteConnection = JetToSqlite.Connection(ConnectString, False)
-                NewFile.Open()
-            End Using
-            ActiveConnection = New Global.ADODB.Connection()
-            ActiveConnection.Open(ConnectString)
+            Dim NewFile As New Global.ADODB.Connection With {.Sqlite = JetToSqlite.Connection(ConnectString, False)}
+            NewFile.Sqlite.Open()
+            ActiveConnection = NewFile
         End Sub
 
         Public ReadOnly Property Tables(Name As String) As Table
