@@ -273,6 +273,20 @@ Module Main
         FTPTimer.Start()
     End Sub
 
+    ''' <summary>
+    ''' PVOutput refused the data (403): logs it, leaves the timer free and waits about an hour.
+    ''' The tick interval is 60000 ms and each skipped tick subtracts one, so 61 gives about 61
+    ''' minutes.
+    ''' </summary>
+    Private Sub RetryPVOutputInOneHour(Reason As String)
+        SaveDebugText("Data not successfully uploaded to PVOUtput.org: " & Reason)
+        SaveDebugText("Will retry it in one hour.")
+        RetryCounter = 61
+        CommunicationActive = False
+        PVOutputTimerBusy = False
+        PVOutputTimer.Start()
+    End Sub
+
     Private Sub PVOutputTimerTick(sender As Object, e As ElapsedEventArgs)
         Try
             ' RetryCounter is also decremented on ticks skipped for being busy or restarting, so
@@ -348,15 +362,8 @@ Module Main
                         'Nothing to do. Data successfully uploaded.
                     Else
                         If ReadData.Contains("403") Then
-                            SaveDebugText("Data not successfully uploaded to PVOUtput.org: " & ReadData)
-                            SaveDebugText("Will retry it in one hour.")
-                            ' The tick interval is 60000 ms and each skipped tick subtracts one,
-                            ' so 61 gives about 61 minutes. Exiting here skips the delete, so the
-                            ' entry stays queued for that retry.
-                            RetryCounter = 61
-                            CommunicationActive = False
-                            PVOutputTimerBusy = False
-                            PVOutputTimer.Start()
+                            ' Exiting here skips the delete, so the entry stays queued for the retry.
+                            RetryPVOutputInOneHour(ReadData)
                             Exit Sub
                         Else
                             'Error in data
@@ -371,12 +378,7 @@ Module Main
                     ' written back below; after any other exception the entry is deleted below
                     ' and not written back.
                     If ex.Message.Contains("403") Then
-                        SaveDebugText("Data not successfully uploaded to PVOUtput.org: " & ex.Message)
-                        SaveDebugText("Will retry it in one hour.")
-                        RetryCounter = 61
-                        CommunicationActive = False
-                        PVOutputTimerBusy = False
-                        PVOutputTimer.Start()
+                        RetryPVOutputInOneHour(ex.Message)
                         Exit Sub
                     End If
                     If ex.Message.Contains("400") Then
