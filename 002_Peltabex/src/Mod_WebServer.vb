@@ -50,6 +50,7 @@ Public Class HTTPSession
     Dim P1Timer As New Timers.Timer()
     Dim ListenSocket As Sockets.Socket
     Dim clientSocket As Sockets.Socket
+    Dim P1Socket As Sockets.Socket
     Public Sub New(serverSocket As Sockets.Socket)
         ListenSocket = serverSocket
     End Sub
@@ -64,11 +65,14 @@ Public Class HTTPSession
                 SaveDebugText("Connected with client: " & GoodIpEndPoint1.Address.ToString & ":" & GoodIpEndPoint1.Port.ToString, False)
                 SaveDebugText("Server: " & GoodIpEndPoint2.Address.ToString & ":" & GoodIpEndPoint2.Port.ToString, False)
 
-                'receive client requests (the P1 client sends none, it is only sent the telegrams)
-                Dim newThread As New Thread(New ThreadStart(AddressOf ProcessRequest))
+                'receive client requests (the P1 client sends none, it is only sent the telegrams),
+                'each in a session of its own, so the next client accepted does not take its socket
+                Dim Request As New HTTPSession(ListenSocket) With {.clientSocket = clientSocket}
+                Dim newThread As New Thread(New ThreadStart(AddressOf Request.ProcessRequest))
                 If GoodIpEndPoint1.Address.ToString <> StrGeneral(34) Then newThread.Start()
 
                 If GoodIpEndPoint1.Address.ToString = StrGeneral(34) Then
+                    P1Socket = clientSocket
                     If Not (P1Timer.Interval = 500) Then
                         AddHandler P1Timer.Elapsed, AddressOf OnP1Timer
                         P1Timer.Interval = 500
@@ -97,15 +101,15 @@ Public Class HTTPSession
         Dim GoodIpEndPoint1 As String = Nothing
         Try
 
-            GoodIpEndPoint1 = CType(clientSocket.RemoteEndPoint(), System.Net.IPEndPoint).Address.ToString
+            GoodIpEndPoint1 = CType(P1Socket.RemoteEndPoint(), System.Net.IPEndPoint).Address.ToString
             If GoodIpEndPoint1 = StrGeneral(34) Then
                 If P1NetworkActive = True Then
                     If StrTelegram <> Nothing Then
                         Dim data As Byte() = Text.Encoding.ASCII.GetBytes(StrTelegram)
-                        clientSocket.Send(data, 0, data.Length, SocketFlags.None)
+                        P1Socket.Send(data, 0, data.Length, SocketFlags.None)
                         StrTelegram = Nothing
                         data = Nothing
-                        clientSocket.SendBufferSize = 1024
+                        P1Socket.SendBufferSize = 1024
                     End If
                 Else
                     P1Timer.Enabled = False
@@ -116,9 +120,9 @@ Public Class HTTPSession
             If GoodIpEndPoint1 = StrGeneral(34) Then
                 P1NetworkActive = False
                 P1Timer.Enabled = False
-                clientSocket.Dispose()
+                P1Socket.Dispose()
             End If
-            clientSocket.Close()
+            P1Socket.Close()
             SaveDebugText("ThenError In " & System.Reflection.MethodInfo.GetCurrentMethod.Name & ": " & ex.ToString, False)
         End Try
         GoodIpEndPoint1 = Nothing
@@ -126,7 +130,10 @@ Public Class HTTPSession
     End Sub
 
     Protected Sub ProcessRequest()
-        If ProcessRequestActive = True Then Exit Sub
+        'a request that comes while another is answered waits its turn
+        While ProcessRequestActive
+            Thread.Sleep(50)
+        End While
         ProcessRequestActive = True
         Dim buffer(1024) As Byte
         Dim receivedSize As Integer = 0
@@ -221,7 +228,9 @@ Public Class HTTPSession
     End Sub
 
     Private Sub SendHTMLResponse(httpRequest As String)
-        If sendHTMLResponseActive Then Exit Sub
+        While sendHTMLResponseActive
+            Thread.Sleep(50)
+        End While
         sendHTMLResponseActive = True
 
         Dim boolFile As Boolean = True

@@ -386,6 +386,54 @@ Public Class DeviceTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The web server with a P1 client connected: a client slow to send its request and one that
+    ''' sends at once are each answered on their own connection, and the meter's next telegram
+    ''' still goes to the P1 client.
+    ''' </summary>
+    <Fact>
+    Public Sub WebServerAnswersEachClientBesideTheP1Client()
+        StrSmartMeter(2) = "0" : StrSmartMeter(3) = "127.0.0.1" : StrSmartMeter(4) = StandIn.Ports("p1").ToString
+        StrGeneral(35) = "" : StrGeneral(36) = DeviceStandIn.FreePort().ToString
+        StartWebserver()
+        Dim Server As New IPEndPoint(PeltabexServerIP, CInt(StrGeneral(36)))
+        StrGeneral(34) = PeltabexServerIP.ToString
+        Dim Connect = Function(From As IPAddress) As Socket
+                          Dim Client As New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp) With {.ReceiveTimeout = 20000}
+                          Client.Bind(New IPEndPoint(From, 0))
+                          Client.Connect(Server)
+                          Return Client
+                      End Function
+        Dim Answer = Function(Client As Socket) As String
+                         Dim Received As String = "", Buffer(4095) As Byte, Size As Integer
+                         Try
+                             Do
+                                 Size = Client.Receive(Buffer)
+                                 Received &= Text.Encoding.ASCII.GetString(Buffer, 0, Size)
+                             Loop While Size > 0
+                         Catch ex As SocketException
+                         End Try
+                         Return Received
+                     End Function
+        Dim Other As IPAddress = If(IPAddress.IsLoopback(PeltabexServerIP), IPAddress.Parse("127.0.0.2"), IPAddress.Loopback)
+        Using P1 As Socket = Connect(PeltabexServerIP)
+            Thread.Sleep(500)
+            Assert.True(SmartMeter.CommunicationSmartMeter())
+            Using Slow As Socket = Connect(Other)
+                Thread.Sleep(500)
+                Using Quick As Socket = Connect(Other)
+                    Quick.Send(Text.Encoding.ASCII.GetBytes("GET /jsongetsmartmeterdata HTTP/1.0" & vbCrLf & vbCrLf))
+                    Thread.Sleep(500)
+                    Slow.Send(Text.Encoding.ASCII.GetBytes("GET /getlasttelegram HTTP/1.0" & vbCrLf & vbCrLf))
+                    Assert.Contains(StrLastTelegram, Answer(Slow))
+                    Assert.Contains(Chr(34) & "ServerTime", Answer(Quick))
+                End Using
+            End Using
+            P1.ReceiveTimeout = 5000
+            Assert.Contains("!", Answer(P1))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SmartMeterDayValuesFollowTheRegistersFromTheStartOfTheDay()
         StrSmartMeter(2) = "0" : StrSmartMeter(3) = "127.0.0.1" : StrSmartMeter(4) = StandIn.Ports("p1").ToString
