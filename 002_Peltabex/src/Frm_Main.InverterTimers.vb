@@ -283,7 +283,7 @@ Partial Friend Class Frm_Main
 					
 					strAction = "readpeakpower"
 					intValue = 0
-					Soladin600.CommunicationSoladin(strAction, iCount, intValue)
+					Windmaster500.CommunicationWindmaster500(strAction, iCount, intValue)
 
                     ' The reset command is sent on every tick while column 23 is "1". This method
                     ' never sets that column back.

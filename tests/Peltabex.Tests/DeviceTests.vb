@@ -156,8 +156,8 @@ Public Class DeviceTests
 
     ''' <summary>
     ''' A Soladin on COM95 and a Windmaster on COM96: the Windmaster timer ticks inside the Soladin
-    ''' tick's DoEvents, while the Soladin link is held further down the stack, and its tick also
-    ''' sends "readpeakpower" through CommunicationSoladin. A watchdog frees a tick that waits there.
+    ''' tick's DoEvents, while the Soladin link is held further down the stack, and reads its peak
+    ''' over its own link. A watchdog frees a tick that waits on the Soladin link.
     ''' </summary>
     <Fact>
     Public Sub SoladinAndWindmasterOnSerialLinksArePolledInTurn()
@@ -178,7 +178,7 @@ Public Class DeviceTests
                 For Column As Integer = 0 To UBound(StrInverter, 2) : StrInverter(Row, Column) = "" : Next
                 StrInverter(Row, 2) = {cnstGroupSoladin, cnstGroupWindmaster}(Row)
                 StrInverter(Row, 4) = (95 + Row).ToString : StrInverter(Row, 5) = "1" : StrInverter(Row, 8) = "5000"
-                StrInverter(Row, 70) = "1" : StrInverter(Row, 76) = "0" : NoConnectionInverters(Row) = 0
+                StrInverter(Row, 70) = "1" : StrInverter(Row, 76) = "0" : StrInverter(Row, 23) = "0" : StrInverter(Row, 14) = "1000" : NoConnectionInverters(Row) = 0
                 For Poging As Integer = 1 To 50
                     If File.Exists(Link) Then Exit For
                     Thread.Sleep(100)
@@ -201,6 +201,7 @@ Public Class DeviceTests
         Assert.Equal("540.00", StrInverter(0, 65))
         Assert.Equal("4", StrInverter(1, 66))
         Assert.Equal("450.00", StrInverter(1, 65))
+        Assert.Equal("450.00", StrInverter(1, 73))
     End Sub
 
     <Fact>
