@@ -33,12 +33,12 @@ Module mod_Languages
                 TranslateThis = ""
                 NumberOfTranslations = 0
                 ' EndOfStream is only checked here at the top, and each pass stores exactly one
-                ' entry.
+                ' entry, or leaves the loop when the file ends before one.
                 Do Until objReader.EndOfStream
                     strLine = ""
                     strTest = ""
                     TranslateString = ""
-                    While strLine = "" Or Left(strLine, 1) = ";"
+                    While strLine IsNot Nothing AndAlso (strLine = "" Or Left(strLine, 1) = ";")
                         strLine = objReader.ReadLine
                     End While
                     ' The first bracket line of the file is kept in CurrentTabName and never
@@ -48,7 +48,7 @@ Module mod_Languages
                     If Mid(strLine, 1, 1) = "[" And CurrentTabName = "" Then
                         CurrentTabName = Mid(strLine, 2, Len(strLine) - 2)
                         strLine = ""
-                        While strLine = "" Or Left(strLine, 1) = ";"
+                        While strLine IsNot Nothing AndAlso (strLine = "" Or Left(strLine, 1) = ";")
                             strLine = objReader.ReadLine()
                         End While
                     End If
@@ -60,9 +60,11 @@ Module mod_Languages
                         ' a header are skipped by the next While.
                         strLine = objReader.ReadLine
                     End If
-                    While strLine = "" Or Left(strLine, 1) = ";"
+                    While strLine IsNot Nothing AndAlso (strLine = "" Or Left(strLine, 1) = ";")
                         strLine = objReader.ReadLine
                     End While
+                    ' The file ended after its last key line.
+                    If strLine Is Nothing Then Exit Do
                     ' The key is everything left of the first "=", trimmed. A line with no "="
                     ' gives InStr 0 and Left(strLine, -1) throws. The Catch below then logs it,
                     ' and CurrentLanguage and the saved choice stay unchanged.
@@ -879,9 +881,10 @@ Module mod_Languages
                     ' Bracket lines are skipped as well, so only key lines are counted. This must
                     ' match the lines LoadLanguageFile stores; storing more lines than were
                     ' counted runs past the end of StrTranslation.
-                    While strLine = "" Or Left(strLine, 1) = ";" Or Left(strLine, 1) = "["
+                    While strLine IsNot Nothing AndAlso (strLine = "" Or Left(strLine, 1) = ";" Or Left(strLine, 1) = "[")
                         strLine = objReader.ReadLine()
                     End While
+                    If strLine Is Nothing Then Exit Do
                     TabCounter += 1
                 Loop
             End Using

@@ -109,7 +109,7 @@ Public Class ResourcesTests
         For Each g In rows.GroupBy(Function(r) r(1))
             Assert.True(g.Select(Function(r) r(2)).Distinct().Count() = 1, code & ".ini gives " & g.Key & " different texts")
         Next
-        ' The reader treats the end of the file as a blank line, so the last line must hold a key.
+        ' Each file ends with its last key line.
         Dim last = File.ReadAllLines(LanguageFile(code), System.Text.Encoding.GetEncoding(1252)).Last()
         Assert.True(last.Contains("=") AndAlso Not last.StartsWith(";") AndAlso Not last.StartsWith("["), code & ".ini must end with a key line")
     End Sub
@@ -138,6 +138,27 @@ Public Class ResourcesTests
             seen.Add(main.MnuCharts.Text)
         Next
         Assert.Equal(5, seen.Count)
+    End Sub
+
+    ''' <summary>
+    ''' A language file that ends in a blank and a comment line loads; its loading runs on a thread
+    ''' of its own (with its own default forms), so a reader that never ends fails here.
+    ''' </summary>
+    <Fact>
+    Public Sub LanguageFileEndingInBlankAndCommentLinesLoads()
+        Dim Windows1252 = System.Text.Encoding.GetEncoding(1252)
+        Dim Copy As String = LanguageFile("xx")
+        File.WriteAllText(Copy, File.ReadAllText(LanguageFile("en"), Windows1252) & vbCrLf & vbCrLf & "; end" & vbCrLf, Windows1252)
+        Try
+            Dim Loader As New Threading.Thread(Sub() Peltabex.mod_Languages.LoadLanguageFile("xx", False)) With {.IsBackground = True}
+            Loader.SetApartmentState(Threading.ApartmentState.STA)
+            Loader.Start()
+            Assert.True(Loader.Join(60000), "loading xx.ini did not end")
+            Assert.Equal("xx", Peltabex.mod_Declarations.CurrentLanguage)
+        Finally
+            File.Delete(Copy)
+            Peltabex.mod_Languages.LoadLanguageFile("en", False)
+        End Try
     End Sub
 
     Private Shared Function FormTypes() As IEnumerable(Of Type)
