@@ -221,6 +221,7 @@ Partial Friend Class Frm_parameters
                     ' same edit does not prompt again.
                     If CheckLCDConnection() = False Then
                         FormChanged = False
+                        Me.Enabled = True
                         Exit Function
                     End If
                 Case cnstSolarBoiler

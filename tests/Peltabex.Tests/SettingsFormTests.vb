@@ -132,4 +132,40 @@ Partial Public Class DatabaseMembersTests
             End Sub)
     End Sub
 
+
+    ''' <summary>
+    ''' Saving the LCD tab with no LCD brand chosen: the save is asked for, the check refuses it
+    ''' with its message, and the settings window is usable again.
+    ''' </summary>
+    <Fact>
+    Public Sub LcdSaveRefusedByItsCheckLeavesTheSettingsWindowEnabled()
+        LoadLanguageFile("en", False)
+        BlNewDatabase = False
+        MainWindowTests.OnUiThread(
+            Sub()
+                Dim Settings As Frm_parameters = Global.Peltabex.My.MyProject.Forms.Frm_parameters
+                Dim Message As String = Nothing
+                Dim Closer As New Windows.Forms.Timer With {.Interval = 200}
+                AddHandler Closer.Tick, Sub()
+                                            For Each Box As Windows.Forms.Form In Windows.Forms.Application.OpenForms
+                                                If Box.Modal Then
+                                                    Message = CStr(Box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Box))
+                                                    Box.DialogResult = Windows.Forms.DialogResult.Yes
+                                                    Exit For
+                                                End If
+                                            Next
+                                        End Sub
+                Closer.Start()
+                AddTabPage("LCD", Translate("LCD"), False, True)
+                Settings.TabParameters.SelectedIndex = Settings.TabParameters.TabCount - 1
+                Settings.CmbBrand.Text = ""
+                Dim Saved As Object = GetType(Frm_parameters).GetMethod("AcceptValues", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Settings, New Object() {Settings.TabParameters.SelectedIndex})
+                Closer.Stop()
+
+                Assert.False(CBool(Saved))
+                Assert.Equal(Translate("BrandEmpty"), Message)
+                Assert.True(Settings.Enabled)
+            End Sub)
+    End Sub
+
 End Class
