@@ -207,7 +207,8 @@ Partial Friend Class Frm_Charts
             ' The extra 0.1 leaves headroom above the best day so the tallest bar stays inside the
             ' chart. For example, a best day of 4.2 gives a scale of 4.3.
             If StrInverter(cnt, 2) = cnstGroupSoladin And StringToDouble(StrMaxDailyYield(cnt)) > MaxDailyYieldSoladin600 Then MaxDailyYieldSoladin600 = StringToDouble(StrMaxDailyYield(cnt)) + 0.1
-            If StrInverter(cnt, 2) = cnstGroupWindmaster And StringToDouble(StrMaxDailyYield(cnt)) > MaxDailyYieldOke4 Then MaxDailyYieldOke4 = StringToDouble(StrMaxDailyYield(cnt)) + 0.1
+            If StrInverter(cnt, 2) = cnstGroupWindmaster And StringToDouble(StrMaxDailyYield(cnt)) > MaxDailyYieldWindmaster500 Then MaxDailyYieldWindmaster500 = StringToDouble(StrMaxDailyYield(cnt)) + 0.1
+            If StrInverter(cnt, 2) = cnstGroupOK4 And StringToDouble(StrMaxDailyYield(cnt)) > MaxDailyYieldOke4 Then MaxDailyYieldOke4 = StringToDouble(StrMaxDailyYield(cnt)) + 0.1
             If StrInverter(cnt, 2) = cnstGroupChint And StringToDouble(StrMaxDailyYield(cnt)) > MaxDailyYieldChint Then MaxDailyYieldChint = StringToDouble(StrMaxDailyYield(cnt)) + 0.1
             If StrInverter(cnt, 2) = cnstGroupTress And StringToDouble(StrMaxDailyYield(cnt)) > MaxDailyYieldTress Then MaxDailyYieldTress = StringToDouble(StrMaxDailyYield(cnt)) + 0.1
             ' XS and QS Mastervolt units share one daily scale.
@@ -223,12 +224,12 @@ Partial Friend Class Frm_Charts
                 If StrInverter(InverterCounter, 2) = cnstGroupSoladin And dblMonthlyData(DataCounter, InverterCounter) > MaxMonthlyYieldSoladin600 Then MaxMonthlyYieldSoladin600 = dblMonthlyData(DataCounter, InverterCounter) + 13
                 If StrInverter(InverterCounter, 2) = cnstGroupWindmaster And dblMonthlyData(DataCounter, InverterCounter) > MaxMonthlyYieldWindmaster500 Then MaxMonthlyYieldWindmaster500 = dblMonthlyData(DataCounter, InverterCounter) + 13
 
-                If StrInverter(InverterCounter, 2) = cnstGroupOK4 And StringToDouble(StrMaxDailyYield(InverterCounter)) > MaxMonthlyYieldOke4 Then MaxMonthlyYieldOke4 = dblMonthlyData(DataCounter, InverterCounter) + 10
-                If StrInverter(InverterCounter, 2) = cnstGroupChint And StringToDouble(StrMaxDailyYield(InverterCounter)) > MaxMonthlyYieldChint Then MaxMonthlyYieldChint = dblMonthlyData(DataCounter, InverterCounter) + 10
-                If StrInverter(InverterCounter, 2) = cnstGroupTress And StringToDouble(StrMaxDailyYield(InverterCounter)) > MaxMonthlyYieldTress Then MaxMonthlyYieldTress = dblMonthlyData(DataCounter, InverterCounter) + 10
-                If (StrInverter(InverterCounter, 2) = cnstGroupMastervoltXS Or StrInverter(InverterCounter, 2) = cnstGroupMastervoltQS) And StringToDouble(StrMaxDailyYield(InverterCounter)) > MaxMonthlyYieldMastervolt Then MaxMonthlyYieldMastervolt = dblMonthlyData(DataCounter, InverterCounter) + 10
-                If StrInverter(InverterCounter, 2) = cnstGroupGroWatt And StringToDouble(StrMaxDailyYield(InverterCounter)) > MaxMonthlyYieldGroWatt Then MaxMonthlyYieldGroWatt = dblMonthlyData(DataCounter, InverterCounter) + 10
-                If StrInverter(InverterCounter, 2) = cnstGroupSolarEdge And StringToDouble(StrMaxDailyYield(InverterCounter)) > MaxMonthlyYieldSolarEdge Then MaxMonthlyYieldSolarEdge = dblMonthlyData(DataCounter, InverterCounter) + 10
+                If StrInverter(InverterCounter, 2) = cnstGroupOK4 And dblMonthlyData(DataCounter, InverterCounter) > MaxMonthlyYieldOke4 Then MaxMonthlyYieldOke4 = dblMonthlyData(DataCounter, InverterCounter) + 10
+                If StrInverter(InverterCounter, 2) = cnstGroupChint And dblMonthlyData(DataCounter, InverterCounter) > MaxMonthlyYieldChint Then MaxMonthlyYieldChint = dblMonthlyData(DataCounter, InverterCounter) + 10
+                If StrInverter(InverterCounter, 2) = cnstGroupTress And dblMonthlyData(DataCounter, InverterCounter) > MaxMonthlyYieldTress Then MaxMonthlyYieldTress = dblMonthlyData(DataCounter, InverterCounter) + 10
+                If (StrInverter(InverterCounter, 2) = cnstGroupMastervoltXS Or StrInverter(InverterCounter, 2) = cnstGroupMastervoltQS) And dblMonthlyData(DataCounter, InverterCounter) > MaxMonthlyYieldMastervolt Then MaxMonthlyYieldMastervolt = dblMonthlyData(DataCounter, InverterCounter) + 10
+                If StrInverter(InverterCounter, 2) = cnstGroupGroWatt And dblMonthlyData(DataCounter, InverterCounter) > MaxMonthlyYieldGroWatt Then MaxMonthlyYieldGroWatt = dblMonthlyData(DataCounter, InverterCounter) + 10
+                If StrInverter(InverterCounter, 2) = cnstGroupSolarEdge And dblMonthlyData(DataCounter, InverterCounter) > MaxMonthlyYieldSolarEdge Then MaxMonthlyYieldSolarEdge = dblMonthlyData(DataCounter, InverterCounter) + 10
             Next
         Next
 
